@@ -1,0 +1,4 @@
+Partial Class frmAziendaCedente
+    Inherits DevExpress.XtraEditors.XtraForm
+
+End Class

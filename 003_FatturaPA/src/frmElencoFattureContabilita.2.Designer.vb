@@ -1,0 +1,55 @@
+Partial Class frmElencoFattureContabilita
+	Inherits System.Windows.Forms.UserControl
+
+	Friend WithEvents File As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents Esci As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents Importa As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents UiCommand1 As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents Esci1 As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents UiCommand2 As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+	Friend WithEvents UiCommand4 As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents Stampa1 As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents Stampa As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents Comprimi As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents Espandi As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents MDESTRO As Janus.Windows.UI.CommandBars.UIContextMenu
+	Friend WithEvents Stampa3 As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents Comprimi1 As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents Espandi1 As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents UiCommand8 As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents UiCommand6 As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents UiStatusBar As Janus.Windows.UI.StatusBar.UIStatusBar
+	Friend WithEvents UiCommand9 As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents TimerListaDaSdi As System.Windows.Forms.Timer
+	Friend WithEvents Elimina2 As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents UiCommand10 As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents Separator2 As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents UiCommand11 As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents UiPanelManager1 As Janus.Windows.UI.Dock.UIPanelManager
+	Friend WithEvents Separator3 As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents uiPanelAnteprima As Janus.Windows.UI.Dock.UIPanel
+	Friend WithEvents uiPanelAnteprimaContainer As Janus.Windows.UI.Dock.UIPanelInnerContainer
+	Friend WithEvents cmbModulo As Janus.Windows.EditControls.UIComboBox
+	Friend WithEvents cmdStampa As Janus.Windows.EditControls.UIButton
+	Friend WithEvents lblDescFatt As Label
+	Friend WithEvents wbAnteprima As WebBrowser
+	Friend WithEvents uiPanelMezzo As Janus.Windows.UI.Dock.UIPanel
+	Friend WithEvents uiPanelMezzoContainer As Janus.Windows.UI.Dock.UIPanelInnerContainer
+	Friend WithEvents UiPanelGroup1 As Janus.Windows.UI.Dock.UIPanelGroup
+	Friend WithEvents uiPanelCedente As Janus.Windows.UI.Dock.UIPanel
+	Friend WithEvents uiPanelCedenteContainer As Janus.Windows.UI.Dock.UIPanelInnerContainer
+	Friend WithEvents grCedenti As Janus.Windows.GridEX.GridEX
+	Friend WithEvents txtCercaCedenti As Janus.Windows.GridEX.EditControls.EditBox
+	Friend WithEvents uiPanelCessionari As Janus.Windows.UI.Dock.UIPanel
+	Friend WithEvents uiPanelCessionariContainer As Janus.Windows.UI.Dock.UIPanelInnerContainer
+	Friend WithEvents grCessionari As Janus.Windows.GridEX.GridEX
+	Friend WithEvents txtCercaCessionari As Janus.Windows.GridEX.EditControls.EditBox
+	Friend WithEvents uiZoom As Janus.Windows.EditControls.UITrackBar
+	Friend WithEvents UiCommand15 As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents UiCommand14 As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents rptcLista As Janus.Windows.GridEX.GridEX
+	Friend WithEvents UiCommand20 As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents UiCommand16 As Janus.Windows.UI.CommandBars.UICommand
+	Friend WithEvents Raggruppa As Janus.Windows.UI.CommandBars.UICommand
+End Class

@@ -1,0 +1,62 @@
+Partial Class frmFTRigheDEV
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    Friend WithEvents cmdOK As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents cmdCancel As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents Label106 As System.Windows.Forms.Label
+    Friend WithEvents Label55 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label57 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents chkRITENUTA As System.Windows.Forms.CheckBox
+    Friend WithEvents txtRIFERIMENTOAMMINISTRAZIONE As System.Windows.Forms.TextBox
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents txtNumeroLinea As System.Windows.Forms.TextBox
+    Friend WithEvents txtALIQUOTAIVA As System.Windows.Forms.TextBox
+    Friend WithEvents txtUM As System.Windows.Forms.TextBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents txtQta As System.Windows.Forms.TextBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label98 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents UiGroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents txtOBB As System.Windows.Forms.TextBox
+    Friend WithEvents UiGroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents UiGroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents UiGroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents txtSpeseAccessorieDR As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents txtRiferimentoNormativoDR As System.Windows.Forms.TextBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents txtDESCRIZIONE As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents txtPREZZOUNITARIO As System.Windows.Forms.TextBox
+    Friend WithEvents cmbTIPOCESSIONEPRESTAZIONE As DevExpress.XtraScheduler.UI.ResourcesComboBoxControl
+    Friend WithEvents cmbNATURA As DevExpress.XtraScheduler.UI.ResourcesComboBoxControl
+    Friend WithEvents grFornitoreControl As DevExpress.XtraGrid.GridControl
+    Friend WithEvents grFornitoreView As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents ColumnElimina As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents grFornitoreElimina As DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
+    Friend WithEvents GridColumnCODICETIPO As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents GridColumnCODICEVALORE As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents grScontiControl As DevExpress.XtraGrid.GridControl
+    Friend WithEvents grScontiView As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents GridColumn1 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents grScontiCombo0 As DevExpress.XtraEditors.Repository.RepositoryItemComboBox
+    Friend WithEvents GridColumn5 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents txtPERCENTUALESCONTO As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+    Friend WithEvents GridColumn6 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents txtIMPORTOSCONTO As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+    Friend WithEvents GridColumn9 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents grSconticmbElimina As DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
+    Friend WithEvents txtTIPOSCONTO As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+    Friend WithEvents GrAltriControl As DevExpress.XtraGrid.GridControl
+    Friend WithEvents GrAltriView As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents EliminaColumn As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents grAltricmbElimina As DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
+    Friend WithEvents GridColumnTIPODATO As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents RepositoryItemTextEdit1 As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+
+End Class

@@ -1,0 +1,59 @@
+Partial Class frmFatturadev
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    Friend WithEvents ColumnCausalepagamento As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents ColumnElimina As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents GrRitenuteCombo0 As DevExpress.XtraEditors.Repository.RepositoryItemComboBox
+    Friend WithEvents txtRitAliquota As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+    Friend WithEvents txtRitImporto As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+    Friend WithEvents GrRitenuteCombo1 As DevExpress.XtraEditors.Repository.RepositoryItemComboBox
+    Friend WithEvents grRitenuteElimina As DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
+    Friend WithEvents grCassapControl As DevExpress.XtraGrid.GridControl
+    Friend WithEvents grCassapView As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents ColumnTIPOCASSA As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents grCassapCombo0 As DevExpress.XtraEditors.Repository.RepositoryItemComboBox
+    Friend WithEvents ColumnALIQUOTAgrcassap As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents txtAliquota As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+    Friend WithEvents ColumnIMPORTOCASSAGrCassap As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents txtIMPORTOCASSA As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+    Friend WithEvents ColumnIMPONIBILECASSA As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents txtIMPONIBILECASSA As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+    Friend WithEvents ColumnALIQUOTAIVAGrcp As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents txtALIQUOTAIVA As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+    Friend WithEvents COlumnRITENUTAgrp As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents chkRITENUTAgrp As DevExpress.XtraEditors.Repository.RepositoryItemCheckEdit
+    Friend WithEvents ColumnNATURAgrp As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents grCassapCombo1 As DevExpress.XtraEditors.Repository.RepositoryItemComboBox
+    Friend WithEvents ColumnRiffAmmgrp As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents ColumnEliminaGRP As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents cmdEliminagrCassap As DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
+    Friend WithEvents grScontiControl As DevExpress.XtraGrid.GridControl
+    Friend WithEvents grScontiView As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents GridColumn1 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents grScontiCombo0 As DevExpress.XtraEditors.Repository.RepositoryItemComboBox
+    Friend WithEvents GridColumn5 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents txtPERCENTUALESCONTO As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+    Friend WithEvents GridColumn6 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents txtIMPORTOSCONTO As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+    Friend WithEvents GridColumn9 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents grSconticmbElimina As DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
+    Friend WithEvents txtTIPOSCONTO As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+    Friend WithEvents LCOrdini As ListeCorpoDEV
+    Friend WithEvents LCContratto As ListeCorpoDEV
+    Friend WithEvents LCConvenzione As ListeCorpoDEV
+    Friend WithEvents LCRicezione As ListeCorpoDEV
+    Friend WithEvents LCFattureCollegate As ListeCorpoDEV
+    Friend WithEvents grDDTControl As DevExpress.XtraGrid.GridControl
+    Friend WithEvents grDDTView As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents GridColumn2 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents txtNrDDT As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+    Friend WithEvents GridColumn3 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents txtDataDDT As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+    Friend WithEvents GridColumn8 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents grDDTcmdElimina As DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit
+    Friend WithEvents grLineeControl As DevExpress.XtraGrid.GridControl
+    Friend WithEvents grLineeView As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents MDESTRO As DevExpress.XtraBars.PopupMenu
+    Friend WithEvents BarButtonAltriDG As DevExpress.XtraBars.BarButtonItem
+
+End Class
