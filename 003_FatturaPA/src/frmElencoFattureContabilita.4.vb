@@ -430,13 +430,13 @@ Partial Public Class frmElencoFattureContabilita
                             ' followed by the EC file name.
                             Dim PathNotifica As String = CartellaDtb & "\" & "Filexml_EC_\" & Format(CLng(RsUP.Fields("PROGRESSIVOINVIO").Value), "0000000000") & "\" & RsUP.Fields("ec").Value
                             Dim PathServizio As String = Application.StartupPath
-                            If File.Exists(PathNotifica) = True Then
+                            If IO.File.Exists(PathNotifica) = True Then
                                 ' The stylesheet is copied from the startup folder into the notice
                                 ' folder only once. If it is missing from the startup folder,
                                 ' nothing is shown and no message appears.
-                                If File.Exists(PathServizio & "\EC_v1.0.xsl") = True Then
-                                    If File.Exists(Path.GetDirectoryName(PathNotifica) & "\EC_v1.0.xsl") = False Then
-                                        File.Copy(PathServizio & "\EC_v1.0.xsl", Path.GetDirectoryName(PathNotifica) & "\EC_v1.0.xsl")
+                                If IO.File.Exists(PathServizio & "\EC_v1.0.xsl") = True Then
+                                    If IO.File.Exists(Path.GetDirectoryName(PathNotifica) & "\EC_v1.0.xsl") = False Then
+                                        IO.File.Copy(PathServizio & "\EC_v1.0.xsl", Path.GetDirectoryName(PathNotifica) & "\EC_v1.0.xsl")
                                     End If
                                     StampaXml(PathNotifica)
                                 End If
@@ -455,10 +455,10 @@ Partial Public Class frmElencoFattureContabilita
                     If MsgBox("Attenzione, il programma verrà chiuso, vuoi uscire dal programma?", MsgBoxStyle.Information + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2) = MsgBoxResult.No Then
                         Exit Sub
                     End If
-                    If File.Exists(CartellaDtb & "\StampaFattureElettroniche") Then
+                    If IO.File.Exists(CartellaDtb & "\StampaFattureElettroniche") Then
                         Kill(CartellaDtb & "\StampaFattureElettroniche")
                     End If
-                    If File.Exists(CartellaDtb & "\StampaFattureElettronicheLista") Then
+                    If IO.File.Exists(CartellaDtb & "\StampaFattureElettronicheLista") Then
                         Kill(CartellaDtb & "\StampaFattureElettronicheLista")
                     End If
                     End
@@ -813,7 +813,7 @@ Partial Public Class frmElencoFattureContabilita
                             Exit Sub
                         End If
                     End If
-                    If File.Exists(GRig.Cells("NOMEFILEXML").Value) = True Then
+                    If IO.File.Exists(GRig.Cells("NOMEFILEXML").Value) = True Then
                         Dim Reader As New System.IO.StreamReader(GRig.Cells("NOMEFILEXML").Value.ToString)
                         Dim serializer As System.Xml.Serialization.XmlSerializer = New System.Xml.Serialization.XmlSerializer(GetType(FatturaElettronicaType))
                         Dim fatturaelettronica As FatturaElettronicaType
@@ -839,7 +839,7 @@ Partial Public Class frmElencoFattureContabilita
                                     ' confirmation, and a refusal skips just that attachment.
                                     If TsPlus = False Then
                                         Dim PathAll As String = F.SelectedPath & "\" & NomeFile
-                                        If File.Exists(PathAll) = True Then
+                                        If IO.File.Exists(PathAll) = True Then
                                             If MsgBox("Il file " & PathAll & " esiste già, vuoi sovrascriverlo?", MsgBoxStyle.Information + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2) = MsgBoxResult.Yes Then
                                                 Try
                                                     Kill(PathAll)
@@ -852,7 +852,7 @@ Partial Public Class frmElencoFattureContabilita
                                             End If
                                         End If
                                         Try
-                                            File.WriteAllBytes(PathAll, AL.Attachment)
+                                            IO.File.WriteAllBytes(PathAll, AL.Attachment)
                                         Catch ex As Exception
                                             GestioneErroreNet(0, ex.Message, Me.Text & " Esporta allegati")
                                         End Try
@@ -860,7 +860,7 @@ Partial Public Class frmElencoFattureContabilita
                                         ' In a TsPlus session each attachment goes to the download
                                         ' folder, overwriting without asking, and is then opened.
                                         Dim PathAll As String = basModulo.CartellaDownload & "\" & NomeFile
-                                        If File.Exists(PathAll) = True Then
+                                        If IO.File.Exists(PathAll) = True Then
                                             Try
                                                 Kill(PathAll)
                                             Catch ex As Exception
@@ -869,11 +869,11 @@ Partial Public Class frmElencoFattureContabilita
                                             End Try
                                         End If
                                         Try
-                                            File.WriteAllBytes(PathAll, AL.Attachment)
+                                            IO.File.WriteAllBytes(PathAll, AL.Attachment)
                                         Catch ex As Exception
                                             GestioneErroreNet(0, ex.Message, Me.Text & " Esporta allegati")
                                         End Try
-                                        If File.Exists(PathAll) = True Then
+                                        If IO.File.Exists(PathAll) = True Then
                                             ApriFile(PathAll)
                                         Else
                                             MsgBox("FIle allegato inesistente", MsgBoxStyle.Information, "Controllo:")
@@ -997,18 +997,18 @@ Partial Public Class frmElencoFattureContabilita
                         For G = 0 To GRig.Count - 1
                             GR = GRig(G)
                             If GR.RowType = RowType.Record Then
-                                If File.Exists(GR.Cells("NOMEFILEXML").Value) = True Then
+                                If IO.File.Exists(GR.Cells("NOMEFILEXML").Value) = True Then
                                     PathUt = GR.Cells("NOMEFILEXML").Value & ".p7m"
-                                    If File.Exists(PathUt) = False Then
+                                    If IO.File.Exists(PathUt) = False Then
                                         PathUt = GR.Cells("NOMEFILEXML").Value
                                     End If
                                     PathNomeFile = NomeFileConf & "\" & Path.GetFileName(PathUt)
                                     ' The invoice file is overwritten in the staging folder
                                     ' without asking, while the metadata file below asks first.
-                                    If File.Exists(PathNomeFile) Then
-                                        File.Delete(PathNomeFile)
+                                    If IO.File.Exists(PathNomeFile) Then
+                                        IO.File.Delete(PathNomeFile)
                                     End If
-                                    File.Copy(PathUt, PathNomeFile)
+                                    IO.File.Copy(PathUt, PathNomeFile)
                                     ' With ScaricaMetaDati set, the metadata file recorded in
                                     ' FILECREATIACQ is copied from the FilexmlACQ folder into the
                                     ' same zip.
@@ -1021,7 +1021,7 @@ Partial Public Class frmElencoFattureContabilita
                                                     PathUt = PathDoc & "\" & RsUP.Fields("NOMEFILEMT").Value
 
                                                     PathNomeFile = NomeFileConf & "\" & RsUP.Fields("NOMEFILEMT").Value
-                                                    If File.Exists(PathNomeFile) Then
+                                                    If IO.File.Exists(PathNomeFile) Then
                                                         If MsgBox("Il file " & PathNomeFile & " esiste già, vuoi sovrascriverlo?", MsgBoxStyle.Information + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2) = MsgBoxResult.Yes Then
                                                             Try
                                                                 Kill(PathNomeFile)
@@ -1034,7 +1034,7 @@ Partial Public Class frmElencoFattureContabilita
                                                         End If
                                                     End If
                                                     Try
-                                                        File.Copy(PathUt, PathNomeFile)
+                                                        IO.File.Copy(PathUt, PathNomeFile)
                                                     Catch ex As Exception
                                                         GestioneErroreNet(0, ex.Message, Me.Text & " Esporta file")
                                                     End Try
@@ -1054,9 +1054,9 @@ Partial Public Class frmElencoFattureContabilita
                         ' TsPlus no dialog is shown and the zip is opened from the staging folder
                         ' instead.
                         PathNomeFile = classeFIleFatture.CreaFileZIP(NomeFileConf)
-                        If File.Exists(PathNomeFile) Then
+                        If IO.File.Exists(PathNomeFile) Then
                             If TsPlus = False Then
-                                File.Copy(PathNomeFile, SaveFileDialog1.FileName, True)
+                                IO.File.Copy(PathNomeFile, SaveFileDialog1.FileName, True)
                             Else
                                 ApriFile(PathNomeFile)
                             End If

@@ -200,7 +200,7 @@ Partial Public Class frmElencoFattureContabilita
             Do While RecFatture.EOF = False
                 NomeFile = xmlPath & "\" & RecFatture.Fields("NOMEFILE").Value
                 'CONTROLLO SE E' UNA FATTURA SEMPLIFICATA
-                If File.Exists(NomeFile) = False Then GoTo PROSS
+                If IO.File.Exists(NomeFile) = False Then GoTo PROSS
                 Dim FATTURASEMPLIFICATA As Boolean = FatturaSempificata(NomeFile)
 
                 ' Simplified invoices are read through clsFatturaSemplificata by file path, with
