@@ -1,4 +1,5 @@
-Imports System.Data.OleDb
+Imports ADODB.OleDb
+Imports OleDb = ADODB.OleDb
 Imports DevExpress.XtraEditors.Drawing
 Imports DevExpress.XtraEditors.ViewInfo
 Imports DevExpress.XtraGrid.Views.Base

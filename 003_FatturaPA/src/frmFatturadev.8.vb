@@ -1,4 +1,5 @@
-Imports System.Data.OleDb
+Imports ADODB.OleDb
+Imports OleDb = ADODB.OleDb
 Imports quaviRel
 
 Imports System.Threading 'Delay

@@ -1,5 +1,5 @@
 Imports ADODB
-Imports System.Data.OleDb
+Imports ADODB.OleDb
 Imports DevExpress.XtraGrid.Views.Base
 Imports DevExpress.XtraPrinting
 Public Class frmRicerca
@@ -54,7 +54,7 @@ Public Class frmRicerca
             Dim ds As New DataSet
 
             cn.Open()
-            Dim cmd As New System.Data.OleDb.OleDbCommand
+            Dim cmd As New OleDb.OleDbCommand
 
             cmd.Connection = cn
             ' GROUP BY returns each description once. The ? is positional, so parameters must be
@@ -90,7 +90,7 @@ Public Class frmRicerca
 
 
             cn.Open()
-            Dim cmd As New System.Data.OleDb.OleDbCommand
+            Dim cmd As New OleDb.OleDbCommand
 
             cmd.Connection = cn
             ' Column order matters: cmdOk_Click reads positions 3, 4, 5 and 7. GROUP BY on every
@@ -252,7 +252,7 @@ Public Class frmRicerca
             Dim ds As New DataSet
 
             cn.Open()
-            Dim cmd As New System.Data.OleDb.OleDbCommand
+            Dim cmd As New OleDb.OleDbCommand
 
             cmd.Connection = cn
             cmd.CommandText = "SELECT SiglaStato, DescrizioneStato  FROM [STATIESTERI] ORDER BY DescrizioneStato"
