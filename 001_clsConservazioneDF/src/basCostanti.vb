@@ -8,7 +8,7 @@ Imports System.Xml.Schema
 Imports System.Xml.Serialization
 Imports Chilkat
 
-Module basCostanti
+Public Module basCostanti
     ''' <summary>
     ''' Shared FTP client. WithEvents wires the progress handlers below to the bar during uploads.
     ''' </summary>
@@ -1002,7 +1002,7 @@ Module basCostanti
     ''' as the company code. The keyset cursor with the caller's lock type lets adLockOptimistic
     ''' recordsets be updated.
     ''' </summary>
-    Private Sub ApriConParametro(ByVal Rst As ADODB.Recordset, ByVal Sql As String, ByVal Cn As ADODB.Connection, ByVal Blocco As LockTypeEnum, ByVal Valore As String)
+    Friend Sub ApriConParametro(ByVal Rst As ADODB.Recordset, ByVal Sql As String, ByVal Cn As ADODB.Connection, ByVal Blocco As LockTypeEnum, ByVal Valore As String)
         Dim Cmd As New ADODB.Command
         Dim Testo As String = If(Valore, "")
         Cmd.ActiveConnection = Cn

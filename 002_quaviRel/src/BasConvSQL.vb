@@ -1,4 +1,4 @@
-Module BasConvSQL
+Public Module BasConvSQL
 
     Public Function ConvSQL(StringaSQL As String, Execute As Boolean, Optional EscludiSegnoMeno As Boolean = False) As String
 

@@ -2,7 +2,7 @@ Imports System.IO
 Imports Chilkat
 Imports System.Text.RegularExpressions
 Imports Microsoft.Win32
-Module basCostanti
+Public Module basCostanti
     Public UtenteUI As String
     Public docXMLFatture As New Xml.XmlDocument
     Public Base As New ADODB.Connection

@@ -5,7 +5,6 @@ Imports ADODB
 
 Imports Chilkat
 Imports System.IO
-Imports System.String
 Imports System.Math
 Imports System.Windows.Forms
 

@@ -17,7 +17,7 @@ Module basControlli
     ''' Messaggio receives the caller's Boolean. VB converts True to -1, so the comparison below is
     ''' true only when the "passed" message was requested.
     ''' </summary>
-    Sub ApriLog(Messaggio As ADODB.BookmarkEnum)
+    Sub ApriLog(Optional Messaggio As ADODB.BookmarkEnum = 0)
         ' apre il file di log degli errori riscontrati durante l'import
         ' OUTPUT  : Nessuno
         ' RETURN  : Nessuno

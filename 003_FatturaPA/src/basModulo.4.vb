@@ -175,7 +175,7 @@ Partial Module basModulo
 
     End Sub
 
-    Public Sub StampaXml(ByVal NomeFilexml As String, ByVal Modulo As String, ByVal NomeFileOriginale As String)
+    Public Sub StampaXml(ByVal NomeFilexml As String, Optional ByVal Modulo As String = "", Optional ByVal NomeFileOriginale As String = "")
         Try
 
             Dim Anteprima As New clsAnteprimaStampa.clsAnteprima

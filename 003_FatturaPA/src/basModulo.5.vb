@@ -152,7 +152,7 @@ uscita:
         End Try
     End Sub
 
-    Public Function CalcolaArrotondamentoPerGestionali(Ntestata As Long, Imponibile As Decimal, Aliquota As String, Natura As String, Ivato As Boolean) As Decimal
+    Public Function CalcolaArrotondamentoPerGestionali(Ntestata As Long, Imponibile As Decimal, Aliquota As String, Natura As String, Optional Ivato As Boolean = False) As Decimal
         ' The result is also 0 when an error occurs.
         CalcolaArrotondamentoPerGestionali = 0
         Try

@@ -1,9 +1,6 @@
-#If Developer Then
 Partial Public Class clsImportEsternoGestionale
 
 
-    Private BaseMAG As ADODB.Connection
-    Private CodiceAzG As Long
 
     Private Function VerificaAziendaPrezziIvati() As Boolean
         VerificaAziendaPrezziIvati = False
@@ -384,4 +381,3 @@ Partial Public Class clsImportEsternoGestionale
     End Function
 
 End Class
-#End If

@@ -65,7 +65,7 @@ Public Class clsInvioSDI
             Dim Request As New sdiRiceviFileTest.fileSdIBase_Type
             Dim Response As New sdiRiceviFileTest.rispostaSdIRiceviFile_Type
 
-            Dim X As New Security.Cryptography.X509Certificates.X509Certificate2()
+            Dim X As New X509Certificate2()
             ' The whole file is read into memory. A missing or locked file throws into the Catch,
             ' so nothing is sent and no row is updated.
             Dim byteFile() As Byte = File.ReadAllBytes(NomeFileCompleto)
@@ -208,7 +208,7 @@ Public Class clsInvioSDI
             Dim Request As New SdIRiceviFilePA.fileSdIBase_Type
             Dim Response As New SdIRiceviFilePA.rispostaSdIRiceviFile_Type
 
-            Dim X As New Security.Cryptography.X509Certificates.X509Certificate2()
+            Dim X As New X509Certificate2()
             Dim byteFile() As Byte = File.ReadAllBytes(NomeFileCompleto)
             Dim DataOraRicezione As DateTime
             Dim IdentificativoSdI As String
@@ -964,7 +964,7 @@ Public Class clsInvioSDI
             'GlobalSign Root CA 
             'GeoTrust Global CA 
             '---------------------------------------------------------------------------------------------
-            Dim X As New Security.Cryptography.X509Certificates.X509Certificate2()
+            Dim X As New X509Certificate2()
 
             Dim byteFile() As Byte = File.ReadAllBytes(Nomefilexml)
             Dim Request As New sdiRicevuteTest.fileSdIBase_Type

@@ -830,7 +830,7 @@ Partial Public Class frmElencoFattureContabilita
                                     Dim NomeFile As String = AL.NomeAttachment
                                     ' After ControlloCaratteri, slashes, colons, backslashes and
                                     ' spaces are dropped. "Doc 1/A.pdf" becomes "Doc1A.pdf".
-                                    NomeFile = basModulo.ControlloCaratteri(NomeFile)
+                                    NomeFile = ControlloCaratteri(NomeFile)
                                     NomeFile = Replace(NomeFile, "/", "")
                                     NomeFile = Replace(NomeFile, ":", "")
                                     NomeFile = Replace(NomeFile, "\", "")

@@ -347,7 +347,9 @@ errori:
                     End Try
                     ' Shell does not wait, so this process ends with End while the backup program
                     ' is still running. The connection is closed and released first.
-                    Shell(Application.StartupPath & "\GallaLor.exe PAUI BACKUP")
+                    ' The path is joined with the system's separator: under Mono a backslash in it keeps
+                    ' GallaLor from reading its .config.
+                    Shell(IO.Path.Combine(Application.StartupPath, "GallaLor.exe") & " PAUI BACKUP")
                     Try
                         Me.Dispose()
                         End
@@ -377,7 +379,7 @@ errori:
                     End Try
                     ' Same sequence as Salvataggio, but the argument is RIPRISTINO instead of
                     ' BACKUP.
-                    Shell(Application.StartupPath & "\GallaLor.exe PAUI RIPRISTINO")
+                    Shell(IO.Path.Combine(Application.StartupPath, "GallaLor.exe") & " PAUI RIPRISTINO")
                     Try
                         Me.Dispose()
                         End

@@ -72,12 +72,21 @@ Partial Public NotInheritable Class frmStart
 
         Try
             ' Falls back to a fixed name when the current principal cannot be read.
-            UtenteUI = UserPrincipal.Current.Name
+            UtenteUI = NomeUtenteCorrente()
         Catch ex As Exception
             UtenteUI = "ZallaFen"
         End Try
 
     End Sub
+
+    ''' <summary>
+    ''' Kept apart from InizializzaMaschera so that, where System.DirectoryServices.AccountManagement
+    ''' is missing (Mono), loading it fails inside the caller's Try and the fallback name is used.
+    ''' </summary>
+    <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.NoInlining)>
+    Private Shared Function NomeUtenteCorrente() As String
+        Return UserPrincipal.Current.Name
+    End Function
 
     Public Sub EseguiProgramma()
 

@@ -60,14 +60,20 @@ Public Class frmGestioneErrore
             Return StrCodice
         End If
         Dim WSObject As ManagementObjectSearcher = New System.Management.ManagementObjectSearcher("Select * From Win32_Processor")
-        Dim ObjectCollection As ManagementObjectCollection = WSObject.Get
-        Dim ManagementObj As ManagementObject
+        Dim ObjectCollection As ManagementObjectCollection
+        Dim ManagementObj As ManagementObject = Nothing
 
         StrCodice = ""
-        ' With several processors, the last ProcessorID read is kept.
-        For Each ManagementObj In ObjectCollection
-            StrCodice = CStr(ManagementObj.Item("ProcessorID"))
-        Next
+        ' Where WMI is not available (Mono) the query throws: the code stays empty and the fixed
+        ' code below is used, as 009 does.
+        Try
+            ObjectCollection = WSObject.Get
+            ' With several processors, the last ProcessorID read is kept.
+            For Each ManagementObj In ObjectCollection
+                StrCodice = CStr(ManagementObj.Item("ProcessorID"))
+            Next
+        Catch ex As Exception
+        End Try
         WSObject = Nothing
         ManagementObj = Nothing
         ' An empty or unconvertible code sets the flag for later calls; a convertible one clears

@@ -1,6 +1,6 @@
 Public Class frmContatori
 
-    Private Sub frmContatoriDEV_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmContatori_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         Aggiorna()
     End Sub
 

@@ -87,7 +87,7 @@ Module basFE
 			End If
 
 			Guid = LeggiDatoXmlFE("FatturaElettronica", "GUID")
-			Dim Servizio As New ElteRo.WBFE.ServizioFattElettronica()
+			Dim Servizio As New Registrazione.WBFE.ServizioFattElettronica()
 			Dim Disattivato As Integer
 			Dim Percorso As String
 			If Len(Guid) > 0 Then

@@ -19,11 +19,11 @@ namespace clsAnteprimaStampa
             }
         }
 
-        private System.Windows.Forms.WebBrowser wbAnteprima;
+        internal System.Windows.Forms.WebBrowser wbAnteprima;
         private System.Windows.Forms.ToolStrip ToolStrip1;
         private System.Windows.Forms.ToolStripButton RefreshToolStripButton;
         private System.Windows.Forms.ToolStripButton PrintToolStripButton;
-        private System.Windows.Forms.ToolStripComboBox cmbModulo;
+        internal System.Windows.Forms.ToolStripComboBox cmbModulo;
 
         private void InitializeComponent()
         {

@@ -5,7 +5,7 @@ Imports Chilkat
 
 Partial Module StartupModule
 
-    Private Sub zip_OnPercentDone(sender As Object, args As Chilkat.PercentDoneEventArgs) Handles zip.OnPercentDone
+    Private Sub zip_OnPercentDone(sender As Object, args As Chilkat.PercentDoneEventArgs) Handles ZipArchive.OnPercentDone
         Try
             ' One step per event, whatever percentage is reported.
             StartForm.PBar.Value = StartForm.PBar.Value + 1

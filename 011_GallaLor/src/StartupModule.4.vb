@@ -8,7 +8,7 @@ Partial Module StartupModule
     ''' there; otherwise RipristinaErrore receives both folders. After a successful check,
     ''' Redis\tmp.zip, if present, is extracted on top.
     ''' </summary>
-    Public Sub AvviaRipristinoold(ByVal FormP As frmStart)
+    Public Sub AvviaRipristino(ByVal FormP As frmStart)
         Try
 
             ' StartForm is module-level, so storing the form here makes it reachable from other
@@ -63,7 +63,9 @@ Partial Module StartupModule
                 Case ("PAUI")
                     Versione = GetSetting("FatturaPAUI", "Costanti", "Versione", "")
                     connessione = GetSetting("FatturaPAUI", "Costanti", "Connessione", "")
-                    connessione = Replace(connessione.ToLower, "\dati.mdb", "")
+                    ' "\dati.mdb" is removed whatever its case, and the folder keeps its own case
+                    ' (it matters on a case-sensitive file system).
+                    connessione = Replace(connessione, "\dati.mdb", "", Compare:=CompareMethod.Text)
 
                 Case ("TS") 'ECDF
                     Versione = GetSetting("TesseraSanitariaMA", "Costanti", "Versione", "")

@@ -44,7 +44,7 @@ Partial Module StartupModule
         End Try
     End Sub
 
-    Private Sub zip_OnProgressInfo(ByVal sender As Object, ByVal args As Chilkat.ProgressInfoEventArgs) Handles zip.OnProgressInfo
+    Private Sub zip_OnProgressInfo(ByVal sender As Object, ByVal args As Chilkat.ProgressInfoEventArgs) Handles ZipArchive.OnProgressInfo
         Try
             ' Past Maximum 10000 the assignment throws, so the bar wraps back to 0.
             StartForm.PBar.Value = StartForm.PBar.Value + 1

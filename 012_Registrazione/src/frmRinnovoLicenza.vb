@@ -33,7 +33,7 @@ Public Class frmRinnovoLicenza
         'Rinnovo Abbonamento
         Dim mLic As Licenza.LicenzaFattEl = New Licenza.LicenzaFattEl()
         Cursor.Current = Cursors.WaitCursor
-        Dim wsLicenza As ServizioAttivazioniFattElettronica.ServizioFattElettronica = New ServizioAttivazioniFattElettronica.ServizioFattElettronica()
+        Dim wsLicenza As WBFE.ServizioFattElettronica = New WBFE.ServizioFattElettronica()
         Dim mCodice As String
         Dim mNuovaLicenza As String
         Dim mCodiceProdotto As String = ""

@@ -61,7 +61,7 @@ Public Class frmAttivazioneLicenza
         ElseIf grp2.Visible = True Then
             If optAttivazioneOnline.Checked = True Then
                 System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
-                Dim SQL01 As New ServizioAttivazioniFattElettronica.ServizioFattElettronica()
+                Dim SQL01 As New WBFE.ServizioFattElettronica()
                 Dim CodiceMacchina As String
                 Dim CodiceConferma As String
                 Dim stato As Integer = 999

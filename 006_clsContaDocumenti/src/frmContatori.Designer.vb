@@ -130,7 +130,7 @@ Partial Class frmContatori
         Me.lblProgramma.TabIndex = 11
         Me.lblProgramma.Text = "Numero documenti per anno solare:"
         '
-        'frmContatoriDEV
+        'frmContatori
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
@@ -138,7 +138,7 @@ Partial Class frmContatori
         Me.Controls.Add(Me.GridControl1)
         Me.Controls.Add(Me.lblProgramma)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
-        Me.Name = "frmContatoriDEV"
+        Me.Name = "frmContatori"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Contatore documenti"
         CType(Me.GridControl1, System.ComponentModel.ISupportInitialize).EndInit()
