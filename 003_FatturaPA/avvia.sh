@@ -1,6 +1,6 @@
 #!/bin/bash
 # Starts FatturaPA under Mono, as an installer and a desktop icon would:
-# - builds 003 (and GallaLor, the backup program the hub starts) when the exe is missing or older
+# - builds 003 (and GallaLor and ScannerZallaFen, the programs it starts) when the exe is missing or older
 #   than its sources;
 # - creates the database where the program looks for it (Mono's CommonApplicationData is
 #   /usr/share, so /usr/share/ZallaFen/FatturaPA/Dati.mdb and tmp.mdb) from src/Database/*.sql
@@ -20,11 +20,13 @@ costruisci() { # <project folder> <exe>: builds when the exe is missing or older
     fi
 }
 costruisci "$QUI/src" FatturaPA.exe
-costruisci "$RADICE/011_GallaLor/src" GallaLor.exe
-for f in "$RADICE"/011_GallaLor/src/bin/Debug/*; do
-    [ -e "$BIN/$(basename "$f")" ] || cp "$f" "$BIN/"
+for p in 011_GallaLor/src:GallaLor 013_ScannerZallaFen/src:ScannerZallaFen; do
+    costruisci "$RADICE/${p%%:*}" "${p##*:}.exe"
+    for f in "$RADICE/${p%%:*}"/bin/Debug/*; do
+        [ -e "$BIN/$(basename "$f")" ] || cp "$f" "$BIN/"
+    done
+    cp "$RADICE/${p%%:*}"/bin/Debug/"${p##*:}".exe* "$BIN/"
 done
-cp "$RADICE/011_GallaLor/src/bin/Debug/GallaLor.exe" "$RADICE/011_GallaLor/src/bin/Debug/GallaLor.exe.config" "$BIN/"
 
 DB=/usr/share/ZallaFen/FatturaPA
 SUDO=""
@@ -41,7 +43,7 @@ if ! (exec 3<>/dev/tcp/127.0.0.1/8765) 2>/dev/null; then
 fi
 
 cd "$BIN"
-export MONO_IOMAP=all
+export MONO_IOMAP=all TEMP="${TEMP:-/tmp}"
 if [ -z "$DISPLAY" ]; then
     exec xvfb-run -a mono FatturaPA.exe "$@"
 else

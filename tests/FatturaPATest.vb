@@ -1,8 +1,8 @@
 ' FatturaPA (003): the start chain up to the hub and the hub's company jobs. The program ends its process (End)
 ' whenever the hub closes or an error is refused, and keeps its state in globals, so each test runs the program in
 ' a child run of itself (xunit console, -method), on a new database in a temporary folder named in the registry as
-' the installer names it (Costanti\Connessione). The child writes a mark when it reaches its end; the parent wants
-' the mark and a passed run.
+' the installer names it (Costanti\Connessione), with a HOME of its own (registry, no licence file). The child writes
+' a mark when it reaches its end; the parent wants the mark and a passed run.
 Public Class FatturaPATest
     Private Shared ReadOnly Lavoro As String = Environment.GetEnvironmentVariable("FATTURAPA_LAVORO")
     Private Shared ReadOnly Cartella003 As String = CercaCartella003()
@@ -209,6 +209,8 @@ Public Class FatturaPATest
         psi.RedirectStandardOutput = True
         psi.RedirectStandardError = True
         psi.EnvironmentVariables("FATTURAPA_LAVORO") = dati
+        ' its own HOME: a registry and a licence file (none) that the other tests don't touch
+        psi.EnvironmentVariables("HOME") = Directory.CreateDirectory(Path.Combine(dati, "home")).FullName
         Using p = Diagnostics.Process.Start(psi)
             Dim errori = p.StandardError.ReadToEndAsync()
             Dim uscita = p.StandardOutput.ReadToEnd()

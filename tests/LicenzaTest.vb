@@ -17,5 +17,6 @@ Public Class LicenzaTest
         Assert.False(l.RestuiscimProfessionalPlus())
         ' the machine code came from the code's own fallback and was kept
         Assert.NotEqual("", l.CodiceMacchinaRilevato())
+        File.Delete(Path.Combine(Cartella, "backupftpa.xml"))
     End Sub
 End Class

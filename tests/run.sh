@@ -5,6 +5,8 @@ cd "$(dirname "$0")/.."
 dotnet build FatturaPA.sln -nologo -v q || exit 1
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 home=$(mktemp -d)
+# the tests that start FatturaPA lay its tmp.mdb template (Mono's CommonApplicationData) anew from Tmp.sql
+rm -f /usr/share/ZallaFen/FatturaPA/tmp.mdb
 out=$(mktemp)
 HOME=$home MONO_IOMAP=all timeout 3000 xvfb-run -a mono "$runner" tests/bin/Debug/Tests.dll -noshadow -xml "$out" 2>&1 | grep -v '^\s*$'
 python3 - "$out" <<'PY'

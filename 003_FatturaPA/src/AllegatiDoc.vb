@@ -560,7 +560,7 @@ Public Class AllegatiDoc
         SaveSetting("ScannerZallaFen", "Scan", "PathAllegati", basModulo.PathAllegati)
         SaveSetting("ScannerZallaFen", "Scan", "Opzioni", SelezionaScanner)
 
-        If basModulo.TrovaProcesso("ScannerJalvevio") = False Then
+        If basModulo.TrovaProcesso("ScannerZallaFen") = False Then
             If System.IO.File.Exists(Application.StartupPath & "\" & "ScannerZallaFen.exe") = True Then
                 basModulo.ApriSito(Application.StartupPath & "\" & "ScannerZallaFen.exe")
                 TimerS.Enabled = True
@@ -581,7 +581,7 @@ Public Class AllegatiDoc
             TimerS.Enabled = False
             Dim ScannerA As Boolean = False
 
-            If basModulo.TrovaProcesso("ScannerJalvevio") = False Then
+            If basModulo.TrovaProcesso("ScannerZallaFen") = False Then
                 CNomeFile = GetSetting("ScannerZallaFen", "Scan", "NomeFile", "")
                 Item = New ListViewItem
                 Cnome = System.IO.Path.GetFileName(CNomeFile)

@@ -12,7 +12,12 @@ Module BasInternet
         Dim st As Integer
 
         ' Only the returned flag is used; the connection flags written into st are ignored.
-        Return InternetGetConnectedState(st, 0)
+        ' Where the system has no wininet (Mono), nothing can be told here: the service call decides.
+        Try
+            Return InternetGetConnectedState(st, 0)
+        Catch ex As DllNotFoundException
+            Return True
+        End Try
 
     End Function
 

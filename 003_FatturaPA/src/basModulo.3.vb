@@ -250,13 +250,13 @@ Partial Module basModulo
     ''' Same flow, with the company read from AZIENDE by the numeric CodiceAzG. Here RegimeFiscale
     ''' starts empty, so a missing value does raise its warning.
     ''' </summary>
-    Public Sub VerificaAziendaMAGestionale(ByVal CodiceAzG As Long, ByVal ControlloDati As Boolean)
+    Public Sub VerificaAziendaMAGestionale(ByVal CodiceAzG As Long, ByVal ControlloDati As Boolean, Optional ByVal ConnessioneProgramma As String = "")
 
         Try
 
             Conversioni(False)
 
-            Dim ConnVFP9 As String = CostruisciConnessioneZallaFenGestionale()
+            Dim ConnVFP9 As String = If(ConnessioneProgramma = "", CostruisciConnessioneZallaFenGestionale(), ConnessioneProgramma)
 
             Dim BaseMA As ADODB.Connection
             Dim RSAzienda As ADODB.Recordset

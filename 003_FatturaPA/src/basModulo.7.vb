@@ -60,8 +60,9 @@ Partial Module basModulo
             Catch ex As Exception
                 'Se non funziona provo col metodo al quale è necessario
                 'inserire il programma con cui aprire il File
-                myProcess.StartInfo.FileName = "rundll32.exe"
-                myProcess.StartInfo.Arguments = "shell32.dll,OpenAs_RunDLL " & NomeFIle
+                ' (on Linux, where Mono does not open documents, the desktop's opener xdg-open)
+                myProcess.StartInfo.FileName = If(Path.DirectorySeparatorChar = "/"c, "xdg-open", "rundll32.exe")
+                myProcess.StartInfo.Arguments = If(Path.DirectorySeparatorChar = "/"c, """" & NomeFIle.Replace("\", "/") & """", "shell32.dll,OpenAs_RunDLL " & NomeFIle)
                 myProcess.Start()
             End Try
         End If

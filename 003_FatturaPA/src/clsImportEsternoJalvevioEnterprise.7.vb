@@ -36,4 +36,28 @@ Partial Public Class clsImportEsternoJalvevioEnterprise
 
         Return SiglaRegistro
     End Function
+
+    ''' <summary>
+    ''' NTESTATA of the invoice imported from the Enterprise document NtestataJalvevio of year
+    ''' AnnoJalvevio (NTESTATAABACO, ANNOABACO) with type TipoAV; 0 when it was never imported.
+    ''' </summary>
+    Private Function TrovaTestataPerJalvevio(ByVal NtestataJalvevio As Object, ByVal AnnoJalvevio As Object, ByVal TipoAV As Object) As Long
+        TrovaTestataPerJalvevio = 0
+        Try
+            RiapriDTB()
+            Dim Cmd As New ADODB.Command
+            Cmd.ActiveConnection = Base
+            Cmd.CommandText = "SELECT NTESTATA FROM T_DATIGENERALI WHERE NTESTATAABACO=? AND ANNOABACO=? AND CODICEAZ=? AND TIPOAV=?"
+            Cmd.Parameters.Append(Cmd.CreateParameter("NTESTATAABACO", ADODB.DataTypeEnum.adInteger, ADODB.ParameterDirectionEnum.adParamInput, 4, CLng(NtestataJalvevio)))
+            Cmd.Parameters.Append(Cmd.CreateParameter("ANNOABACO", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 4, CStr(AnnoJalvevio)))
+            Cmd.Parameters.Append(Cmd.CreateParameter("CODICEAZ", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 6, CodAnaAzienda))
+            Cmd.Parameters.Append(Cmd.CreateParameter("TIPOAV", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 1, CStr(TipoAV)))
+            Dim Rs As New ADODB.Recordset
+            Rs.Open(Cmd, , ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
+            If Not Rs.EOF Then TrovaTestataPerJalvevio = Rs.Fields("NTESTATA").Value
+            Rs.Close()
+        Catch ex As Exception
+            GestioneErroreNet(0, ex.Message, "TrovaTestataPerJalvevio", False)
+        End Try
+    End Function
 End Class

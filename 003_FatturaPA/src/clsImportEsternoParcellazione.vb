@@ -1783,4 +1783,26 @@ PassoSuccessivo2:
 
     End Function
 
+    ''' <summary>
+    ''' Type of the pension fund (TC01...) of the Parcellazione company CodiceAzienda, from its
+    ''' AZIENDE.TIPOCASSA; empty when the company has none, and then no fund row is written.
+    ''' </summary>
+    Private Function TipoCassaPacellazione(ByVal CodiceAzienda As Object, ByVal Connessione As ADODB.Connection) As String
+        TipoCassaPacellazione = ""
+        Try
+            Dim Cmd As New ADODB.Command
+            Cmd.ActiveConnection = Connessione
+            Cmd.CommandText = "SELECT TIPOCASSA FROM AZIENDE WHERE CodiceAna=?"
+            Cmd.Parameters.Append(Cmd.CreateParameter("CodiceAna", ADODB.DataTypeEnum.adInteger, ADODB.ParameterDirectionEnum.adParamInput, 4, CLng(CodiceAzienda)))
+            Dim Rs As New ADODB.Recordset
+            Rs.Open(Cmd, , ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
+            If Not Rs.EOF Then
+                If IsDBNull(Rs.Fields("TIPOCASSA").Value) = False Then TipoCassaPacellazione = Rs.Fields("TIPOCASSA").Value
+            End If
+            Rs.Close()
+        Catch ex As Exception
+            GestioneErroreNet(0, ex.Message, "TipoCassaPacellazione", False)
+        End Try
+    End Function
+
 End Class

@@ -83,10 +83,12 @@ Public Class clsInvioSDI
             System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
 
             System.Net.ServicePointManager.Expect100Continue = True
-            Dim Address As New EndpointAddress("https://testservizi.fatturapa.it/ricevi_file")
+            Dim Address As New EndpointAddress(My.Settings.IndirizzoSdITest & "ricevi_file")
             ' This uses transport security with a client certificate; MTOM sends the file bytes as
             ' a binary attachment instead of inline base64.
             Dim binding As New BasicHttpBinding(BasicHttpSecurityMode.Transport)
+            ' A plain http address (the local exchange of a test machine) takes no transport security.
+            If Address.Uri.Scheme = "http" Then binding.Security.Mode = BasicHttpSecurityMode.None
             binding.Security.Transport.ClientCredentialType = HttpClientCredentialType.Certificate
             binding.MessageEncoding = WSMessageEncoding.Mtom
             Dim client As New sdiRiceviFileTest.SdIRiceviFileClient(binding, Address)
@@ -96,17 +98,15 @@ Public Class clsInvioSDI
             ServicePointManager.ServerCertificateValidationCallback = New RemoteCertificateValidationCallback(Function(sende, certificate, chain, sslErrors) sslErrors = SslPolicyErrors.None)
             ' The client certificate comes from the embedded resource and must include its private
             ' key, which TLS client authentication needs.
-            X.Import(My.Resources.sogei_authclient, "<PASSWORD_CERTIFICATO>", X509KeyStorageFlags.DefaultKeySet)
+            X = New X509Certificate2(My.Resources.sogei_authclient, "<PASSWORD_CERTIFICATO>", X509KeyStorageFlags.DefaultKeySet)
             client.ClientCredentials.ClientCertificate.Certificate = X
             client.Open()
             Response = client.RiceviFile(Request)
             DataOraRicezione = Response.DataOraRicezione
             IdentificativoSdI = Response.IdentificativoSdI
-            Errore = Response.Errore
-            ' A code of "0" means no error, so an empty ErroresDI marks a successful send.
-            If Errore = "0" Then
-                Errore = ""
-            End If
+            ' The code counts only when the answer carries one (EI01 is the enum's first value, 0).
+            Errore = ""
+            If Response.ErroreSpecified Then Errore = Response.Errore.ToString()
             client.Close()
             Rs = New ADODB.Recordset
             ' FILECREATI is written before Errore is checked, so a failed attempt keeps its code
@@ -219,8 +219,10 @@ Public Class clsInvioSDI
             System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
 
             System.Net.ServicePointManager.Expect100Continue = True
-            Dim Address As New EndpointAddress("https://servizi.fatturapa.it/ricevi_file")
+            Dim Address As New EndpointAddress(My.Settings.IndirizzoSdI & "ricevi_file")
             Dim binding As New BasicHttpBinding(BasicHttpSecurityMode.Transport)
+            ' A plain http address (the local exchange of a test machine) takes no transport security.
+            If Address.Uri.Scheme = "http" Then binding.Security.Mode = BasicHttpSecurityMode.None
             binding.Security.Transport.ClientCredentialType = HttpClientCredentialType.Certificate
             binding.MessageEncoding = WSMessageEncoding.Mtom
             Dim client As New SdIRiceviFilePA.SdIRiceviFileClient(binding, Address)
@@ -228,7 +230,7 @@ Public Class clsInvioSDI
             Dim CodiceDest As String = ""
             client.Endpoint.EndpointBehaviors.Add(New BasicAuthenticationBehavior("", ""))
             ServicePointManager.ServerCertificateValidationCallback = New RemoteCertificateValidationCallback(Function(sende, certificate, chain, sslErrors) sslErrors = SslPolicyErrors.None)
-            X.Import(My.Resources.sogei_authclient, "<PASSWORD_CERTIFICATO>", X509KeyStorageFlags.DefaultKeySet)
+            X = New X509Certificate2(My.Resources.sogei_authclient, "<PASSWORD_CERTIFICATO>", X509KeyStorageFlags.DefaultKeySet)
             client.ClientCredentials.ClientCertificate.Certificate = X
             ' These are three-minute limits (TimeSpan(0, 3, 0)). They must be set before Open,
             ' since the channel takes its timeouts from the binding when it is opened.
@@ -975,8 +977,10 @@ Public Class clsInvioSDI
             System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
             System.Net.ServicePointManager.Expect100Continue = True
             Dim Esito As String
-            Dim Address As New EndpointAddress("https://testservizi.fatturapa.it/ricevi_notifica")
+            Dim Address As New EndpointAddress(My.Settings.IndirizzoSdITest & "ricevi_notifica")
             Dim binding As New BasicHttpBinding(BasicHttpSecurityMode.Transport)
+            ' A plain http address (the local exchange of a test machine) takes no transport security.
+            If Address.Uri.Scheme = "http" Then binding.Security.Mode = BasicHttpSecurityMode.None
             binding.Security.Transport.ClientCredentialType = HttpClientCredentialType.Certificate
             binding.MessageEncoding = WSMessageEncoding.Mtom
             Dim client As New sdiRicevuteTest.SdIRiceviNotificaClient(binding, Address)
@@ -984,7 +988,7 @@ Public Class clsInvioSDI
             Dim Request1 As New sdiRicevuteTest.fileSdIBase_Type
             client.Endpoint.EndpointBehaviors.Add(New BasicAuthenticationBehavior("", ""))
             ServicePointManager.ServerCertificateValidationCallback = New RemoteCertificateValidationCallback(Function(sende, certificate, chain, sslErrors) sslErrors = SslPolicyErrors.None)
-            X.Import(My.Resources.sogei_authclient, "<PASSWORD_CERTIFICATO>", X509KeyStorageFlags.DefaultKeySet)
+            X = New X509Certificate2(My.Resources.sogei_authclient, "<PASSWORD_CERTIFICATO>", X509KeyStorageFlags.DefaultKeySet)
             client.ClientCredentials.ClientCertificate.Certificate = X
             client.Open()
             ResponseError = client.NotificaEsito(ProgressivoInvio, Path.GetFileName(Nomefilexml), byteFile, Request1)
@@ -1033,8 +1037,10 @@ Public Class clsInvioSDI
             System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
             System.Net.ServicePointManager.Expect100Continue = True
             Dim Esito As String
-            Dim Address As New EndpointAddress("https://servizi.fatturapa.it/ricevi_notifica")
+            Dim Address As New EndpointAddress(My.Settings.IndirizzoSdI & "ricevi_notifica")
             Dim binding As New BasicHttpBinding(BasicHttpSecurityMode.Transport)
+            ' A plain http address (the local exchange of a test machine) takes no transport security.
+            If Address.Uri.Scheme = "http" Then binding.Security.Mode = BasicHttpSecurityMode.None
             binding.Security.Transport.ClientCredentialType = HttpClientCredentialType.Certificate
             binding.MessageEncoding = WSMessageEncoding.Mtom
             Dim client As New sdiRicevute.SdIRiceviNotificaClient(binding, Address)
@@ -1044,7 +1050,7 @@ Public Class clsInvioSDI
             client.Endpoint.EndpointBehaviors.Add(New BasicAuthenticationBehavior("", ""))
             ServicePointManager.ServerCertificateValidationCallback = New RemoteCertificateValidationCallback(Function(sende, certificate, chain, sslErrors) sslErrors = SslPolicyErrors.None)
 
-            X.Import(My.Resources.sogei_authclient, "<PASSWORD_CERTIFICATO>", X509KeyStorageFlags.DefaultKeySet)
+            X = New X509Certificate2(My.Resources.sogei_authclient, "<PASSWORD_CERTIFICATO>", X509KeyStorageFlags.DefaultKeySet)
             client.ClientCredentials.ClientCertificate.Certificate = X
             client.Open()
             ResponseError = client.NotificaEsito(ProgressivoInvio, Path.GetFileName(Nomefilexml), byteFile, Request1)

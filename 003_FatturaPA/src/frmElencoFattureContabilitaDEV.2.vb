@@ -303,7 +303,7 @@ On Error GoTo errlocal
                             ElencoLinee = .DatiBeniServizi.DettaglioLinee
                             For j As Integer = 0 To ElencoLinee.Count - 1
                                 Linea = ElencoLinee(j)
-                                riga = DS.Tables("DETTAGLIO").NewRow
+                                riga = DS.Tables("RIGHI").NewRow
                                 riga.BeginEdit()
                                 riga("NRLINEA") = Linea.NumeroLinea
                                 riga("descrizione") = Linea.Descrizione
@@ -342,7 +342,7 @@ On Error GoTo errlocal
 
                                 riga("NTESTATA") = RsApp.Fields("NTESTATA").Value
                                 riga.EndEdit()
-                                DS.Tables("DETTAGLIO").Rows.Add(riga)
+                                DS.Tables("RIGHI").Rows.Add(riga)
                             Next
                             ' The flag is reset for each body, so one invoice's N6 summary cannot
                             ' colour the next.

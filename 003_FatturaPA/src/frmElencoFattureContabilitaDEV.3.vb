@@ -19,7 +19,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
     ''' Returns a readable label for a FatturaPA document type; an unrecognised code comes back
     ''' unchanged, so the grid still shows the raw code.
     ''' </summary>
-    Private Function ConvertiTipo(ByVal TipoD As String) As String
+    Friend Shared Function ConvertiTipo(ByVal TipoD As String) As String
         ConvertiTipo = TipoD
         Select Case TipoD
             Case "TD01"
@@ -73,7 +73,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
     ''' <summary>
     ''' An unrecognised or empty payment-terms code yields an empty string, not the code itself.
     ''' </summary>
-    Private Function CompletaCondizioniPagamaneto(ByVal CodPag As String) As String
+    Friend Shared Function CompletaCondizioniPagamaneto(ByVal CodPag As String) As String
         CompletaCondizioniPagamaneto = ""
         Select Case CodPag
             Case "TP01"
@@ -88,7 +88,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
     ''' Prefixes the code to its description, for example "MP05 bonifico"; an unknown code yields an
     ''' empty string.
     ''' </summary>
-    Private Function CompletaModalitaPagamaneto(ByVal CodPag As String) As String
+    Friend Shared Function CompletaModalitaPagamaneto(ByVal CodPag As String) As String
         CompletaModalitaPagamaneto = ""
 
         Select Case CodPag

@@ -141,7 +141,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
         End Try
     End Sub
 
-    Private Sub RibbonControlMenu_ItemClick(sender As Object, e As ItemClickEventArgs)
+    Private Sub RibbonControlMenu_ItemClick(sender As Object, e As ItemClickEventArgs) Handles RibbonControlMenu.ItemClick
         ' Items tagged SUBMENU only open a submenu. All other items are dispatched by caption, so
         ' captions must match the cases in ComandiMenu.
         If e.Item.Tag = "SUBMENU" Then Exit Sub
@@ -156,7 +156,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
         End Try
     End Sub
 
-    Private Sub GridListaView_MasterRowGetRelationDisplayCaption(sender As Object, e As MasterRowGetRelationNameEventArgs)
+    Private Sub GridListaView_MasterRowGetRelationDisplayCaption(sender As Object, e As MasterRowGetRelationNameEventArgs) Handles GridListaView.MasterRowGetRelationDisplayCaption
         ' The captions follow the order of the relations in the bound data: lines, summary,
         ' payment data, attachments.
         Select Case CType(e, CustomMasterRowEventArgs).RelationIndex

@@ -160,7 +160,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
 
     End Sub
 
-    Private Sub GridListaControl_DoubleClick(sender As Object, e As EventArgs)
+    Private Sub GridListaControl_DoubleClick(sender As Object, e As EventArgs) Handles GridListaControl.DoubleClick
 
         Try
 
@@ -187,7 +187,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
     ''' or the dates still hold the 1980 marker. An exception turns polling off for good, because
     ''' the empty Catch never turns the timer back on.
     ''' </summary>
-    Private Sub TimerListaDaSdi_Tick(sender As Object, e As EventArgs)
+    Private Sub TimerListaDaSdi_Tick(sender As Object, e As EventArgs) Handles TimerListaDaSdi.Tick
         TimerListaDaSdi.Enabled = False
         Try
 
@@ -283,7 +283,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
 
     End Sub
 
-    Private Sub GridListaControl_Click(sender As Object, e As EventArgs)
+    Private Sub GridListaControl_Click(sender As Object, e As EventArgs) Handles GridListaControl.Click
         ' Stops the print preview from being redrawn while a selection is in progress.
         If StoSelezionando Then Exit Sub
 
@@ -296,7 +296,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
     ''' <summary>
     ''' Clears the remembered printed file name whenever the print layout choice changes.
     ''' </summary>
-    Private Sub cmbModulo_CloseUp(sender As Object, e As CloseUpEventArgs)
+    Private Sub cmbModulo_CloseUp(sender As Object, e As CloseUpEventArgs) Handles cmbModulo.CloseUp
         NomeFileStampato = ""
 
     End Sub

@@ -332,7 +332,8 @@ Partial Public Class frmElencoFattureContabilitaDEV
 
     End Sub
     ''' <summary>
-    ''' Sets the default filters to received invoices that are not yet registered.
+    ''' Sets the default filters to received invoices that are not yet registered, and widens the
+    ''' dates to the period just downloaded or imported (DataInizioListaAcq/DataFineListaAcq).
     ''' </summary>
     Private Sub SistemaFiltri()
         Try
@@ -340,6 +341,8 @@ Partial Public Class frmElencoFattureContabilitaDEV
             BarEditItemRE.EditValue = "Ricevute"
 
             BarEditItemRegistrate.EditValue = "Non registrate"
+            If Year(DataInizioListaAcq) > 1980 AndAlso DataInizioListaAcq < CDate(BarEditItemDa.EditValue) Then BarEditItemDa.EditValue = DataInizioListaAcq
+            If Year(DataFineListaAcq) > 1980 AndAlso DataFineListaAcq > CDate(BarEditItemA.EditValue) Then BarEditItemA.EditValue = DataFineListaAcq
 
         Catch ex As Exception
 

@@ -115,7 +115,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
     End Sub
 
 
-    Private Sub TimerListaDaSdiConteggio_Tick(sender As Object, e As EventArgs)
+    Private Sub TimerListaDaSdiConteggio_Tick(sender As Object, e As EventArgs) Handles TimerListaDaSdiConteggio.Tick
         Try
 
             ' The timer is stopped for the duration of the tick, so the modal prompt cannot be
@@ -196,7 +196,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
         End If
     End Sub
 
-    Private Sub GridListaView_RowStyle(sender As Object, e As DevExpress.XtraGrid.Views.Grid.RowStyleEventArgs)
+    Private Sub GridListaView_RowStyle(sender As Object, e As DevExpress.XtraGrid.Views.Grid.RowStyleEventArgs) Handles GridListaView.RowStyle
         Try
             Dim RowTestata As DataRowView = GridListaView.GetRow(e.RowHandle)
             ' Unread invoices are drawn in bold. A missing row or a null Letto raises an exception
@@ -208,7 +208,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
         End Try
     End Sub
 
-    Private Sub GridListaControl_MouseClick(sender As Object, e As MouseEventArgs)
+    Private Sub GridListaControl_MouseClick(sender As Object, e As MouseEventArgs) Handles GridListaControl.MouseClick
 
         Try
             Dim DRV As DataRowView
@@ -404,12 +404,12 @@ Partial Public Class frmElencoFattureContabilitaDEV
         SalvaProfiloPannelliDEV(DockManager1, CartellaDtb & "\StampaFattureElettronichedev")
     End Sub
 
-    Private Sub GridListaView_PrintInitialize(sender As Object, e As DevExpress.XtraGrid.Views.Base.PrintInitializeEventArgs)
+    Private Sub GridListaView_PrintInitialize(sender As Object, e As DevExpress.XtraGrid.Views.Base.PrintInitializeEventArgs) Handles GridListaView.PrintInitialize
         sender.OptionsPrint.AutoWidth = False
         ImpostaAnteprimaListe(e.PrintingSystem, True)
     End Sub
 
-    Private Sub GridListaView_RowCellStyle(sender As Object, e As DevExpress.XtraGrid.Views.Grid.RowCellStyleEventArgs)
+    Private Sub GridListaView_RowCellStyle(sender As Object, e As DevExpress.XtraGrid.Views.Grid.RowCellStyleEventArgs) Handles GridListaView.RowCellStyle
         Try
             Dim RowTestata As DataRowView = GridListaView.GetRow(e.RowHandle)
             If RowTestata.Item("COLORE") Is Nothing Then Exit Sub
@@ -429,7 +429,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
 
     End Sub
 
-    Private Sub GridListaView_MouseDown(sender As Object, e As MouseEventArgs)
+    Private Sub GridListaView_MouseDown(sender As Object, e As MouseEventArgs) Handles GridListaView.MouseDown
         Try
             ' Every press clears StoSelezionando first, so the flag is set only by a left click on
             ' the checkbox selector column.
@@ -486,7 +486,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
 
     End Sub
 
-    Private Sub uiZoom_EditValueChanged(sender As Object, e As EventArgs)
+    Private Sub uiZoom_EditValueChanged(sender As Object, e As EventArgs) Handles uiZoom.EditValueChanged
         PerformZoom(uiZoom.EditValue)
     End Sub
 
@@ -566,7 +566,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
         End Try
     End Sub
 
-    Private Sub GridListaControl_MouseDown(sender As Object, e As MouseEventArgs)
+    Private Sub GridListaControl_MouseDown(sender As Object, e As MouseEventArgs) Handles GridListaControl.MouseDown
         Try
             StoSelezionando = False
             Dim View As DevExpress.XtraGrid.GridControl = sender

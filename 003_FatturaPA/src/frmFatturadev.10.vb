@@ -91,7 +91,7 @@ Partial Public Class frmFatturadev
 #End Region
 
 #Region "pagamento"
-    Private Sub grPagamentocmbElimina_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub grPagamentocmbElimina_Click(sender As System.Object, e As System.EventArgs) Handles grPagamentocmbElimina.ButtonClick
         EliminaRigoPag()
     End Sub
 

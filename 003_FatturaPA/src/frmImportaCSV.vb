@@ -156,6 +156,8 @@ Partial Public Class frmImportaCSV
                 Me.Enabled = False
                 Me.UseWaitCursor = True
                 Me.PBar.Visible = True
+                ' The Templates folder, where the files are read through the text driver, may not exist yet.
+                IO.Directory.CreateDirectory(CartellaTemplate)
 
                 ' All staging tables are emptied before any file is read, including tables whose
                 ' optional CSV is absent. No row from an earlier import remains beside the new

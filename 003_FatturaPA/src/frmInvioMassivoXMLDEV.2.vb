@@ -251,9 +251,9 @@ Partial Public Class frmInvioMassivoXMLDEV
                     Rs.Open("SELECT * FROM FILECREATI WHERE CODICEAZ='" & Replace(CodAnaAzienda, "'", "''") & "' AND PROGRESSIVOINVIO=" & CLng(lrComando("PROGRESSIVOINVIO")) & "", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
                     If Not Rs.EOF Then
                         If Len(Rs.Fields("nomefilexml").Value) > 0 Then
-                            ' The XML is expected in the Filexml folder under CartellaDtb, named
+                            ' The XML is expected in the FileXml folder under CartellaDtb, named
                             ' as stored in FILECREATI.
-                            NomefileXml = CartellaDtb & "\Filexml\" & Rs.Fields("nomefilexml").Value
+                            NomefileXml = CartellaDtb & "\FileXml\" & Rs.Fields("nomefilexml").Value
                         End If
                     End If
 

@@ -4,6 +4,8 @@ Imports DevExpress.XtraGrid.Views.Base
 Imports DevExpress.XtraPrinting
 Public Class frmRicerca
     Dim TabellaRicerca As String
+    ''' <summary>Set when the search asks to insert a new item.</summary>
+    Private InserisciNuovo As Boolean
 
 
     ''' <summary>

@@ -1,5 +1,5 @@
 ' Stand-in for ADODB.Command, ADODB.Parameters and ADODB.Parameter (Microsoft ActiveX Data Objects):
-' a SQL text with positional ? parameters, opened through Recordset.Open.
+' a SQL text with positional ? parameters, opened through Recordset.Open or run by Execute.
 Namespace ADODB
     Public Class Command
         Public Property ActiveConnection As Connection
@@ -9,6 +9,17 @@ Namespace ADODB
 
         Public Function CreateParameter(Optional Name As String = "", Optional Type As DataTypeEnum = DataTypeEnum.adVarWChar, Optional Direction As ParameterDirectionEnum = ParameterDirectionEnum.adParamInput, Optional Size As Integer = 0, Optional Value As Object = Nothing) As Parameter
             Return New Parameter With {.Name = Name, .Type = Type, .Direction = Direction, .Size = Size, .Value = Value}
+        End Function
+
+        ' Runs a statement that returns no rows, with the ? parameters bound in order.
+        Public Function Execute() As Recordset
+            Using c As New SqliteCommand(Translate(CommandText), ActiveConnection.Sqlite)
+                For Each p As Parameter In Parameters
+                    c.Parameters.Add(New SqliteParameter With {.Value = Recordset.ToDb(p.Value)})
+                Next
+                c.ExecuteNonQuery()
+            End Using
+            Return New Recordset
         End Function
     End Class
 

@@ -43,6 +43,35 @@ Namespace My
             End Get
         End Property
         
+        'Base addresses of the exchange system's services (ricevi_file, ricevi_notifica), production and test.
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://servizi.fatturapa.it/")>  _
+        Public ReadOnly Property IndirizzoSdI() As String
+            Get
+                Return CType(Me("IndirizzoSdI"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8765/ServiziIPA.asmx")>  _
+        Public ReadOnly Property FatturaPA_clsWBIPA_ServiziIPA() As String
+            Get
+                Return CType(Me("FatturaPA_clsWBIPA_ServiziIPA"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://testservizi.fatturapa.it/")>  _
+        Public ReadOnly Property IndirizzoSdITest() As String
+            Get
+                Return CType(Me("IndirizzoSdITest"),String)
+            End Get
+        End Property
+        
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
