@@ -58,8 +58,8 @@ Public Class EmesseTest
             Using r As New Risposte("OK")
                 Clic(lista, "cmdInvia")
                 Assert.Equal(0, r.Restanti)
-                ' the demo version's notice (Mono draws a message box's text: its title is what a test reads)
-                Assert.Equal("Versione demo: ", r.Visti.Single())
+                ' the demo version's notice
+                Assert.StartsWith("Versione demo: ", r.Visti.Single())
             End Using
             Assert.False(Directory.Exists(Path.Combine(Lavoro, "servizi", "inviati")))
             Assert.Equal("", Dati("SELECT IFNULL(IDENTIFICATIVOSDI,'') FROM FILECREATI WHERE PROGRESSIVOINVIO=2"))

@@ -229,28 +229,7 @@ Public Class ImportazioniTest
 
     ' Runs a job answering every dialog it opens with OK or Si; returns what the dialogs said.
     Private Shared Function Rispondi(lavoro As Action) As List(Of String)
-        Dim visti As New List(Of String)
-        Dim note As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
-        Dim orologio As New Timer With {.Interval = 100}
-        AddHandler orologio.Tick, Sub()
-                                      For Each f In Application.OpenForms.Cast(Of Form).ToList()
-                                          If note.Contains(f) OrElse Not f.Visible OrElse Not f.Modal Then Continue For
-                                          Dim b = Pulsanti(f).FirstOrDefault(Function(x) {"OK", "Si"}.Contains(x.Text.Replace("&", "")))
-                                          If b Is Nothing Then Continue For
-                                          ' under Mono a MessageBox paints its text, kept in its msgbox_text field
-                                          Dim testo = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                          visti.Add(f.Text & ": " & If(testo Is Nothing, "", testo.GetValue(f) & " ") & String.Join(" ", Testi(f)))
-                                          b.PerformClick()
-                                          Return
-                                      Next
-                                  End Sub
-        orologio.Start()
-        Try
-            lavoro()
-        Finally
-            orologio.Dispose()
-        End Try
-        Return visti
+        Return Risposte.Tutte(lavoro, "OK", "Si")
     End Function
 
     ' A field of a form (the designer's fields are Friend properties).
@@ -260,10 +239,6 @@ Public Class ImportazioniTest
 
     Private Shared Function Testi(c As Control) As IEnumerable(Of String)
         Return c.Controls.Cast(Of Control).SelectMany(Function(x) If(TypeOf x Is Button, {}, {x.Text}.Concat(Testi(x)))).Where(Function(t) t <> "")
-    End Function
-
-    Private Shared Function Pulsanti(c As Control) As IEnumerable(Of Button)
-        Return c.Controls.Cast(Of Control).SelectMany(Function(x) If(TypeOf x Is Button, {DirectCast(x, Button)}, Pulsanti(x)))
     End Function
 
     ' Appends rows to a CSV file.

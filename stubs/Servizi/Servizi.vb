@@ -153,6 +153,14 @@ Module Servizi
                 Return Risultato(Nome, FattureInArrivo(P("PartitaIVA"), False).Count.ToString())
             Case "VerificaRicevuteVen"
                 Return Risultato(Nome, RicevuteDaRitirare(P("PIVA"), P("ANNO")).ToString())
+            Case "ControlloAutorizzazioniInvio"
+                ' The relay's authorisation to send belongs to the licence: refused, like the licence services.
+                Licenze(Nome, P("LIC"))
+                Return Risultato(Nome, "false")
+            Case "SalvaGUIDPIVA"
+                ' The licence GUID registered with a VAT number: a line of guidpiva.txt.
+                File.AppendAllText(Path.Combine(Cartella, "guidpiva.txt"), String.Join("|", P("GuidP"), P("PartitaIVA"), P("Elimina")) & vbLf)
+                Return Vuoto(Nome)
             Case "VerificaPartitaIVAGuid"
                 Return Risultato(Nome, If(P("GuidP") <> "" AndAlso P("PartitaIVA") <> "", "true", "false"))
             Case "VerificaFattureACQ", "VerificaFattureACQNEW", "VerificaFattureACQV3", "VerificaFattureACQDEV"
