@@ -91,9 +91,9 @@ Public Class GallaLorTest
         psi.EnvironmentVariables("GALLALOR_LAVORO") = azione & "|" & Archivio
         Using p = Diagnostics.Process.Start(psi)
             Dim errori = p.StandardError.ReadToEndAsync()
-            Dim uscita = p.StandardOutput.ReadToEnd()
+            Dim uscita = p.StandardOutput.ReadToEndAsync()
             Assert.True(p.WaitForExit(120000), "GallaLor " & azione & " non è finito")
-            Assert.True(p.ExitCode = 0, "GallaLor " & azione & ": " & uscita & errori.Result)
+            Assert.True(p.ExitCode = 0, "GallaLor " & azione & ": " & uscita.Result & errori.Result)
         End Using
     End Sub
 
