@@ -36,7 +36,8 @@ Public Class ConservazioneTest
         basCostanti.CodAnaAzienda = "000001"
         basCostanti.CartellaDtb = Cartella
         basCostanti.CartellaTMP = Path.Combine(Cartella, "tmp")
-        File.WriteAllText(Path.Combine(Cartella, "ipdvfatture.txt"), "</extrainfos>" & vbCrLf & "</metadata>" & vbCrLf & "</file>")
+        ' the metadata template that ships with 001, laid beside Dati.mdb as the start script lays it
+        File.Copy(Path.Combine(DatiMdb.Radice, "001_clsConservazioneDF", "src", "ipdvfatture.txt"), Path.Combine(Cartella, "ipdvfatture.txt"))
         Dim cn As New ADODB.Connection
         cn.Open(basCostanti.StrConnessione)
         cn.Execute("CREATE TABLE CREDENZIALIDF (CODICEAZ TEXT(6), HOSTDF TEXT(50), UTENTEDF TEXT(50), PASSWORDDF TEXT(50), CARTELLA TEXT(50), CONSTRAINT PK_CREDENZIALIDF PRIMARY KEY (CODICEAZ))")

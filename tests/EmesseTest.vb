@@ -42,7 +42,7 @@ Public Class EmesseTest
                 Assert.Equal(0, r.Restanti)
             End Using
             Assert.Equal("IT01234567897_00002.xml.p7m", Dati("SELECT NOMEFILEFIRMATO FROM FILECREATI WHERE PROGRESSIVOINVIO=2"))
-            Assert.True(IO.File.Exists(Path.Combine(Lavoro, "FileXml", "IT01234567897_00002.xml.p7m")))
+            Assert.True(IO.File.Exists(Path.Combine(Lavoro, "Filexml", "IT01234567897_00002.xml.p7m")))
             Assert.Equal("3 - Firmata", CStr(Righe(lista).Single(Function(x) CLng(x("NTESTATA")) = 1)("Stato")))
             Fine()
         End If
@@ -171,7 +171,7 @@ Public Class EmesseTest
                 Next
                 archivio.Dispose()
                 Assert.Equal({"IT01234567897_00002.xml", "IT01234567897_00007.xml"}, voci.Keys.OrderBy(Function(n) n))
-                Assert.Equal(IO.File.ReadAllText(Path.Combine(Lavoro, "FileXml", "IT01234567897_00007.xml")), voci("IT01234567897_00007.xml"))
+                Assert.Equal(IO.File.ReadAllText(Path.Combine(Lavoro, "Filexml", "IT01234567897_00007.xml")), voci("IT01234567897_00007.xml"))
             End Using
             Fine()
         End If
@@ -224,7 +224,7 @@ Public Class EmesseTest
     ''' <summary>The invoice's XML file made as the program makes it (002: CreaFile, then CreaFileFattureXML), recorded in FILECREATI.</summary>
     Private Shared Function CreaXml(progressivo As Long, testata As Long) As String
         Dim c = Apri002()
-        Dim nome = Path.Combine(Lavoro, "FileXml", "IT" & PIva & "_" & Format(progressivo, "00000") & ".xml")
+        Dim nome = Path.Combine(Lavoro, "Filexml", "IT" & PIva & "_" & Format(progressivo, "00000") & ".xml")
         Directory.CreateDirectory(Path.GetDirectoryName(nome))
         Assert.True(c.CreaFile("IT" & PIva, CStr(progressivo), False, nome))
         Assert.Equal(nome, c.CreaFileFattureXML(progressivo, Format(progressivo, "00000"), testata))

@@ -833,8 +833,9 @@ Public Module basCostanti
             p.Start()
 
         Catch ex As Exception
-            p.StartInfo.FileName = "rundll32.exe"
-            p.StartInfo.Arguments = "shell32.dll,OpenAs_RunDLL " & ILink
+            ' (on Linux, where Mono does not open web addresses, the desktop's opener xdg-open)
+            p.StartInfo.FileName = If(IO.Path.DirectorySeparatorChar = "/"c, "xdg-open", "rundll32.exe")
+            p.StartInfo.Arguments = If(IO.Path.DirectorySeparatorChar = "/"c, """" & ILink.Trim().Replace("\", "/") & """", "shell32.dll,OpenAs_RunDLL " & ILink)
             p.Start()
         End Try
 

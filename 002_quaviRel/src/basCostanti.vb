@@ -34,7 +34,7 @@ Public Module basCostanti
     Sub ArchiviaFile(NomeFile As String, ProgressivoInvio As Long, ProgressivoInvioAlfa As String, NomeFileFirmato As String)
 
         Try
-            Dim PathCartellaImportate As String = CartellaDtb & "\" & "FileXml"
+            Dim PathCartellaImportate As String = CartellaDtb & "\" & "Filexml"
             Dim ChiavePK As String = Path.GetFileName(NomeFile)
             Dim RwN As New ADODB.Recordset
 

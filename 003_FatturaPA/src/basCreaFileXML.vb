@@ -34,7 +34,7 @@ Partial Module basModulo
     End Property
 
     ''' <summary>
-    ''' Writes the FatturaPA file of invoice Ntestata in CartellaDtb\FileXml, named
+    ''' Writes the FatturaPA file of invoice Ntestata in CartellaDtb\Filexml, named
     ''' IT&lt;IdCodice&gt;_&lt;progressive&gt;.xml. The send progressive is ProgressivoInvio when given,
     ''' else the one the invoice already has, else the next one of the company's counter
     ''' (PROGRESSIVOINVIO, keyed on the company's IdCodice); it is stamped on the invoice. 002 then
@@ -94,7 +94,7 @@ Partial Module basModulo
                 rs.Close()
             Next
 
-            Dim Cartella As String = CartellaDtb & "\FileXml"
+            Dim Cartella As String = CartellaDtb & "\Filexml"
             If Not IO.Directory.Exists(Cartella) Then IO.Directory.CreateDirectory(Cartella)
             Dim Alfa As String = Format(ProgressivoInvio, "00000")
             Dim NomeFile As String = Cartella & "\" & Nazione & IdCodice & "_" & Alfa & ".xml"

@@ -467,7 +467,7 @@ Partial Module basModulo
         If Len(CartellaTMP) = 0 Then AggiornaTMP()
         ' Points at the per-session copy made by AggiornaTMP, which runs first when CartellaTMP is
         ' not yet set.
-        StrConnessioneTMP = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & CartellaTMP & "\Tmp.mdb;Mode=ReadWrite|Share Deny None;Persist Security Info=False;Jet OLEDB:Database Password=<DB_PASSWORD>;"
+        StrConnessioneTMP = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & CartellaTMP & "\tmp.mdb;Mode=ReadWrite|Share Deny None;Persist Security Info=False;Jet OLEDB:Database Password=<DB_PASSWORD>;"
 
         ' Wrapped because Base may be Nothing or already closed.
         Try

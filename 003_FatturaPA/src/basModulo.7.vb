@@ -80,8 +80,9 @@ Partial Module basModulo
         Catch ex As Exception
             'Se non funziona provo col metodo al quale è necessario
             'inserire il programma con cui aprire il File
-            myProcess.StartInfo.FileName = "rundll32.exe"
-            myProcess.StartInfo.Arguments = "shell32.dll,OpenAs_RunDLL " & ILink
+            ' (on Linux, where Mono does not open web addresses, the desktop's opener xdg-open)
+            myProcess.StartInfo.FileName = If(Path.DirectorySeparatorChar = "/"c, "xdg-open", "rundll32.exe")
+            myProcess.StartInfo.Arguments = If(Path.DirectorySeparatorChar = "/"c, """" & ILink.Trim().Replace("\", "/") & """", "shell32.dll,OpenAs_RunDLL " & ILink)
             myProcess.Start()
         End Try
     End Sub

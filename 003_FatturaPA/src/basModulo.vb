@@ -269,7 +269,7 @@ ErrorHandler:
         Try
 
             ' Creates the working subfolders under CartellaDtb. Failures are logged, not raised.
-            If Not System.IO.Directory.Exists(CartellaDtb & "\FileXml") Then System.IO.Directory.CreateDirectory(CartellaDtb & "\FileXml")
+            If Not System.IO.Directory.Exists(CartellaDtb & "\Filexml") Then System.IO.Directory.CreateDirectory(CartellaDtb & "\Filexml")
             If Not System.IO.Directory.Exists(CartellaDtb & "\FileFirmati") Then System.IO.Directory.CreateDirectory(CartellaDtb & "\FileFirmati")
             If Not System.IO.Directory.Exists(CartellaDtb & "\Email") Then System.IO.Directory.CreateDirectory(CartellaDtb & "\Email")
 

@@ -34,7 +34,7 @@ Partial Public Class clsImportEsternoGestionale
             PercorsoFile = GetSetting("FatturaPAUI", "Costanti", "CartellaLocale", "")
 
             If Not File.Exists(PercorsoFile & "\Allegati") Then Directory.CreateDirectory(PercorsoFile & "\Allegati")
-            If Not Directory.Exists(PercorsoFile & "\FileXML") Then Directory.CreateDirectory(PercorsoFile & "\FileXML")
+            If Not Directory.Exists(PercorsoFile & "\Filexml") Then Directory.CreateDirectory(PercorsoFile & "\Filexml")
 
             AggiornaTMP(False)
 

@@ -52,7 +52,7 @@ Partial Public Class clsImportEsternoJalvevioEnterprise
             ' An empty CartellaLocale setting gives "\Allegati", resolved against the root of the
             ' current drive.
             If System.IO.File.Exists(PercorsoCartellaLocale & "\Allegati") = False Then System.IO.Directory.CreateDirectory(PercorsoCartellaLocale & "\Allegati")
-            If System.IO.Directory.Exists(PercorsoCartellaLocale & "\FileXML") = False Then System.IO.Directory.CreateDirectory(PercorsoCartellaLocale & "\FileXML")
+            If System.IO.Directory.Exists(PercorsoCartellaLocale & "\Filexml") = False Then System.IO.Directory.CreateDirectory(PercorsoCartellaLocale & "\Filexml")
 
             AggiornaTMP(False)
             ' Base is closed and released at the end, so this reopened connection lasts only

@@ -36,9 +36,9 @@ Public Class clsImportEsternoParcellazione
             CartellaAllegati = GetSetting("FatturaPAUI", "Costanti", "CartellaLocale", "")
             ' File.Exists is False for a folder, so CreateDirectory runs every time. It does
             ' nothing when the folder exists. With an empty setting the paths become "\Allegati"
-            ' and "\FileXML" on the current drive.
+            ' and "\Filexml" on the current drive.
             If File.Exists(CartellaAllegati & "\Allegati") = False Then System.IO.Directory.CreateDirectory(CartellaAllegati & "\Allegati")
-            If Directory.Exists(CartellaAllegati & "\FileXML") = False Then System.IO.Directory.CreateDirectory(CartellaAllegati & "\FileXML")
+            If Directory.Exists(CartellaAllegati & "\Filexml") = False Then System.IO.Directory.CreateDirectory(CartellaAllegati & "\Filexml")
 
             AggiornaTMP(False)
             RiapriDTB()

@@ -253,7 +253,7 @@ Partial Public Class frmInvioMassivoXMLDEV
                         If Len(Rs.Fields("nomefilexml").Value) > 0 Then
                             ' The XML is expected in the FileXml folder under CartellaDtb, named
                             ' as stored in FILECREATI.
-                            NomefileXml = CartellaDtb & "\FileXml\" & Rs.Fields("nomefilexml").Value
+                            NomefileXml = CartellaDtb & "\Filexml\" & Rs.Fields("nomefilexml").Value
                         End If
                     End If
 

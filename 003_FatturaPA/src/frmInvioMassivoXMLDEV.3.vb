@@ -370,7 +370,7 @@ Partial Public Class frmInvioMassivoXMLDEV
 
     ''' <summary>The path of a file of the FileXml folder, where 002 archives the invoices' files.</summary>
     Private Shared Function PercorsoXml(ByVal Nome As String) As String
-        Return CartellaDtb & "\FileXml\" & Nome
+        Return CartellaDtb & "\Filexml\" & Nome
     End Function
 
     ''' <summary>The signing program set in OPZIONI (the first path given), or "".</summary>

@@ -117,8 +117,9 @@ ERR_cmdA_Click:
             myProcess.StartInfo.UseShellExecute = True
             myProcess.Start()
         Catch ex As Exception
-            myProcess.StartInfo.FileName = "rundll32.exe"
-            myProcess.StartInfo.Arguments = "shell32.dll,OpenAs_RunDLL " & ILink
+            ' (on Linux, where Mono does not open web addresses, the desktop's opener xdg-open)
+            myProcess.StartInfo.FileName = If(IO.Path.DirectorySeparatorChar = "/"c, "xdg-open", "rundll32.exe")
+            myProcess.StartInfo.Arguments = If(IO.Path.DirectorySeparatorChar = "/"c, """" & ILink.Trim().Replace("\", "/") & """", "shell32.dll,OpenAs_RunDLL " & ILink)
             myProcess.Start()
         End Try
     End Sub

@@ -48,8 +48,9 @@ namespace clsAnteprimaStampa
             {
                 // If no association exists or the start fails, fall back to the Windows "Open
                 // with" dialog for the same path.
-                p.StartInfo.FileName = "rundll32.exe";
-                p.StartInfo.Arguments = "shell32.dll,OpenAs_RunDLL " + ILink;
+                // (on Linux, where Mono does not open documents, the desktop's opener xdg-open)
+                p.StartInfo.FileName = System.IO.Path.DirectorySeparatorChar == '/' ? "xdg-open" : "rundll32.exe";
+                p.StartInfo.Arguments = System.IO.Path.DirectorySeparatorChar == '/' ? "\"" + ILink.Trim().Replace("\\", "/") + "\"" : "shell32.dll,OpenAs_RunDLL " + ILink;
                 p.Start();
 
 
@@ -115,8 +116,9 @@ namespace clsAnteprimaStampa
                 }
                 catch (Exception E)
                 {
-                    p.StartInfo.FileName = "rundll32.exe";
-                    p.StartInfo.Arguments = "shell32.dll,OpenAs_RunDLL " + NomeFIle;
+                    // (on Linux, where Mono does not open documents, the desktop's opener xdg-open)
+                    p.StartInfo.FileName = System.IO.Path.DirectorySeparatorChar == '/' ? "xdg-open" : "rundll32.exe";
+                    p.StartInfo.Arguments = System.IO.Path.DirectorySeparatorChar == '/' ? "\"" + NomeFIle.Replace("\\", "/") + "\"" : "shell32.dll,OpenAs_RunDLL " + NomeFIle;
                     p.Start();
                 }
             }

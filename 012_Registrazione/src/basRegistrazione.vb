@@ -18,6 +18,8 @@ Public Module basRegistrazione
         Try
             p.Start()
         Catch ex As Exception
+            ' (on Linux, where Mono does not open web addresses, the desktop's opener xdg-open)
+            If IO.Path.DirectorySeparatorChar = "/"c Then Process.Start("xdg-open", """" & ILink & """") : Exit Sub
             MsgBox("Impossibile aprire " & ILink & Environment.NewLine & ex.Message, MsgBoxStyle.Information, "Controllo:")
         End Try
     End Sub

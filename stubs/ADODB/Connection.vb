@@ -95,7 +95,7 @@ Namespace ADODB
         End Function
 
         ' Windows paths from the program: backslashes become slashes, and each part of the path is
-        ' matched without regard to case, as on Windows (Tmp.mdb is copied as tmp.mdb).
+        ' matched without regard to case, as on Windows.
         Friend Shared Function ResolvePath(p As String) As String
             p = p.Replace("\"c, "/"c)
             If File.Exists(p) OrElse Directory.Exists(p) Then Return p
