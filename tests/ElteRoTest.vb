@@ -7,15 +7,15 @@ Public Class ElteRoTest
 
     ' The licence file and the registry value as they were before the test; they are put back afterwards.
     Private ReadOnly LicenzaPrima As String = If(File.Exists(Licenza), File.ReadAllText(Licenza), Nothing)
-    Private ReadOnly ConnessionePrima As String = GetSetting("FatturaPA", "Costanti", "Connessione", Chr(0))
+    Private ReadOnly ConnessionePrima As String = GetSetting("FatturaPAUI", "Costanti", "Connessione", Chr(0))
 
     <Fact>
     Public Sub UnaDisattivazioneRifiutataDalServizioLasciaLaLicenzaSulComputer()
         Registrazione.My.MySettings.Default("ElteRo_WBFE_ServizioFattElettronica") = Servizi.Url & "ServizioFattElettronica.asmx"
         Directory.CreateDirectory(Path.GetDirectoryName(Licenza))
         File.WriteAllText(Licenza, "<ZallaFen><FatturaElettronica><Codbackup>A1B2</Codbackup><Ripristino>GUID-PROVA</Ripristino><Codripristino>C3D4</Codripristino></FatturaElettronica></ZallaFen>")
-        ' a local (not network) installation
-        SaveSetting("FatturaPA", "Costanti", "Connessione", "C:\ZallaFen\FatturaPA\Dati.mdb")
+        ' a local (not network) installation, where FatturaPA puts its database on its first start
+        SaveSetting("FatturaPAUI", "Costanti", "Connessione", Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\ZallaFen\FatturaPA\Dati.mdb")
         Dim esito As Boolean
         Using r As New Risposte("OK")
             esito = ElteRo.basFE.DisabilitaLicenzaFE()
@@ -32,9 +32,9 @@ Public Class ElteRoTest
         Servizi.Dispose()
         If LicenzaPrima Is Nothing Then File.Delete(Licenza) Else File.WriteAllText(Licenza, LicenzaPrima)
         If ConnessionePrima <> Chr(0) Then
-            SaveSetting("FatturaPA", "Costanti", "Connessione", ConnessionePrima)
+            SaveSetting("FatturaPAUI", "Costanti", "Connessione", ConnessionePrima)
         Else
-            DeleteSetting("FatturaPA", "Costanti", "Connessione")
+            DeleteSetting("FatturaPAUI", "Costanti", "Connessione")
         End If
     End Sub
 End Class

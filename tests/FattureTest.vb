@@ -129,6 +129,11 @@ Public Class FattureTest
             Assert.Equal({"Consulenza", "Libro"}, v("DettaglioLinee/Descrizione"))
             Assert.Equal({"180.00", "50.00"}, v("DettaglioLinee/PrezzoTotale"))
             Assert.Equal({"10.00"}, v("DettaglioLinee/ScontoMaggiorazione/Percentuale"))
+            Assert.Equal({"SI"}, v("DettaglioLinee/Ritenuta"))
+            ' the line reopened shows it subject to withholding
+            Dim riga As New FatturaPA.frmFTRigheDEV
+            riga.CaricaRigo(n, 1, False, True, False, "TD01")
+            Assert.True(Trova(Of CheckBox)(riga, "chkRITENUTA").Checked)
             Assert.Equal({"180.00", "50.00"}, v("DatiRiepilogo/ImponibileImporto"))
             Assert.Equal({"39.60", "2.00"}, v("DatiRiepilogo/Imposta"))
             Assert.Equal({"271.60"}, v("ImportoTotaleDocumento"))
@@ -201,14 +206,14 @@ Public Class FattureTest
         orologio.Dispose()
         Assert.True(scelto, "la ricerca non ha mostrato il cliente")
         Assert.Equal("ABC1234", Trova(Of Control)(f, "txtCodiceUffAmm").Text)
-        ' two lines with different VAT rates, the first with a 10% discount
-        Linea(f, "Consulenza", "2", "100", "22", "10")
+        ' two lines with different VAT rates, the first with a 10% discount and subject to withholding
+        Linea(f, "Consulenza", "2", "100", "22", "10", True)
         Linea(f, "Libro", "1", "50", "4", Nothing)
         Return f
     End Function
 
     ''' <summary>Inserisci linea: the line form opens as a dialog; it is filled and confirmed.</summary>
-    Private Shared Sub Linea(f As Form, descrizione As String, qta As String, prezzo As String, aliquota As String, sconto As String)
+    Private Shared Sub Linea(f As Form, descrizione As String, qta As String, prezzo As String, aliquota As String, sconto As String, Optional ritenuta As Boolean = False)
         Dim fatto = False
         Dim orologio As New Timer With {.Interval = 100}
         AddHandler orologio.Tick, Sub()
@@ -220,6 +225,7 @@ Public Class FattureTest
                                       Trova(Of Control)(r, "txtPREZZOUNITARIO").Text = prezzo
                                       Trova(Of Control)(r, "txtALIQUOTAIVA").Text = aliquota
                                       If sconto IsNot Nothing Then Tabella(r, "grScontiControl").Rows.Add("SC sconto", sconto, "")
+                                      Trova(Of CheckBox)(r, "chkRITENUTA").Checked = ritenuta
                                       Clic(Trova(Of Button)(r, "cmdOK"))
                                       fatto = True
                                   End Sub

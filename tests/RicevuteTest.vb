@@ -201,6 +201,28 @@ Public Class RicevuteTest
     End Sub
 
     <Fact>
+    Public Sub UnaRicevutaHaLaNotificaDiEsitoEEliminataSiScaricaDiNuovo()
+        DueFatture()
+        Scarica()
+        Dim visti = Risposte.Tutte(Sub()
+        Dim f = Lista()
+        Try
+            Campo(Elenco(f), "GridListaView").FocusedRowHandle = Righe(f).FindIndex(Function(x) CStr(x("CEDENTE")) = "Alfa Srl")
+            CObj(Elenco(f)).ComandiMenu("Invia notifica di esito committente")
+            Campo(Elenco(f), "BarButtonItem14").PerformClick()
+        Finally
+            f.Dispose()
+        End Try
+                       End Sub, "Si", "Chiudi", "Yes", "OK")
+        Assert.Contains(visti, Function(v) v.StartsWith("Notifica di esito committente"))
+        Assert.Equal("1", CStr(DatiMdb.Valore(Connessione, "SELECT COUNT(*) FROM FILECREATIACQ WHERE CODICEAZ=?", "1")))
+        ' the relay offers the deleted invoice again: it is stored again
+        File.Copy(Path.Combine(Inbox, "scaricate", "IT01234567890_00001.xml"), Path.Combine(Inbox, "IT01234567890_00001.xml"))
+        Assert.True(Scarica())
+        Assert.Equal("2", CStr(DatiMdb.Valore(Connessione, "SELECT COUNT(*) FROM T_DATIGENERALI WHERE TIPOAV=?", "A")))
+    End Sub
+
+    <Fact>
     Public Sub UnaRicevutaSemplificataSiLeggeCon004()
         File.WriteAllText(Path.Combine(Inbox, "IT01234567890_00012.xml"), "<?xml version=""1.0"" encoding=""UTF-8""?>" &
             "<p:FatturaElettronicaSemplificata versione=""FSM10"" xmlns:p=""http://ivaservizi.agenziaentrate.gov.it/docs/xsd/fatture/v1.0"">" &

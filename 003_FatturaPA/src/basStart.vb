@@ -24,7 +24,7 @@ Partial Module basModulo
 
     ''' <summary>
     ''' Moves the database location of an older install (app name "FatturaPA", still used by the
-    ''' backup program and the licence release tool) into the "FatturaPAUI" settings, when these do
+    ''' backup program) into the "FatturaPAUI" settings, when these do
     ''' not hold one yet. Runs first, before the database is opened.
     ''' </summary>
     Public Sub VerificaConnessioneDTBPrecedente()

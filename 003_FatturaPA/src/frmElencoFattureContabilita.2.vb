@@ -24,6 +24,9 @@ Partial Public Class frmElencoFattureContabilita
 
     Public Sub New()
         InitializeComponent()
+        TabellaCedenti.Columns.AddRange({New DataColumn("CONTA", GetType(Integer)), New DataColumn("CEDENTI")})
+        TabellaCessionari.Columns.AddRange({New DataColumn("CONTA", GetType(Integer)), New DataColumn("CESSIONARI")})
+        cmbModulo.Items.AddRange({"Ministeriale", "AssoSoftware"})
     End Sub
 
     <System.Diagnostics.DebuggerNonUserCode()> _

@@ -65,6 +65,8 @@ Partial Public Class frmElencoFattureContabilita
         rptcLista.ClearItems()
         grCedenti.ClearItems()
         grCessionari.ClearItems()
+        TabellaCedenti.Clear()
+        TabellaCessionari.Clear()
 
         ' The "all" row is added before any invoice and starts at 0. Its CONTA grows only when a
         ' new name is added, so it counts distinct suppliers, not invoices. Example: invoices from

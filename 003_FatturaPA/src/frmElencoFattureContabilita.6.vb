@@ -54,7 +54,7 @@ Partial Public Class frmElencoFattureContabilita
             Dim Righe() As Janus.Windows.GridEX.GridEXRow
             If Operazione.Length = 0 Then
                 Dim R As Janus.Windows.GridEX.GridEXRow = Testata(Nothing)
-                If R Is Nothing OrElse CBool(If(R.Cells("LETTO").Value, False)) Then Exit Sub
+                If R Is Nothing OrElse R.Cells("LETTO").Value & "" = "Si" Then Exit Sub
                 Righe = {R}
                 Operazione = "Si"
             Else
@@ -73,7 +73,7 @@ Partial Public Class frmElencoFattureContabilita
                     Rs.MoveNext()
                 Loop
                 Rs.Close()
-                R.Cells("LETTO").Value = (Operazione = "Si")
+                R.Cells("LETTO").Value = Operazione
             Next
         Catch ex As Exception
             GestioneErroreNet(0, ex.Message, "Letto", False)

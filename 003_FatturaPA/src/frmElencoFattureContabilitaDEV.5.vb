@@ -432,8 +432,8 @@ Partial Public Class frmElencoFattureContabilitaDEV
                         End If
                         Dim NtestataIdNotif As Long
                         NtestataIdNotif = rowViewx("NTESTATA")
-                        ' Outcome notices apply only to rows whose TIPO is exactly "Acquisto".
-                        If rowViewx("TIPO") <> "Acquisto" Then
+                        ' Outcome notices apply only to received invoices.
+                        If rowViewx("TIPORE") <> "Ricevute" Then
                             MsgBox("Funzione valida solo sulle fatture acquisti", MsgBoxStyle.Information, "Controllo:")
                             Exit Sub
                         End If

@@ -254,8 +254,8 @@ Partial Public Class frmElencoFattureContabilitaDEV
                 Base.Execute(ConvSQL("DELETE * FROM T_TRASPORTO WHERE CODICEAZ='" & CodAzSql & "' AND NTESTATA=" & ntestata & "", True, False))
 
 
-                ' Only purchase invoices have a FILECREATIACQ entry to remove.
-                If r.Item("TIPO") = "Acquisto" Then
+                ' Only received invoices have a FILECREATIACQ entry to remove.
+                If r.Item("TIPORE") = "Ricevute" Then
                     Base.Execute(ConvSQL("DELETE * FROM FILECREATIACQ WHERE CODICEAZ='" & CodAzSql & "' AND NTESTATA=" & ntestata & "", True, False))
 
                 End If

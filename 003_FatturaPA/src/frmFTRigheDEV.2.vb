@@ -47,8 +47,7 @@ Partial Public Class frmFTRigheDEV
                 End If
 
                 chkRITENUTA.Checked = False
-                ' Any non-empty RITENUTA value checks the box, whatever its content.
-                If Len(Rs.Fields("RITENUTA").Value) > 0 Then
+                If Rs.Fields("RITENUTA").Value & "" = "SI" Then
                     chkRITENUTA.Checked = True
                 End If
                 txtRIFERIMENTOAMMINISTRAZIONE.Text = Rs.Fields("RIFERIMENTOAMMINISTRAZIONE").Value

@@ -143,7 +143,7 @@ Partial Public Class frmFTRigheDEV
         rs.Fields("PREZZOTOTALE").Value = txtPREZZOTOTALE.Text
         rs.Fields("ALIQUOTAIVA").Value = txtALIQUOTAIVA.Text
         rs.Fields("NATURA").Value = cmbNATURA.EditValue & ""
-        rs.Fields("RITENUTA").Value = If(chkRITENUTA.Checked, "-1", "")
+        rs.Fields("RITENUTA").Value = If(chkRITENUTA.Checked, "SI", "")
         rs.Fields("RIFERIMENTOAMMINISTRAZIONE").Value = txtRIFERIMENTOAMMINISTRAZIONE.Text
         rs.Fields("DATAINIZIOPERIODO").Value = txtInizioPeriodo.Text
         rs.Fields("DATAFINEPERIODO").Value = txtFinePeriodo.Text

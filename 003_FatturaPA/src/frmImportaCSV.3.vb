@@ -13,7 +13,7 @@ Partial Public Class frmImportaCSV
     Private Sub frmImportaCSV_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' A missing file leaves the description empty.
-            Dim NomeFile As String = CartellaDtb & "\DescImport.rtf"
+            Dim NomeFile As String = Application.StartupPath & "\DescImport.rtf"
             Dim sText As String = ""
             If File.Exists(NomeFile) = True Then
                 Dim objReader As StreamReader = File.OpenText(NomeFile)

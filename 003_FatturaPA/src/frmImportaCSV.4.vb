@@ -64,7 +64,7 @@ Partial Public Class frmImportaCSV
             ' The last folder used by the import is proposed, as the import does.
             Dim UltimaPath As String = GetSetting("FatturaPAUI", "Costanti", "UltimaPath", "")
             If Len(UltimaPath) > 0 AndAlso IO.Directory.Exists(UltimaPath) Then Me.FolderBrowserDialogCSV.SelectedPath = UltimaPath
-            If Me.FolderBrowserDialogCSV.ShowDialog = Windows.Forms.DialogResult.Cancel Then Exit Sub
+            If Me.FolderBrowserDialogCSV.ShowDialog = Windows.Forms.DialogResult.Cancel OrElse Len(Me.FolderBrowserDialogCSV.SelectedPath) = 0 Then Exit Sub
             Dim Cartella As String = Me.FolderBrowserDialogCSV.SelectedPath
             Dim Quanti As Integer = If(optTuttiF.Checked, FileEsempio.Length, 4)
             For i As Integer = 0 To Quanti - 1

@@ -674,7 +674,7 @@ Partial Public Class frmInvioMassivoXMLDEV
 
     ''' <summary>
     ''' "Invia in conservazione": the selected sent invoices go to the preservation service (001), which
-    ''' marks them in FILECREATI.
+    ''' packs them and uploads them by FTP; nothing marks them in FILECREATI.
     ''' </summary>
     Private Sub Conservazione()
         Try

@@ -62,23 +62,22 @@ Module basFE
 		' Posizione records the last step reached and goes into the error box title, so a
 		' failure shows which service call threw.
 		Dim Posizione As String = "0"
-		TipoProgramma = GetSetting("FatturaPA", "Costanti", "TipoServer", "")
+		TipoProgramma = GetSetting("FatturaPAUI", "Costanti", "TipoServer", "")
 		Connessione = ""
 		Try
 
 			If TipoProgramma = "" Then
 				TipoProgramma = "ACCESS"
 			End If
-			Connessione = UCase(GetSetting("FatturaPA", "Costanti", "Connessione", ""))
+			Connessione = GetSetting("FatturaPAUI", "Costanti", "Connessione", "")
 			Try
-				' Any connection path not starting with C:\ counts as a network install. An
-				' empty setting counts too, since Mid returns "". UCase above lets "c:\" match
-				' as well.
-				If Mid(Connessione, 1, 3) <> "C:\" Then
+				' A connection on a network drive counts as a network install, and so does one
+				' that names no drive of this machine (a UNC path or an empty setting).
+				If New IO.DriveInfo(Connessione).DriveType = IO.DriveType.Network Then
 					TipoProgramma = "RETE"
 				End If
 			Catch ex As Exception
-
+				TipoProgramma = "RETE"
 			End Try
 
 			If TipoProgramma <> "ACCESS" Then
