@@ -173,10 +173,61 @@ Public Class FattureTest
         Esegui(NameOf(UnAllegatoSiAggiungeESiElimina))
     End Sub
 
+    <Fact>
+    Public Sub UnoScontoAggiuntoColDoppioClicRicalcolaLaRiga()
+        If Lavoro IsNot Nothing Then
+            Fattura()
+            Dim totale = ""
+            Dim orologio As New Timer With {.Interval = 100}
+            AddHandler orologio.Tick, Sub()
+                                          Dim r = Application.OpenForms.OfType(Of FatturaPA.frmFTRigheDEV).FirstOrDefault(Function(x) x.Visible)
+                                          If r Is Nothing Then Return
+                                          orologio.Stop()
+                                          Trova(Of Control)(r, "txtPREZZOUNITARIO").Text = "100"
+                                          ' a double click on the empty discounts adds a row (AddNewRow); 10 is typed in its percentage and posted as Enter does
+                                          Dim g As DataGridView = CObj(Trova(Of Control)(r, "grScontiControl")).InnerGrid
+                                          Mouse(g, New Drawing.Point(10, g.Height - 10), True)
+                                          g.CurrentCell = g.Rows(0).Cells(g.Columns.Cast(Of DataGridViewColumn).Single(Function(c) c.DataPropertyName = "PERCENTUALESCONTO").Index)
+                                          g.BeginEdit(True)
+                                          g.EditingControl.Text = "10"
+                                          g.EndEdit()
+                                          totale = Trova(Of Control)(r, "txtPREZZOTOTALE").Text
+                                          Using n As New Risposte("No")
+                                              r.Close()
+                                          End Using
+                                      End Sub
+            orologio.Start()
+            Clic(Trova(Of Button)(Application.OpenForms.OfType(Of FatturaPA.frmFatturadev).Single(), "cmdInserisciL"))
+            orologio.Dispose()
+            Assert.Equal("90,00", totale)
+            Fine()
+        End If
+        Esegui(NameOf(UnoScontoAggiuntoColDoppioClicRicalcolaLaRiga))
+    End Sub
+
+    <Fact>
+    Public Sub UnaRigaDiCassaSiEliminaColSuoPulsante()
+        If Lavoro IsNot Nothing Then
+            Dim g As DataGridView = CObj(Trova(Of Control)(Fattura(), "grCassapControl")).InnerGrid
+            Mostra(g)
+            ' a double click adds a row; a click on the button of its last cell deletes it, once confirmed
+            Mouse(g, New Drawing.Point(10, g.Height - 10), True)
+            Assert.Equal(1, g.Rows.Count)
+            Dim pulsante = g.GetCellDisplayRectangle(g.Columns.Cast(Of DataGridViewColumn).Last(Function(c) c.Visible).Index, 0, False)
+            Using r As New Risposte("Yes")
+                Mouse(g, New Drawing.Point(pulsante.Right - 3, pulsante.Top + 5))
+                Attendi(Function() r.Restanti = 0)
+            End Using
+            Assert.Equal(0, g.Rows.Count)
+            Fine()
+        End If
+        Esegui(NameOf(UnaRigaDiCassaSiEliminaColSuoPulsante))
+    End Sub
+
     ' --- the jobs the tests share ---
 
-    ''' <summary>The program up to the hub with one company (send progressive 41), its "Nuova fattura" open.</summary>
-    Private Shared Function NuovaFattura() As Form
+    ''' <summary>The program up to the hub with one company, its "Nuova fattura" open.</summary>
+    Private Shared Function Fattura() As Form
         Dim hub = NuovaAzienda()
         Clic(Trova(Of Button)(hub, "cmdNuovaF"))
         Dim f As Form = Nothing
@@ -184,6 +235,21 @@ Public Class FattureTest
                     f = Application.OpenForms.OfType(Of FatturaPA.frmFatturadev).FirstOrDefault(Function(x) x.Visible)
                     Return f IsNot Nothing
                 End Function)
+        Return f
+    End Function
+
+    ''' <summary>A click (or a double click) of the left button as Mono's X driver hands it to the control's WndProc.</summary>
+    Private Shared Sub Mouse(c As Control, p As Drawing.Point, Optional doppio As Boolean = False)
+        Dim wndProc = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        For Each m In If(doppio, {&H201, &H202, &H203, &H202}, {&H201, &H202})
+            wndProc.Invoke(c, {Message.Create(c.Handle, m, New IntPtr(If(m = &H202, 0, 1)), New IntPtr(p.Y << 16 Or p.X))})
+        Next
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>The program up to the hub with one company (send progressive 41), its "Nuova fattura" open.</summary>
+    Private Shared Function NuovaFattura() As Form
+        Dim f = Fattura()
         ' the customer of an earlier invoice, picked in the search of the customer's name
         Sql("INSERT INTO T_CESSIONARIO (CODICEAZ, NTESTATA, PROGRESSIVOINVIO, RAGIONESOCIALE, NOME, COGNOME, PARTITAIVA, CODICEFISCALE, INDIRIZZO, NUMEROCIVICO, CAP, COMUNE, PROVINCIA, NAZIONE, CODICEDESTINATARIOPA, CODEORI, PEC) " &
             "SELECT CODICEAZ, 0, 0, 'Beta Spa', '', '', '09876543217', '09876543217', 'Via Milano', '2', '20100', 'Milano', 'MI', 'IT', 'ABC1234', '', '' FROM AZIENDE")
@@ -241,13 +307,17 @@ Public Class FattureTest
 
     ''' <summary>A click as a user makes it: the tabs holding the button are brought forward first.</summary>
     Private Shared Sub Clic(b As Button)
-        Dim c As Control = b
+        Mostra(b)
+        b.PerformClick()
+    End Sub
+
+    Private Shared Sub Mostra(c As Control)
         Do While c.Parent IsNot Nothing
             Dim pagina = TryCast(c, TabPage)
             If pagina IsNot Nothing Then CType(pagina.Parent, TabControl).SelectedTab = pagina
             c = c.Parent
         Loop
-        b.PerformClick()
+        Application.DoEvents()
     End Sub
 
     Private Shared Function Tabella(f As Control, griglia As String) As DataTable

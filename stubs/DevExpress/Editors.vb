@@ -425,6 +425,12 @@ Namespace DevExpress.XtraEditors
             TextImageRelation = TextImageRelation.ImageBeforeText
         End Sub
         Public ReadOnly Property ImageOptions As SimpleButtonImageOptions
+
+        ''' <summary>An undocked button shows over its siblings: the designer adds a grid filling the page first (frmFatturadev's DDT page).</summary>
+        Protected Overrides Sub OnParentChanged(e As EventArgs)
+            MyBase.OnParentChanged(e)
+            If Parent IsNot Nothing AndAlso Dock = DockStyle.None Then BringToFront()
+        End Sub
     End Class
 
     '--- tiles -------------------------------------------------------------------------------------

@@ -49,7 +49,7 @@ Namespace DevExpress.XtraGrid
     ''' <summary>
     ''' The grid: a DataGridView (InnerGrid) filling the control, bound to DataSource/DataMember; MainView decides the
     ''' columns and raises the view events. Click, DoubleClick, MouseDown and MouseUp of the DataGridView are raised
-    ''' as this control's.
+    ''' as this control's (MouseUp not for a click on a cell's link or button, which its editor takes).
     ''' </summary>
     Public Class GridControl
         Inherits Control
@@ -83,13 +83,16 @@ Namespace DevExpress.XtraGrid
             AddHandler InnerGrid.Click, Sub(s, e) OnClick(e)
             AddHandler InnerGrid.DoubleClick, Sub(s, e) OnDoubleClick(e)
             AddHandler InnerGrid.MouseDown, Sub(s, e) OnMouseDown(e)
-            AddHandler InnerGrid.MouseUp, Sub(s, e) OnMouseUp(e)
+            AddHandler InnerGrid.MouseUp, Sub(s, e) If Not EditorClick Then OnMouseUp(e)
             AddHandler InnerGrid.KeyDown, Sub(s, e) OnKeyDown(e)
             AddHandler InnerGrid.KeyPress, Sub(s, e) OnKeyPress(e)
             AddHandler InnerGrid.DataError, Sub(s, e) e.ThrowException = False
         End Sub
 
         Public Event EditorKeyPress As KeyPressEventHandler
+
+        ''' <summary>True from a click on a cell's editor (link, button) until the editor's event: the grid's MouseUp is the editor's.</summary>
+        Friend EditorClick As Boolean
 
         Friend Sub RaiseEditorKeyPress(sender As Object, e As KeyPressEventArgs)
             RaiseEvent EditorKeyPress(sender, e)
@@ -824,6 +827,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
             AddHandler d.CellMouseClick, AddressOf Dgv_CellMouseClick
             AddHandler d.DataBindingComplete, AddressOf Dgv_DataBindingComplete
             AddHandler d.MouseDown, AddressOf Dgv_MouseDown
+            AddHandler d.CellMouseDown, AddressOf Dgv_CellMouseDown
             AddHandler d.MouseUp, AddressOf Dgv_MouseUp
             AddHandler d.DoubleClick, AddressOf Dgv_DoubleClick
             AddHandler d.Click, AddressOf Dgv_Click
@@ -843,6 +847,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
                 RemoveHandler d.CellMouseClick, AddressOf Dgv_CellMouseClick
                 RemoveHandler d.DataBindingComplete, AddressOf Dgv_DataBindingComplete
                 RemoveHandler d.MouseDown, AddressOf Dgv_MouseDown
+                RemoveHandler d.CellMouseDown, AddressOf Dgv_CellMouseDown
                 RemoveHandler d.MouseUp, AddressOf Dgv_MouseUp
                 RemoveHandler d.DoubleClick, AddressOf Dgv_DoubleClick
                 RemoveHandler d.Click, AddressOf Dgv_Click
@@ -917,10 +922,13 @@ Namespace DevExpress.XtraGrid.Views.Grid
                 Next
                 Dim ordered = Columns.Where(Function(c) c.Visible).
                     OrderBy(Function(c) If(c.VisibleIndex < 0, Integer.MaxValue, c.VisibleIndex)).ToList()
-                For Each gc In Columns
+                ' The DataGridView's columns stand in the order shown (Mono's DisplayIndex can't reorder them): one out of
+                ' order is made again at the end.
+                Dim last = -1
+                For Each gc In ordered.Concat(Columns.Except(ordered))
                     Dim dc = gc.DgvColumn
                     Dim wanted = ColumnKind(gc)
-                    If dc Is Nothing OrElse dc.GetType() IsNot wanted.GetType() OrElse Not d.Columns.Contains(dc) OrElse dc.DataPropertyName <> gc.FieldName Then
+                    If dc Is Nothing OrElse dc.GetType() IsNot wanted.GetType() OrElse Not d.Columns.Contains(dc) OrElse dc.DataPropertyName <> gc.FieldName OrElse dc.Index < last Then
                         If dc IsNot Nothing AndAlso d.Columns.Contains(dc) Then d.Columns.Remove(dc)
                         dc = wanted
                         dc.Tag = gc
@@ -929,6 +937,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
                         d.Columns.Add(dc)
                         added = True
                     End If
+                    last = dc.Index
                     dc.HeaderText = gc.Caption
                     dc.Name = If(gc.Name, gc.FieldName)
                     dc.Width = Math.Max(5, gc.Width)
@@ -943,9 +952,6 @@ Namespace DevExpress.XtraGrid.Views.Grid
                     If gc.AppearanceCell.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center Then
                         dc.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
                     End If
-                Next
-                For i = 0 To ordered.Count - 1
-                    ordered(i).DgvColumn.DisplayIndex = i
                 Next
                 d.ReadOnly = Not OptionsBehavior.Editable OrElse OptionsBehavior.ReadOnly
                 d.MultiSelect = OptionsSelection.MultiSelect
@@ -1154,6 +1160,9 @@ Namespace DevExpress.XtraGrid.Views.Grid
             UpdateCurrentRow()
             Dim bl = TryCast(DataSource, IBindingList)
             If bl Is Nothing OrElse Not bl.AllowNew Then Return
+            ' Mono's DataGridView fails when its list adds a row while it shows its own new row: that row is hidden meanwhile.
+            Dim newRow = Dgv IsNot Nothing AndAlso Dgv.AllowUserToAddRows
+            If newRow Then Dgv.AllowUserToAddRows = False
             Dim item = bl.AddNew()
             Dim drv = TryCast(item, DataRowView)
             If drv IsNot Nothing Then
@@ -1162,6 +1171,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
                 Catch
                 End Try
             End If
+            If newRow Then Dgv.AllowUserToAddRows = True
             Dim idx = bl.IndexOf(item)
             ResyncRows()
             FocusedRowHandle = If(idx >= 0, idx, RowCount - 1)
@@ -1201,8 +1211,9 @@ Namespace DevExpress.XtraGrid.Views.Grid
             If RowCount > 0 Then FocusedRowHandle = Math.Max(0, Math.Min(f, RowCount - 1))
         End Sub
 
-        ''' <summary>Ends the cell edit in progress.</summary>
+        ''' <summary>Ends the cell edit in progress (none while its value is being posted).</summary>
         Public Sub PostEditor()
+            If _posting Then Return
             Try
                 Dgv?.EndEdit()
             Catch
@@ -1417,10 +1428,18 @@ Namespace DevExpress.XtraGrid.Views.Grid
             Return TryCast(Dgv.Columns(index).Tag, DevExpress.XtraGrid.Columns.GridColumn)
         End Function
 
+        ''' <summary>True while CellValueChanged is raised for a value the DataGridView commits: it is already posted.</summary>
+        Private _posting As Boolean
+
         Private Sub Dgv_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs)
             If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Return
             Dim v = Dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
-            RaiseEvent CellValueChanged(Me, New DevExpress.XtraGrid.Views.Base.CellValueChangedEventArgs(e.RowIndex, ColumnAt(e.ColumnIndex), v))
+            _posting = True
+            Try
+                RaiseEvent CellValueChanged(Me, New DevExpress.XtraGrid.Views.Base.CellValueChangedEventArgs(e.RowIndex, ColumnAt(e.ColumnIndex), v))
+            Finally
+                _posting = False
+            End Try
         End Sub
 
         Private Sub Dgv_CurrentCellDirtyStateChanged(sender As Object, e As EventArgs)
@@ -1487,7 +1506,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
             If gc Is Nothing Then Return
             Dim link = TryCast(gc.ColumnEdit, DevExpress.XtraEditors.Repository.RepositoryItemHyperLinkEdit)
             If link IsNot Nothing Then
-                link.RaiseClick(Me, EventArgs.Empty)
+                AfterClick(Sub() link.RaiseClick(Me, EventArgs.Empty))
                 Return
             End If
             Dim be = TryCast(gc.ColumnEdit, DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit)
@@ -1495,8 +1514,17 @@ Namespace DevExpress.XtraGrid.Views.Grid
                 Dim r = Dgv.GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, False)
                 Dim vi As New DevExpress.XtraEditors.ViewInfo.ButtonEditViewInfo(be, New Rectangle(0, 0, r.Width, r.Height))
                 Dim hit = vi.ButtonInfoByPoint(e.Location)
-                If hit IsNot Nothing Then be.RaiseButtonClick(Me, New DevExpress.XtraEditors.Controls.ButtonPressedEventArgs(hit.Button))
+                If hit IsNot Nothing Then AfterClick(Sub() be.RaiseButtonClick(Me, New DevExpress.XtraEditors.Controls.ButtonPressedEventArgs(hit.Button)))
             End If
+        End Sub
+
+        ''' <summary>Raises an editor's event once Mono's DataGridView has ended its handling of the click (the handler may remove the row).</summary>
+        Private Sub AfterClick(raise As Action)
+            Grid.EditorClick = True
+            Dgv.BeginInvoke(Sub()
+                                Grid.EditorClick = False
+                                raise()
+                            End Sub)
         End Sub
 
         ''' <summary>Clicks the first button of a button-editor cell (what a user's click on it does).</summary>
@@ -1508,11 +1536,22 @@ Namespace DevExpress.XtraGrid.Views.Grid
             If be IsNot Nothing Then be.RaiseButtonClick(Me, New DevExpress.XtraEditors.Controls.ButtonPressedEventArgs(be.Buttons(buttonIndex)))
         End Sub
 
+        Private _kept As List(Of Integer)
+
         Private Sub Dgv_MouseDown(sender As Object, e As MouseEventArgs)
+            _kept = If(Control.ModifierKeys = Keys.Control, Dgv.SelectedRows.Cast(Of DataGridViewRow)().Select(Function(r) r.Index).ToList(), Nothing)
             RaiseEvent MouseDown(Me, e)
         End Sub
+
+        ''' <summary>Ctrl+click: Mono's bound DataGridView leaves only the clicked row selected before it toggles it; the rows selected before come back.</summary>
+        Private Sub Dgv_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs)
+            If _kept Is Nothing Then Return
+            For Each r As DataGridViewRow In Dgv.Rows
+                r.Selected = _kept.Contains(r.Index)
+            Next
+        End Sub
         Private Sub Dgv_MouseUp(sender As Object, e As MouseEventArgs)
-            RaiseEvent MouseUp(Me, e)
+            If Not Grid.EditorClick Then RaiseEvent MouseUp(Me, e)
         End Sub
         Private Sub Dgv_DoubleClick(sender As Object, e As EventArgs)
             RaiseEvent DoubleClick(Me, e)

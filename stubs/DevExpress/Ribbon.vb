@@ -73,7 +73,7 @@ Namespace DevExpress.XtraBars.Ribbon
         Public Property ShowCustomizeItem As Boolean = True
     End Class
 
-    ''' <summary>The menu of the application button: its links (not shown).</summary>
+    ''' <summary>The menu of the application button: its links, dropped down from the ribbon's "File" button.</summary>
     Public Class ApplicationMenu
         Inherits Component
         Implements ISupportInitialize
@@ -93,7 +93,8 @@ Namespace DevExpress.XtraBars.Ribbon
 
     ''' <summary>
     ''' The ribbon: a TabControl with one tab per visible page, each holding a ToolStrip with the page's groups (a label
-    ''' per group, then its items); the quick toolbar and page header links go in a ToolStrip above. Built at EndInit.
+    ''' per group, then its items); the application button, the quick toolbar and page header links go in a ToolStrip above.
+    ''' Built at EndInit.
     ''' </summary>
     Public Class RibbonControl
         Inherits Control
@@ -153,6 +154,12 @@ Namespace DevExpress.XtraBars.Ribbon
         Public Sub BuildRibbon()
             _tabs.TabPages.Clear()
             _top.Items.Clear()
+            Dim menu = TryCast(ApplicationButtonDropDownControl, ApplicationMenu)
+            If menu IsNot Nothing Then
+                Dim file As New ToolStripDropDownButton("File") With {.Name = "ApplicationButton"}
+                file.DropDownItems.AddRange(menu.ItemLinks.CreateToolStripItems().ToArray())
+                _top.Items.Add(file)
+            End If
             _top.Items.AddRange(QuickToolbarItemLinks.CreateToolStripItems().ToArray())
             _top.Items.AddRange(PageHeaderItemLinks.CreateToolStripItems().ToArray())
             _top.Visible = _top.Items.Count > 0
