@@ -17,6 +17,8 @@ Public Class ElteRoTest
         ' a local (not network) installation, where FatturaPA puts its database on its first start
         SaveSetting("FatturaPAUI", "Costanti", "Connessione", Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\ZallaFen\FatturaPA\Dati.mdb")
         Dim esito As Boolean
+        ' Disattiva's connection check first: with no wininet it lets the service call decide
+        Assert.True(ElteRo.basVerConnessioneInternet.ConnessioneInternet())
         Using r As New Risposte("OK")
             esito = ElteRo.basFE.DisabilitaLicenzaFE()
             Assert.Equal(0, r.Restanti)

@@ -229,6 +229,57 @@ Public Class FattureTest
         Esegui(NameOf(UnaRigaDiCassaSiEliminaColSuoPulsante))
     End Sub
 
+    <Fact>
+    Public Sub NegliScontiInvioEIlPulsanteDiRigaNonLascianoRigheVuote()
+        If Lavoro IsNot Nothing Then
+            Fattura()
+            Dim visti As New List(Of String)
+            Dim orologio As New Timer With {.Interval = 100}
+            AddHandler orologio.Tick, Sub()
+                                          Dim r = Application.OpenForms.OfType(Of FatturaPA.frmFTRigheDEV).FirstOrDefault(Function(x) x.Visible)
+                                          If r Is Nothing Then Return
+                                          orologio.Stop()
+                                          For Each v In {"txtDESCRIZIONE=Prova", "txtQta=2", "txtPREZZOUNITARIO=100", "txtALIQUOTAIVA=22"}
+                                              Trova(Of Control)(r, v.Split("="c)(0)).Text = v.Split("="c)(1)
+                                          Next
+                                          Dim g As DataGridView = CObj(Trova(Of Control)(r, "grScontiControl")).InnerGrid
+                                          Dim stato = Sub() visti.Add(g.Rows.Count & "|" & Tabella(r, "grScontiControl").Rows.Count & "|" & Trova(Of Control)(r, "txtPREZZOTOTALE").Text)
+                                          ' two rows added by double clicks, each typed and its cells ended by Enter
+                                          For Each sconto In {"SC|10", "MG|5"}
+                                              Mouse(g, New Drawing.Point(10, g.Height - 10), True)
+                                              For Each c In {"TIPOSCONTO", "PERCENTUALESCONTO"}
+                                                  g.CurrentCell = g.CurrentRow.Cells(g.Columns.Cast(Of DataGridViewColumn).Single(Function(x) x.DataPropertyName = c).Index)
+                                                  g.BeginEdit(True)
+                                                  g.EditingControl.Text = sconto.Split("|"c)(If(c = "TIPOSCONTO", 0, 1))
+                                                  g.EditingControl.PreProcessMessage(Message.Create(g.EditingControl.Handle, &H100, New IntPtr(Keys.Enter), IntPtr.Zero))
+                                              Next
+                                          Next
+                                          stato()
+                                          ' the row button of the MG row, then twice of the new row below the SC row; then a click into
+                                          ' the new row and one back on the SC row, nothing typed
+                                          For Each cella In {"3|1", "3|1", "3|1", "0|1 0|0"}
+                                              For Each c In cella.Split(" "c)
+                                                  Dim rettangolo = g.GetCellDisplayRectangle(CInt(c.Split("|"c)(0)), CInt(c.Split("|"c)(1)), False)
+                                                  Mouse(g, New Drawing.Point(rettangolo.Right - 3, rettangolo.Top + 5))
+                                                  For j = 1 To 10
+                                                      Application.DoEvents()
+                                                  Next
+                                              Next
+                                              stato()
+                                          Next
+                                          Clic(Trova(Of Button)(r, "cmdOK"))
+                                      End Sub
+            orologio.Start()
+            Clic(Trova(Of Button)(Application.OpenForms.OfType(Of FatturaPA.frmFatturadev).Single(), "cmdInserisciL"))
+            orologio.Dispose()
+            ' grid rows (with the new row) | table rows | line total
+            Assert.Equal({"3|2|189,00", "2|1|180,00", "2|1|180,00", "2|1|180,00", "2|1|180,00"}, visti)
+            Assert.Equal("SC|10", Sql("SELECT group_concat(TIPOSCONTO || '|' || PERCENTUALESCONTO) FROM R_SCONTIMAGGIORAZIONE"))
+            Fine()
+        End If
+        Esegui(NameOf(NegliScontiInvioEIlPulsanteDiRigaNonLascianoRigheVuote))
+    End Sub
+
     ' --- the jobs the tests share ---
 
     ''' <summary>The program up to the hub with one company, its "Nuova fattura" open.</summary>

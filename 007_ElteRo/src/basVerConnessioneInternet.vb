@@ -10,7 +10,12 @@ Module basVerConnessioneInternet
 	Public Function ConnessioneInternet() As Boolean
 		Dim Flags As Integer
 		Dim CheckInternet As Boolean
-		CheckInternet = InternetGetConnectedState(Flags, 0)
+		' Where the system has no wininet (Mono), nothing can be told here: the service call decides.
+		Try
+			CheckInternet = InternetGetConnectedState(Flags, 0)
+		Catch ex As DllNotFoundException
+			CheckInternet = True
+		End Try
 		ConnessioneInternet = CheckInternet
 	End Function
 End Module

@@ -58,7 +58,56 @@ Namespace DevExpress.XtraGrid
         Public Const InvalidRowHandle As Integer = Integer.MinValue
         Public Const NewItemRowHandle As Integer = Integer.MinValue + 1
 
-        Public ReadOnly Property InnerGrid As New DataGridView
+        Public ReadOnly Property InnerGrid As DataGridView = New GrigliaInterna
+
+        ''' <summary>The DataGridView of the grid: Enter ends the cell's edit and stays on its row, as in the grid it stands for (Mono's moves down, onto the new row too).</summary>
+        Private Class GrigliaInterna
+            Inherits DataGridView
+
+            Protected Overrides Function ProcessDataGridViewKey(e As KeyEventArgs) As Boolean
+                If e.KeyData <> Keys.Enter Then Return MyBase.ProcessDataGridViewKey(e)
+                EndEdit()
+                Return True
+            End Function
+
+            ''' <summary>
+            ''' Mono adds to the list from within the move onto its new row, moves onto the new row again and adds a second
+            ''' item: the row is added once, by the view, after the move, in the column entered.
+            ''' </summary>
+            Protected Overrides Sub OnUserAddedRow(e As DataGridViewRowEventArgs)
+                Dim col = CurrentCell.ColumnIndex
+                BeginInvoke(Sub()
+                                Dim view = Vista()
+                                If view Is Nothing Then Return
+                                CurrentCell = Nothing
+                                view.AddNewRow()
+                                _aggiunta = view.GetFocusedDataRow()
+                                If CurrentRow IsNot Nothing Then CurrentCell = CurrentRow.Cells(col)
+                            End Sub)
+            End Sub
+
+            ''' <summary>The row added from the new row, until the current cell leaves it.</summary>
+            Private _aggiunta As DataRow
+
+            ''' <summary>A row added from the new row and left with nothing typed is cancelled.</summary>
+            Protected Overrides Sub OnCurrentCellChanged(e As EventArgs)
+                MyBase.OnCurrentCellChanged(e)
+                Dim a = _aggiunta
+                If a Is Nothing OrElse CurrentRow Is Nothing OrElse TryCast(CurrentRow.DataBoundItem, DataRowView)?.Row Is a Then Return
+                _aggiunta = Nothing
+                If a.RowState = DataRowState.Detached OrElse a.ItemArray.Any(Function(v) v & "" <> "") Then Return
+                BeginInvoke(Sub()
+                                Dim view = Vista()
+                                For h = 0 To view.RowCount - 1
+                                    If view.GetDataRow(h) Is a Then view.DeleteRow(h) : Exit For
+                                Next
+                            End Sub)
+            End Sub
+
+            Private Function Vista() As DevExpress.XtraGrid.Views.Grid.GridView
+                Return TryCast(TryCast(Parent, GridControl)?.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+            End Function
+        End Class
         Private _dataSource As Object
         Private _dataMember As String = ""
         Private _mainView As DevExpress.XtraGrid.Views.Base.BaseView
@@ -1182,8 +1231,12 @@ Namespace DevExpress.XtraGrid.Views.Grid
             If row Is Nothing Then Return
             Dim drv = TryCast(row, DataRowView)
             If drv IsNot Nothing Then
+                ' Mono moves the current cell of a removed row onto the next one, its new row too (which adds a row).
+                Dim f = FocusedRowHandle
+                If Dgv IsNot Nothing Then Dgv.CurrentCell = Nothing
                 drv.Delete()
                 ResyncRows()
+                If RowCount > 0 Then FocusedRowHandle = Math.Max(0, Math.Min(f, RowCount - 1))
             Else
                 DataSource.RemoveAt(rowHandle)
                 If Not TypeOf DataSource Is IBindingList Then Grid?.RefreshDataSource()
@@ -1206,6 +1259,8 @@ Namespace DevExpress.XtraGrid.Views.Grid
             If shown = RowCount Then Return
             Dim f = FocusedRowHandle
             Dim bound = d.DataSource
+            ' Mono keeps the current cell of the rows it drops (its focus handling then fails on it).
+            d.CurrentCell = Nothing
             d.DataSource = Nothing
             d.DataSource = bound
             If RowCount > 0 Then FocusedRowHandle = Math.Max(0, Math.Min(f, RowCount - 1))
