@@ -399,9 +399,9 @@ Ciclo:
 
         Exit Function
 ERROREACODICE:
-
+        Dim ErrCorrente As Exception = Err.GetException()
         GestioneErroreNet(Err.Number, Err.Description, "CreaCodiceAzienda", False)
-        Resume Next
+        Throw ErrCorrente
 
 ESCI:
         CreaCodiceAzienda = IndiceAz
@@ -588,6 +588,7 @@ ESCI:
 
 ESCI:
         Catch ex As Exception
+            If SR IsNot Nothing Then SR.Close()
             GestioneErroreNet(0, ex.Message, "VerificaTipoAV", False)
         End Try
     End Function
@@ -636,6 +637,7 @@ ESCI:
 
 ESCI:
         Catch ex As Exception
+            If SR IsNot Nothing Then SR.Close()
             GestioneErroreNet(0, ex.Message, "VerificaPArtitaIVaperAutoFattura", False)
         End Try
 
@@ -676,6 +678,7 @@ ESCI:
                     FTPA = CType(Serializer.Deserialize(SR), FatturaElettronicaType)
                     SR.Close()
                 Catch ex As Exception
+                    If SR IsNot Nothing Then SR.Close()
                     ValidaFile = False
                     Exit Function
                 End Try
