@@ -282,8 +282,8 @@ Partial Module basCreaXMLFile
                 NodoIntestazione.AppendChild(NodoCessionarioCommittente)
                 NodoCessionarioCommittente.AppendChild(NodoIdentificativiFiscali)
                 ' IdPaese and IdCodice go into IdFiscaleIVA only when PARTITAIVA is non-empty.
-                ' CodiceFiscale is added to the same node whenever it is non-null, even if it is
-                ' empty.
+                ' CodiceFiscale is added to IdentificativiFiscali whenever it is non-null, even if
+                ' it is empty.
                 If IsDBNull(RsTestata.Fields("PARTITAIVA").Value) = False Then
                     If Len(RsTestata.Fields("PARTITAIVA").Value) > 0 Then
                         Elemento1 = docXMLFatture.CreateElement("IdPaese")
@@ -297,10 +297,10 @@ Partial Module basCreaXMLFile
                 If IsDBNull(RsTestata.Fields("CODICEFISCALE").Value) = False Then
                     Elemento1 = docXMLFatture.CreateElement("CodiceFiscale")
                     Elemento1.InnerText = ControlloCaratteri(Trim(RsTestata.Fields("CODICEFISCALE").Value), False)
-                    NodoIdFiscaleIVACess.AppendChild(Elemento1)
+                    NodoIdentificativiFiscali.AppendChild(Elemento1)
                 End If
 
-                NodoIdentificativiFiscali.AppendChild(NodoIdFiscaleIVACess)
+                If NodoIdFiscaleIVACess.HasChildNodes Then NodoIdentificativiFiscali.PrependChild(NodoIdFiscaleIVACess)
                 ' AppendChild on a node that already has this parent moves it to the end.
                 ' IdentificativiFiscali is still the last child at this point, so the order does
                 ' not change.
