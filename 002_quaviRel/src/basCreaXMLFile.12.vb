@@ -6,9 +6,10 @@ Partial Module basCreaXMLFile
         ' RappresentanteFiscale and TerzoIntermediarioOSoggettoEmittente. The AZIENDE row of the
         ' current company fills IdTrasmittente and CessionarioCommittente. AppendChild adds at the
         ' end, so the order of the append calls is the order of the elements in the output.
+        Dim AppoggioRec As New ADODB.Recordset
+        Dim rspCessionario As New ADODB.Recordset
         Try
 
-            Dim AppoggioRec As New ADODB.Recordset
             NodoPadre = Nothing
             Dim NodoFatturaElettronicaHeader As Xml.XmlNode = basCostanti.docXMLFatture.CreateNode("element", "FatturaElettronicaHeader", "")
             Dim NodoFatturaElettronicaHeader_DatiTrasmissione As Xml.XmlNode = basCostanti.docXMLFatture.CreateNode("element", "DatiTrasmissione", "")
@@ -49,7 +50,6 @@ Partial Module basCreaXMLFile
             ' TerzoIntermediarioOSoggettoEmittente.
             Dim NodoFatturaElettronicaHeader_TerzoIntermediarioOSoggettoEmittent_DatiAnagrafici_CodiceFiscale As Xml.XmlNode = basCostanti.docXMLFatture.CreateNode("element", "IdFiscaleIVA", "")
             Dim NodoFatturaElettronicaHeader_TerzoIntermediarioOSoggettoEmittent_Anagrafica As Xml.XmlNode = basCostanti.docXMLFatture.CreateNode("element", "Anagrafica", "")
-            Dim rspCessionario As New ADODB.Recordset
             Dim rifamministrazione As String = ""
             Dim RifPEC As String = ""
             ' Set only by the seven-character destination-code test below.
@@ -123,9 +123,11 @@ Partial Module basCreaXMLFile
                 AppoggioRec = Nothing
 
                 ' RegimeFiscale comes from the AZIENDE row but is written into CedentePrestatore,
-                ' which is otherwise filled from T_Cessionario. It is read without a DBNull check,
-                ' so the column must hold a value. It stays empty when AZIENDE has no row.
-                RegimeFiscale = rspCessionario.Fields("regimefiscale").Value
+                ' which is otherwise filled from T_Cessionario. A null column leaves it empty. It
+                ' stays empty when AZIENDE has no row.
+                If Not IsDBNull(rspCessionario.Fields("regimefiscale").Value) Then
+                    RegimeFiscale = rspCessionario.Fields("regimefiscale").Value
+                End If
 
             End If
             rspCessionario.Close()
@@ -471,11 +473,10 @@ Partial Module basCreaXMLFile
 
                         Elemento1 = basCostanti.docXMLFatture.CreateElement("IdCodice")
                         Elemento1.InnerText = basCostanti.ControlloCaratteri(rspCessionario.Fields("PARTITAIVA").Value, False)
+                        NodoFatturaElettronicaHeader_CessionarioCommittente_DatiAnagrafici_IdFiscaleIva.AppendChild(Elemento1)
                     End If
 
                 End If
-
-                NodoFatturaElettronicaHeader_CessionarioCommittente_DatiAnagrafici_IdFiscaleIva.AppendChild(Elemento1)
 
                 ' Unlike CedentePrestatore, CodiceFiscale is written here whenever the column is
                 ' not null, even when it holds an empty string.
@@ -733,6 +734,9 @@ Partial Module basCreaXMLFile
             ' The exception is reported and not rethrown. The caller goes on with a header built
             ' only up to the failing step.
             basGestioneErrore.GestioneErroreNet(0, ex.Message, "CreaIntestazionetd20", False)
+        Finally
+            If AppoggioRec IsNot Nothing AndAlso AppoggioRec.State = ADODB.ObjectStateEnum.adStateOpen Then AppoggioRec.Close()
+            If rspCessionario IsNot Nothing AndAlso rspCessionario.State = ADODB.ObjectStateEnum.adStateOpen Then rspCessionario.Close()
         End Try
 
     End Sub
