@@ -12,6 +12,8 @@ Partial Module basCreaXMLFile
     ''' so the caller carries on with whatever part of the header was already appended.
     ''' </summary>
     Sub CreaIntestazione10(ByVal NrProgressivo As Long)
+        Dim Rst As ADODB.Recordset = Nothing
+        Dim rst1 As ADODB.Recordset = Nothing
         Try
             Dim NodoFE As XmlNode
             '
@@ -75,7 +77,8 @@ Partial Module basCreaXMLFile
             DatiAnagraficiIntermediario = docXMLFatture.CreateNode(XmlNodeType.Element, "DatiAnagrafici", "")
             IdFiscaleIVAIntermediario = docXMLFatture.CreateNode(XmlNodeType.Element, "IdFiscaleIVA", "")
             AnagraficaIntermediario = docXMLFatture.CreateNode(XmlNodeType.Element, "Anagrafica", "")
-            Dim Rst, rst1 As New ADODB.Recordset
+            Rst = New ADODB.Recordset
+            rst1 = New ADODB.Recordset
 
             ' The root element's index among the document's children moves up by one when
             ' FoglioStile is set, because an extra node then comes before the root. Changing how
@@ -154,14 +157,11 @@ Partial Module basCreaXMLFile
                 IdFiscaleIVACP.AppendChild(Elemento1)
 
                 Elemento1 = docXMLFatture.CreateElement("IdCodice")
-                ' The fallback to CODICEFISCALE runs only when PARTITAIVA is an empty string. A
-                ' null PARTITAIVA leaves IdCodice empty without trying the fiscal code.
-                If Not IsDBNull(Rst.Fields("PARTITAIVA").Value) Then
-                    If Len(Rst.Fields("PARTITAIVA").Value) > 0 Then
-                        Elemento1.InnerText = Rst.Fields("PARTITAIVA").Value
-                    Else
-                        If Not IsDBNull(Rst.Fields("CODICEFISCALE").Value) Then Elemento1.InnerText = Rst.Fields("CODICEFISCALE").Value
-                    End If
+                ' The fallback to CODICEFISCALE runs when PARTITAIVA is null or an empty string.
+                If Not IsDBNull(Rst.Fields("PARTITAIVA").Value) AndAlso Len(Rst.Fields("PARTITAIVA").Value) > 0 Then
+                    Elemento1.InnerText = Rst.Fields("PARTITAIVA").Value
+                Else
+                    If Not IsDBNull(Rst.Fields("CODICEFISCALE").Value) Then Elemento1.InnerText = Rst.Fields("CODICEFISCALE").Value
                 End If
                 IdFiscaleIVACP.AppendChild(Elemento1)
 
@@ -340,9 +340,9 @@ Partial Module basCreaXMLFile
                 If Not IsDBNull(Rst.Fields("RIFERIMENTOAMMINISTRAZIONE").Value) Then RiferimentoAmministrazione.InnerText = Rst.Fields("RIFERIMENTOAMMINISTRAZIONE").Value
 
                 ' RAPPRESENTANTE FISCALE
-                NodoFE.AppendChild(RappresentanteFiscale)
+                If (Not IsDBNull(Rst.Fields("PARTITAIVARF").Value) AndAlso Len(Rst.Fields("PARTITAIVARF").Value) > 0) OrElse (Not IsDBNull(Rst.Fields("CODICEFISCALERF").Value) AndAlso Len(Rst.Fields("CODICEFISCALERF").Value) > 0) Then NodoFE.AppendChild(RappresentanteFiscale)
                 ' The tax representative block comes from the RF columns of the same AZIENDE row.
-                ' It is appended whenever that row exists, whether or not those columns hold data.
+                ' It is appended only when PARTITAIVARF or CODICEFISCALERF holds text.
                 RappresentanteFiscale.AppendChild(DatiAnagraficiRappresentante)
                 DatiAnagraficiRappresentante.AppendChild(IdFiscaleIVARappresentante)
 
@@ -350,7 +350,7 @@ Partial Module basCreaXMLFile
                 If Not IsDBNull(Rst.Fields("NAZIONERF").Value) Then Elemento1.InnerText = Rst.Fields("NAZIONERF").Value
                 IdFiscaleIVARappresentante.AppendChild(Elemento1)
 
-                ' Same rule as for the seller: CODICEFISCALERF is used only when PARTITAIVARF is
+                ' Unlike the seller, CODICEFISCALERF is used only when PARTITAIVARF is
                 ' an empty string, not when it is null.
                 Elemento1 = docXMLFatture.CreateElement("IdCodice")
                 If Not IsDBNull(Rst.Fields("PARTITAIVARF").Value) Then
@@ -403,14 +403,14 @@ Partial Module basCreaXMLFile
             If Not Rst.EOF Then
                 NodoFE.AppendChild(CessionarioCommittente)
                 CessionarioCommittente.AppendChild(DatiAnagraficiCessionario)
-                DatiAnagraficiCessionario.AppendChild(IdFiscaleIVACessionario)
 
 
                 ' The buyer's IdPaese and IdCodice are written only when PARTITAIVA holds text.
-                ' Otherwise IdFiscaleIVA stays an empty element, and no fiscal code is used in its
+                ' Otherwise IdFiscaleIVA is left out, and no fiscal code is used in its
                 ' place.
                 If Not IsDBNull(Rst.Fields("PARTITAIVA").Value) Then
                     If Len(Rst.Fields("PARTITAIVA").Value) > 0 Then
+                        DatiAnagraficiCessionario.AppendChild(IdFiscaleIVACessionario)
                         Elemento1 = docXMLFatture.CreateElement("IdPaese")
                         If Not IsDBNull(Rst.Fields("NAZIONE").Value) Then Elemento1.InnerText = Rst.Fields("NAZIONE").Value
                         IdFiscaleIVACessionario.AppendChild(Elemento1)
@@ -540,8 +540,9 @@ Partial Module basCreaXMLFile
             '
 
         Catch ex As Exception
-            ' Only the message text is passed on. The recordsets opened above are not closed on
-            ' this path.
+            ' Any recordset still open is closed, then only the message text is passed on.
+            If rst1 IsNot Nothing AndAlso rst1.State = ADODB.ObjectStateEnum.adStateOpen Then rst1.Close()
+            If Rst IsNot Nothing AndAlso Rst.State = ADODB.ObjectStateEnum.adStateOpen Then Rst.Close()
             GestioneErroreNet(0, ex.Message, "CreaIntestazione", False)
         End Try
     End Sub
