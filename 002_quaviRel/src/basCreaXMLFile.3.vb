@@ -6,12 +6,12 @@ Partial Module basCreaXMLFile
     ''' the header, then each related table in turn, through the module connection Base.
     ''' </summary>
     Public Sub CreaCorpo10(Nrprogressivo As Long)
+        ' As New with several names gives each variable its own Recordset. RsBeni and Rsddt
+        ' are then replaced with a fresh instance before every query and closed after it.
+        Dim rs, RsBeni, Rsddt As New Recordset
         Try
             Dim Nodo1, NodoDatiGenerali, NodoDatiGeneraliDocumento, NodoDatiRitenuta, NodoDatiBollo, NodoDatiCassa, NodoDatiOrdineAcq, NodoDatiContratto, NodoDatiConvenzione, NodoDatiRicezione, NodoDatiFattureCollegate, NodoDatiSAL, NodoDatiDDT, NodoDatiVettori, NodoAnagraficiVettore, NodoIndirizzoResa, NodoFatturaPrincipale, NodoDatiBeni As Xml.XmlNode
             Dim NodoDettaglioLinee, NodoCodice, NodoScontoMagg, NodolineeAccessorie, NodoIndirizzoVett, NodoDettaglioPag, NodoIdFiscale, NodoAnagrafica, NodoDatiPagamento, NodoAllegati As Xml.XmlNode
-            ' As New with several names gives each variable its own Recordset. RsBeni and Rsddt
-            ' are then replaced with a fresh instance before every query and closed after it.
-            Dim rs, RsBeni, Rsddt As New Recordset
             Dim pp As String = ""
             ' Single quotes are doubled so the company code can sit inside the quoted SQL literals
             ' below. The same escaped value is reused in every child query of the batch.
@@ -81,11 +81,10 @@ Partial Module basCreaXMLFile
                 RsBeni = New Recordset
                 RsBeni.Open("SELECT * FROM R_CASSA_PREVIDENZIALE WHERE NTESTATA=" & rs.Fields("NTESTATA").Value & " AND CODICEAZ='" & CodAziendaSql & "'", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
                 Do While Not RsBeni.EOF
-                    ' DatiCassaPrevidenziale is created once per header but appended inside this
-                    ' loop. Re-appending a node that already has this parent moves it to the end
-                    ' rather than adding a copy, so several R_CASSA_PREVIDENZIALE rows all write
-                    ' their fields, in sequence, into one element. With zero rows the node is
-                    ' never attached, and no DatiCassaPrevidenziale appears for this invoice.
+                    ' A new DatiCassaPrevidenziale is created and appended for each
+                    ' R_CASSA_PREVIDENZIALE row. With zero rows none is attached, and no
+                    ' DatiCassaPrevidenziale appears for this invoice.
+                    NodoDatiCassa = docXMLFatture.CreateNode("element", "DatiCassaPrevidenziale", "")
                     NodoDatiGeneraliDocumento.AppendChild(NodoDatiCassa)
                     Elemento1 = docXMLFatture.CreateElement("TipoCassa")
                     If Not IsDBNull(RsBeni.Fields("TIPOCASSA").Value) Then Elemento1.InnerText = RsBeni.Fields("TIPOCASSA").Value
@@ -124,7 +123,7 @@ Partial Module basCreaXMLFile
                 RsBeni = New Recordset
                 RsBeni.Open("SELECT * FROM R_SCONTI WHERE NTESTATA=" & rs.Fields("NTESTATA").Value & " AND CODICEAZ='" & CodAziendaSql & "'", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
                 Do While Not RsBeni.EOF
-                    ' Unlike the pension fund block, a new ScontoMaggiorazione is created for
+                    ' As in the pension fund block, a new ScontoMaggiorazione is created for
                     ' every R_SCONTI row. With no rows, none is written.
                     NodoScontoMagg = docXMLFatture.CreateNode("element", "ScontoMaggiorazione", "")
                     NodoDatiGeneraliDocumento.AppendChild(NodoScontoMagg)
@@ -845,13 +844,16 @@ Partial Module basCreaXMLFile
 
                 rs.MoveNext()
             Loop
-            ' rs is closed only when the loop completes without an error.
+            ' rs is closed here when the loop completes without an error, else in the Catch block.
             rs.Close()
         Catch ex As Exception
             ' Any exception ends the whole batch at the failing field. Bodies already appended to
             ' NodoPadre stay in the document, and the partial body being built stays as well.
             ' Nothing is rethrown here, so the caller learns of the failure only through
-            ' GestioneErroreNet. The open recordsets are not closed on this path.
+            ' GestioneErroreNet. The open recordsets are closed on this path.
+            If rs IsNot Nothing AndAlso rs.State <> ObjectStateEnum.adStateClosed Then rs.Close()
+            If RsBeni IsNot Nothing AndAlso RsBeni.State <> ObjectStateEnum.adStateClosed Then RsBeni.Close()
+            If Rsddt IsNot Nothing AndAlso Rsddt.State <> ObjectStateEnum.adStateClosed Then Rsddt.Close()
             GestioneErroreNet(0, ex.Message, "CreaCorpo", False)
         End Try
     End Sub
