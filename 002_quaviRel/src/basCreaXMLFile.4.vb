@@ -15,6 +15,8 @@ Partial Module basCreaXMLFile
     ''' also written out as ProgressivoInvio.
     ''' </summary>
     Public Sub CreaIntestazione11(ByVal NrProgressivo As Long)
+        Dim RsAziende As ADODB.Recordset = Nothing
+        Dim rsCes As ADODB.Recordset = Nothing
         Try
             Dim NodoTrasmissione As XmlNode
             Dim NodoDatiTrasmissione As XmlNode
@@ -74,8 +76,8 @@ Partial Module basCreaXMLFile
             NodoIdFiscaleTIOSE = docXMLFatture.CreateNode("element", "IdFiscaleIVA", "")
             NodoAnaTIOSE2 = docXMLFatture.CreateNode("element", "Anagrafica", "")
 
-            Dim RsAziende As New ADODB.Recordset
-            Dim rsCes As New ADODB.Recordset
+            RsAziende = New ADODB.Recordset
+            rsCes = New ADODB.Recordset
             Dim RifAzi As String = ""
 
             ' The parent index shifts by one with FoglioStile: when it is set, the target node
@@ -503,6 +505,8 @@ Partial Module basCreaXMLFile
             ' "CreaIntestazione", and the sub then returns normally. Nodes appended before the
             ' failure stay in docXMLFatture.
             GestioneErroreNet(0, ex.Message, "CreaIntestazione", False)
+            If rsCes IsNot Nothing AndAlso rsCes.State <> ADODB.ObjectStateEnum.adStateClosed Then rsCes.Close()
+            If RsAziende IsNot Nothing AndAlso RsAziende.State <> ADODB.ObjectStateEnum.adStateClosed Then RsAziende.Close()
         End Try
     End Sub
 
