@@ -9,6 +9,10 @@ Partial Module basCreaXMLFile
     ''' the element order of each body.
     ''' </summary>
     Public Sub CreaCorpo11(ByVal Nrprogressivo As Long)
+        ' rsV and rsV1 are reused for every lookup. Only rsF stays open across the whole loop.
+        Dim rsV As New ADODB.Recordset
+        Dim rsF As New ADODB.Recordset
+        Dim rsV1 As New ADODB.Recordset
         Try
             Dim XMLDatiGenerali As Xml.XmlNode
             Dim XMLDatiGeneraliDocumento As Xml.XmlNode
@@ -35,10 +39,6 @@ Partial Module basCreaXMLFile
             Dim XMLAllegati As Xml.XmlNode
             Dim XMLFatturaPrincipale As Xml.XmlNode
             Dim XMLAltriDatiGestionaliCorpo As Xml.XmlNode
-            ' rsV and rsV1 are reused for every lookup. Only rsF stays open across the whole loop.
-            Dim rsV As New ADODB.Recordset
-            Dim rsF As New ADODB.Recordset
-            Dim rsV1 As New ADODB.Recordset
             Dim EstensioneAllegato As String = ""
             ' Single quotes are doubled so the company code can sit inside the quoted SQL literals
             ' below; a code AB'C becomes AB''C. Nrprogressivo, NTESTATA, IDDDT and NRIGO are
@@ -722,6 +722,9 @@ Partial Module basCreaXMLFile
             ' rethrown. Callers get a normal return, and docXMLFatture keeps every body and
             ' element appended before the failure.
             basGestioneErrore.GestioneErroreNet(0, ex.Message, "CreaCorpo", False)
+            If rsV1 IsNot Nothing AndAlso rsV1.State = ObjectStateEnum.adStateOpen Then rsV1.Close()
+            If rsV IsNot Nothing AndAlso rsV.State = ObjectStateEnum.adStateOpen Then rsV.Close()
+            If rsF IsNot Nothing AndAlso rsF.State = ObjectStateEnum.adStateOpen Then rsF.Close()
         End Try
     End Sub
 
