@@ -11,9 +11,10 @@ Partial Module basCreaXMLFile
     ''' not rethrown, so the caller keeps whatever part of the header was already appended.
     ''' </summary>
     Public Sub CreaIntestazione12(NrProgressivo As Long)
+        Dim rLetto As New ADODB.Recordset
+        Dim rLetto1 As ADODB.Recordset = Nothing
         Try
 
-            Dim rLetto As New ADODB.Recordset
 
             Dim NodeIntest As Xml.XmlNode
             Dim NodeDatiTr As Xml.XmlNode
@@ -49,7 +50,6 @@ Partial Module basCreaXMLFile
             Dim NodeAnagTI As Xml.XmlNode
 
 
-            Dim rLetto1 As ADODB.Recordset
             Dim RifAmmin As String
             Dim PECDestin As String
             Dim FPR12 As Boolean
@@ -847,6 +847,11 @@ Partial Module basCreaXMLFile
             rLetto1 = Nothing
 
         Catch ex As Exception
+            Try
+                If Not rLetto Is Nothing AndAlso rLetto.State <> ObjectStateEnum.adStateClosed Then rLetto.Close()
+                If Not rLetto1 Is Nothing AndAlso rLetto1.State <> ObjectStateEnum.adStateClosed Then rLetto1.Close()
+            Catch
+            End Try
             ' The message is logged under the name CreaIntestazione, not CreaIntestazione12.
             GestioneErroreNet(0, ex.Message, "CreaIntestazione", False)
         End Try
