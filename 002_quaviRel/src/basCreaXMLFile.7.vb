@@ -307,7 +307,7 @@ Partial Module basCreaXMLFile
                 ' sezione 1.8.1.1 IdentificativiFiscali
                 NodoCessionarioCommittente.AppendChild(NodoIdentificativiFiscali)
                 ' IdPaese and IdCodice are emitted only when PARTITAIVA has text. With no VAT
-                ' number, IdFiscaleIVA holds at most CodiceFiscale.
+                ' number, IdFiscaleIVA stays empty and is not attached.
                 If Not IsDBNull(Recordset.Fields("PARTITAIVA").Value) Then
                     If Len(Recordset.Fields("PARTITAIVA").Value) > 0 Then
                         Elemento1 = docXMLFatture.CreateElement("IdPaese")
@@ -318,16 +318,16 @@ Partial Module basCreaXMLFile
                         NodoIdentificativiFiscaliIdFiscaleIVA.AppendChild(Elemento1)
                     End If
                 End If
+                ' IdFiscaleIVA is attached only after its children are added, and only when it
+                ' has children. It comes before CodiceFiscale.
+                If NodoIdentificativiFiscaliIdFiscaleIVA.HasChildNodes Then NodoIdentificativiFiscali.AppendChild(NodoIdentificativiFiscaliIdFiscaleIVA)
                 ' CodiceFiscale is emitted whenever the field is non-null, even when it is an
                 ' empty string.
                 If Not IsDBNull(Recordset.Fields("CODICEFISCALE").Value) Then
                     Elemento1 = docXMLFatture.CreateElement("CodiceFiscale")
                     Elemento1.InnerText = ControlloCaratteri(VB.Trim(Recordset.Fields("CODICEFISCALE").Value))
-                    NodoIdentificativiFiscaliIdFiscaleIVA.AppendChild(Elemento1)
+                    NodoIdentificativiFiscali.AppendChild(Elemento1)
                 End If
-                ' IdFiscaleIVA is attached only after its children are added, and it is always
-                ' attached, even when it has no children.
-                NodoIdentificativiFiscali.AppendChild(NodoIdentificativiFiscaliIdFiscaleIVA)
                 ' NodoIdentificativiFiscali is already a child. Appending it again moves it to the
                 ' end, but as the only child its position does not change.
                 NodoCessionarioCommittente.AppendChild(NodoIdentificativiFiscali)
