@@ -8,12 +8,13 @@ Partial Module basCreaXMLFile
 ''' appear, because AppendChild order is the element order in the output.
 ''' </summary>
 Sub CreaCorpo12(ByVal Nrprogressivo As Long)
+    ' rX and rT are reused by every section, and each section opens and closes its own query
+    ' before the next one starts.
+    Dim rX As New Recordset
+    Dim rT As New Recordset
+    Dim Rs As Recordset = Nothing
     Try
         Dim AppoggioNodo As Xml.XmlNode
-        ' rX and rT are reused by every section, and each section opens and closes its own query
-        ' before the next one starts.
-        Dim rX As New Recordset
-        Dim rT As New Recordset
 
         Dim NODOPRINCIPALE As Xml.XmlNode
 
@@ -57,7 +58,6 @@ Sub CreaCorpo12(ByVal Nrprogressivo As Long)
         Dim ConBollovirtuale As Boolean
         Dim BloccoPrezzoTotale As Boolean
 
-        Dim Rs As Recordset
         Rs = New Recordset
         ConBollovirtuale = False
         ' Read once before the loop because the stamp description belongs to the company, not to
@@ -900,9 +900,10 @@ Sub CreaCorpo12(ByVal Nrprogressivo As Long)
                 If Not IsDBNull(Rs.Fields("NumeroFR").Value) Then
                     If Len(Rs.Fields("NumeroFR").Value) > 0 Then
                         RepartoDatiAdFattRett = docXMLFatture.CreateElement("DatiFatturaRettificata")
+                        AppoggioNodo.AppendChild(RepartoDatiAdFattRett)
 
                         Elemento1 = docXMLFatture.CreateElement("NumeroFR")
-                        If Not IsDBNull(Rs.Fields("NumeroFR").Value) Then Elemento1.InnerText = FormattaData(Rs.Fields("NumeroFR").Value, False)
+                        If Not IsDBNull(Rs.Fields("NumeroFR").Value) Then Elemento1.InnerText = ControlloCaratteri(Rs.Fields("NumeroFR").Value, False)
                         RepartoDatiAdFattRett.AppendChild(Elemento1)
 
 
@@ -911,7 +912,7 @@ Sub CreaCorpo12(ByVal Nrprogressivo As Long)
                         RepartoDatiAdFattRett.AppendChild(Elemento1)
 
                         Elemento1 = docXMLFatture.CreateElement("ElementiRettificati")
-                        If Not IsDBNull(Rs.Fields("ElementiRettificati").Value) Then Elemento1.InnerText = FormattaData(Rs.Fields("ElementiRettificati").Value, False)
+                        If Not IsDBNull(Rs.Fields("ElementiRettificati").Value) Then Elemento1.InnerText = ControlloCaratteri(Rs.Fields("ElementiRettificati").Value, False)
                         RepartoDatiAdFattRett.AppendChild(Elemento1)
                     End If
                 End If
@@ -958,7 +959,7 @@ Sub CreaCorpo12(ByVal Nrprogressivo As Long)
                     DatiIVA.AppendChild(Elemento1)
 
                     Elemento1 = docXMLFatture.CreateElement("Aliquota")
-                    If Not IsDBNull(rT.Fields("Imposta").Value) Then Elemento1.InnerText = FormattaNr(rT.Fields("ALIQUOTAIVA").Value, False)
+                    If Not IsDBNull(rT.Fields("ALIQUOTAIVA").Value) Then Elemento1.InnerText = FormattaNr(rT.Fields("ALIQUOTAIVA").Value, False)
                     ' Aliquota is blanked when the rate formats to zero while Imposta is a
                     ' positive number. Rate 0 with Imposta 22.00 gives an empty Aliquota, and rate
                     ' 0 with Imposta 0 keeps the zero rate. A non-numeric formatted rate is left
@@ -1481,6 +1482,10 @@ Sub CreaCorpo12(ByVal Nrprogressivo As Long)
         ' Any failure stops the whole run. Bodies already appended stay under NodoPadre, later
         ' documents are not built, and the message is reported under the name "CreaCorpo".
         GestioneErroreNet(0, ex.Message, "CreaCorpo", False)
+    Finally
+        If rT IsNot Nothing AndAlso (rT.State And ObjectStateEnum.adStateOpen) <> 0 Then rT.Close()
+        If rX IsNot Nothing AndAlso (rX.State And ObjectStateEnum.adStateOpen) <> 0 Then rX.Close()
+        If Rs IsNot Nothing AndAlso (Rs.State And ObjectStateEnum.adStateOpen) <> 0 Then Rs.Close()
     End Try
 
 End Sub
