@@ -647,13 +647,13 @@ Partial Module basCreaXMLFile
                             Nodo15 = docXMLFatture.CreateElement("DatiFatturaRettificata")
                             Nodo1.AppendChild(Nodo15)
                             Elemento1 = docXMLFatture.CreateElement("NumeroFR")
-                            If IsDBNull(rst1.Fields("NumeroFR").Value) = False Then Elemento1.InnerText = FormattaData(rst1.Fields("NumeroFR").Value)
+                            If IsDBNull(rst1.Fields("NumeroFR").Value) = False Then Elemento1.InnerText = ControlloCaratteri(rst1.Fields("NumeroFR").Value)
                             Nodo15.AppendChild(Elemento1)
                             Elemento1 = docXMLFatture.CreateElement("DataFR")
                             If IsDBNull(rst1.Fields("DataFR").Value) = False Then Elemento1.InnerText = FormattaData(rst1.Fields("DataFR").Value)
                             Nodo15.AppendChild(Elemento1)
                             Elemento1 = docXMLFatture.CreateElement("ElementiRettificati")
-                            If IsDBNull(rst1.Fields("ElementiRettificati").Value) = False Then Elemento1.InnerText = FormattaData(rst1.Fields("ElementiRettificati").Value)
+                            If IsDBNull(rst1.Fields("ElementiRettificati").Value) = False Then Elemento1.InnerText = ControlloCaratteri(rst1.Fields("ElementiRettificati").Value)
                             Nodo15.AppendChild(Elemento1)
                         End If
                     End If
@@ -697,7 +697,7 @@ Partial Module basCreaXMLFile
                         If IsDBNull(rst2.Fields("Imposta").Value) = False Then Elemento1.InnerText = FormattaNr(rst2.Fields("Imposta").Value)
                         Nodo6.AppendChild(Elemento1)
                         Elemento1 = docXMLFatture.CreateElement("Aliquota")
-                        If IsDBNull(rst2.Fields("Imposta").Value) = False Then Elemento1.InnerText = FormattaNr(rst2.Fields("ALIQUOTAIVA").Value)
+                        If IsDBNull(rst2.Fields("ALIQUOTAIVA").Value) = False Then Elemento1.InnerText = FormattaNr(rst2.Fields("ALIQUOTAIVA").Value)
                         ' Aliquota is blanked only when the formatted rate is numeric and zero and
                         ' Imposta is numeric and greater than zero. A rate of 0 with an Imposta of
                         ' 12.50 gives an empty Aliquota, leaving Imposta as the only filled child
