@@ -14,8 +14,11 @@ Module basOrdinariaPA
          Dim fattura As FatturaElettronicaType
          ' Every function here opens and deserializes the whole file on its own, so reading
          ' several parts means parsing the file several times.
-         fattura = xx.Deserialize(sr)
-         sr.Close()
+         Try
+            fattura = xx.Deserialize(sr)
+         Finally
+            sr.Close()
+         End Try
          ' Only the presence of the element is tested; its content is not checked.
          If Not fattura.Signature Is Nothing Then
             bolFirma = True
@@ -43,8 +46,11 @@ Module basOrdinariaPA
          Dim sr As New System.IO.StreamReader(NomeFileXml)
          Dim xx As New System.Xml.Serialization.XmlSerializer(GetType(FatturaElettronicaType))
          Dim fattura As FatturaElettronicaType
-         fattura = xx.Deserialize(sr)
-         sr.Close()
+         Try
+            fattura = xx.Deserialize(sr)
+         Finally
+            sr.Close()
+         End Try
          Cessionario = fattura.FatturaElettronicaHeader.CessionarioCommittente
 
       Catch ex As Exception
@@ -65,8 +71,11 @@ Module basOrdinariaPA
          Dim sr As New System.IO.StreamReader(NomeFileXml)
          Dim xx As New System.Xml.Serialization.XmlSerializer(GetType(FatturaElettronicaType))
          Dim fattura As FatturaElettronicaType
-         fattura = xx.Deserialize(sr)
-         sr.Close()
+         Try
+            fattura = xx.Deserialize(sr)
+         Finally
+            sr.Close()
+         End Try
          Cedente = fattura.FatturaElettronicaHeader.CedentePrestatore
 
       Catch ex As Exception
@@ -88,8 +97,11 @@ Module basOrdinariaPA
          Dim sr As New System.IO.StreamReader(NomeFileXml)
          Dim xx As New System.Xml.Serialization.XmlSerializer(GetType(FatturaElettronicaType))
          Dim fattura As FatturaElettronicaType
-         fattura = xx.Deserialize(sr)
-         sr.Close()
+         Try
+            fattura = xx.Deserialize(sr)
+         Finally
+            sr.Close()
+         End Try
          ' Only the first body is read; transport documents in any later bodies of a multi-invoice
          ' file are not returned.
          DDT = fattura.FatturaElettronicaBody(0).DatiGenerali.DatiDDT
@@ -116,8 +128,11 @@ Module basOrdinariaPA
          Dim sr As New System.IO.StreamReader(NomeFileXml)
          Dim xx As New System.Xml.Serialization.XmlSerializer(GetType(FatturaElettronicaType))
          Dim fattura As FatturaElettronicaType
-         fattura = xx.Deserialize(sr)
-         sr.Close()
+         Try
+            fattura = xx.Deserialize(sr)
+         Finally
+            sr.Close()
+         End Try
          Cedente = fattura.FatturaElettronicaHeader.CedentePrestatore
          ' Only IdCodice is returned, without IdPaese.
          strPartita = Cedente.DatiAnagrafici.IdFiscaleIVA.IdCodice
@@ -140,8 +155,11 @@ Module basOrdinariaPA
          Dim sr As New System.IO.StreamReader(NomeFileXml)
          Dim xx As New System.Xml.Serialization.XmlSerializer(GetType(FatturaElettronicaType))
          Dim fattura As FatturaElettronicaType
-         fattura = xx.Deserialize(sr)
-         sr.Close()
+         Try
+            fattura = xx.Deserialize(sr)
+         Finally
+            sr.Close()
+         End Try
          ' ProgressivoInvio is returned as text; "" on error.
          strSDI = fattura.FatturaElettronicaHeader.DatiTrasmissione.ProgressivoInvio.ToString()
 
@@ -165,8 +183,11 @@ Module basOrdinariaPA
          Dim sr As New System.IO.StreamReader(NomeFileXml)
          Dim xx As New System.Xml.Serialization.XmlSerializer(GetType(FatturaElettronicaType))
          Dim fattura As FatturaElettronicaType
-         fattura = xx.Deserialize(sr)
-         sr.Close()
+         Try
+            fattura = xx.Deserialize(sr)
+         Finally
+            sr.Close()
+         End Try
          RappresentanteFisc = fattura.FatturaElettronicaHeader.RappresentanteFiscale
 
       Catch ex As Exception
@@ -191,8 +212,11 @@ Module basOrdinariaPA
          Dim sr As New System.IO.StreamReader(NomeFileXml)
          Dim xx As New System.Xml.Serialization.XmlSerializer(GetType(FatturaElettronicaType))
          Dim fattura As FatturaElettronicaType
-         fattura = xx.Deserialize(sr)
-         sr.Close()
+         Try
+            fattura = xx.Deserialize(sr)
+         Finally
+            sr.Close()
+         End Try
          TerzoIntermediarioSoggettoEmittente = fattura.FatturaElettronicaHeader.TerzoIntermediarioOSoggettoEmittente
 
       Catch ex As Exception
