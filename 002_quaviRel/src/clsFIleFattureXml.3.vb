@@ -439,15 +439,15 @@ Partial Public Class clsFIleFattureXml
                     rsTemp.Close()
                     rsTemp = Nothing
                     rsTemp = New ADODB.Recordset
-                    ' The counter row is keyed by the transmitter code and set to 0, whether it
-                    ' already existed or was just added.
+                    ' The counter row is keyed by the transmitter code. It is added with 0 when
+                    ' missing; an existing row keeps its counter.
                     rsTemp.Open("SELECT * FROM PROGRESSIVOINVIO WHERE CODICEFISCALE='" & Replace(idcodi, "'", "''") & "'", Base, 1, 3)
                     If rsTemp.EOF = True Then
                         rsTemp.AddNew()
                         rsTemp.Fields("CODICEFISCALE").Value = idcodi
+                        rsTemp.Fields("NRPROGRESSIVOINVIO").Value = 0
+                        rsTemp.Update()
                     End If
-                    rsTemp.Fields("NRPROGRESSIVOINVIO").Value = 0
-                    rsTemp.Update()
                     rsTemp.Close()
                     rsTemp = Nothing
                 End If
@@ -486,6 +486,7 @@ Partial Public Class clsFIleFattureXml
                             frmper3.TopMost = True
                             frmper3.ShowDialog()
                             rr = frmper3.RestituisciRisposta
+                            frmper3.Dispose()
                         Else
                             rr = 1
                         End If
@@ -652,7 +653,7 @@ avanti:
 
 
                 rsTemp = New ADODB.Recordset
-                rsTemp.Open("SELECT TOP 1 R_DATIRIEPILOGO.DETRAIBILE FROM R_DATIRIEPILOGO INNER JOIN T_Cessionario ON (R_DATIRIEPILOGO.CODICEAZ = T_Cessionario.CODICEAZ) AND (R_DATIRIEPILOGO.NTESTATA = T_Cessionario.NTESTATA) WHERE T_Cessionario.CODICEFISCALE='" & Replace(CodiceFiscale, "'", "''") & "' AND T_Cessionario.PARTITAIVA='" & Replace(pivaCedente, "'", "''") & "' AND T_Cessionario.CodiceAz='" & CodAnaAzienda & "' ORDER BY T_Cessionario.NTESTATA DESC", Base, 1, 1)
+                rsTemp.Open("SELECT TOP 1 R_DATIRIEPILOGO.DETRAIBILE FROM R_DATIRIEPILOGO INNER JOIN T_Cessionario ON (R_DATIRIEPILOGO.CODICEAZ = T_Cessionario.CODICEAZ) AND (R_DATIRIEPILOGO.NTESTATA = T_Cessionario.NTESTATA) WHERE T_Cessionario.CODICEFISCALE='" & Replace(crr, "'", "''") & "' AND T_Cessionario.PARTITAIVA='" & Replace(piva, "'", "''") & "' AND T_Cessionario.CodiceAz='" & CodAnaAzienda & "' ORDER BY T_Cessionario.NTESTATA DESC", Base, 1, 1)
                 If rsTemp.EOF = False Then
 
                     If IsDBNull(rsTemp.Fields("DETRAIBILE").Value) = False Then
@@ -1250,7 +1251,7 @@ avanti:
             If dt1.Rows.Count > 0 Then
                 ' At most six phases are stored, in RIFERIMENTOFASE1 to RIFERIMENTOFASE6; rows
                 ' after the sixth are ignored.
-                For i = 1 To 6
+                For i = 1 To Math.Min(6, dt1.Rows.Count)
                     rw1 = dt1.Rows(i - 1)
 
                     rsTemp.Fields("RIFERIMENTOFASE" & i.ToString).Value = rw1("RiferimentoFase")
@@ -1377,9 +1378,9 @@ avanti:
                 CONTROLLOSTRINGENULLE(rsTemp)
                 rsTemp.Update()
             Next
-            rsTemp.Close()
-            rsTemp = Nothing
         End If
+        rsTemp.Close()
+        rsTemp = Nothing
 
 
         rsTemp = New ADODB.Recordset
@@ -1926,15 +1927,15 @@ avanti:
                     dt = Dset.Tables("DatiIVA")
                     For i = 0 To dt.Rows.Count - 1
                         rw2 = dt.Rows(i)
-                        Dim imponibile As Int64 = 0
+                        Dim imponibile As Decimal = 0
                         dt1 = Dset.Tables("DatiBeniServizi")
                         rw1 = dt1.Rows(i)
 
                         ' Importo is taken as VAT-inclusive: taxable = Importo / ((Aliquota + 100)
-                        ' / 100), held in an Int64 and so rounded to a whole number. 122 at 22
-                        ' gives 100; 50 at 22 gives 40.98, stored as 41. Rows whose result is 0 or
+                        ' / 100), rounded to cents. 122 at 22
+                        ' gives 100; 50 at 22 gives 40.98. Rows whose result is 0 or
                         ' less are not written.
-                        imponibile = (CDec(rw1("Importo")) / ((CDec(rw2("Aliquota")) + 100) / 100))
+                        imponibile = Math.Round(CDec(rw1("Importo")) / ((CDec(rw2("Aliquota")) + 100) / 100), 2)
                         If imponibile > 0 Then
                             rsTemp.AddNew()
                             rsTemp.Fields("NTESTATA").Value = NRTESTATA
