@@ -274,8 +274,11 @@ Partial Public Class clsFIleFattureXml
                         ' Later files are not processed and no log is written.
                         success = zip.UnlockComponent("YOUR_CHILKAT_UNLOCK_CODE")
                         If success <> True Then
-                            MsgBox(zip.LastErrorText, MsgBoxStyle.Information, "Controllo:")
+                            If SilenteAPI = False Then MsgBox(zip.LastErrorText, MsgBoxStyle.Information, "Controllo:")
                             frmA.Close()
+                            frmA.Dispose()
+                            frm.Close()
+                            frm.Dispose()
                             Exit Sub
                         End If
 
@@ -284,6 +287,9 @@ Partial Public Class clsFIleFattureXml
                         If success <> True Then
                             If SilenteAPI = False Then MsgBox(zip.LastErrorText, MsgBoxStyle.Critical, "Controllo:")
                             frmA.Close()
+                            frmA.Dispose()
+                            frm.Close()
+                            frm.Dispose()
                             Exit Sub
                         End If
 
@@ -293,10 +299,15 @@ Partial Public Class clsFIleFattureXml
                         ' Unzip returns -1 on failure, otherwise the number of entries extracted.
                         If unzipCount = -1 Then
                             If SilenteAPI = False Then MsgBox(zip.LastErrorText, MsgBoxStyle.Information, "Controllo:")
+                            zip.CloseZip()
                             frmA.Close()
+                            frmA.Dispose()
+                            frm.Close()
+                            frm.Dispose()
                             Exit Sub
                         End If
 
+                        zip.CloseZip()
                         FileList = System.IO.Directory.GetFiles(DirectoryDestination)
 
                         frmA.Pbar.Maximum = FileList.Count + 2
