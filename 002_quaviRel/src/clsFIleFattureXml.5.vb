@@ -368,6 +368,7 @@ Partial Public Class clsFIleFattureXml
                                 FrmMess.ShowDialog()
 
                                 Risp = FrmMess.RestituisciRisposta()
+                                FrmMess.Dispose()
 
                             Else
                                 Risp = 1
@@ -1785,27 +1786,27 @@ Partial Public Class clsFIleFattureXml
                 dtrFile = dtbFile.Rows(num)
 
                 OLdt4.AddNew()
-                ' Path separators are removed so the name stays inside CartellaAllegati.
                 nomeallegato = dtrFile("NomeAttachment")
+                ' The extension is added from FormatoAttachment only when the name has none. This
+                ' happens before the collision check.
+                If System.IO.Path.GetExtension(nomeallegato) = "" Then
+                    nomeallegato = nomeallegato & "." & dtrFile("FormatoAttachment")
+                End If
+                ' Path separators are removed so the name stays inside CartellaAllegati.
                 nomeallegato = Replace(nomeallegato, "/", "")
                 nomeallegato = Replace(nomeallegato, "\", "")
+                Dim nomebase As String = nomeallegato
                 If System.IO.File.Exists(CartellaAllegati & "\" & nomeallegato) Then
                     ' If the name is taken, "Copia di n " is prefixed until a free name is found.
                     ' Example: with "fattura.pdf" and "Copia di 1 fattura.pdf" present, the result
                     ' is "Copia di 2 fattura.pdf".
                     Do While System.IO.File.Exists(CartellaAllegati & "\" & nomeallegato) = True
                         contatore1 = contatore1 + 1
-                        nomeallegato = ("Copia di " & contatore1.ToString() & " ") & dtrFile("NomeAttachment")
+                        nomeallegato = ("Copia di " & contatore1.ToString() & " ") & nomebase
                         nomeallegato = Replace(nomeallegato, "/", "")
                         nomeallegato = Replace(nomeallegato, "\", "")
                     Loop
 
-                End If
-
-                ' The extension is added from FormatoAttachment only when the name has none. This
-                ' happens after the collision check.
-                If System.IO.Path.GetExtension(nomeallegato) = "" Then
-                    nomeallegato = nomeallegato & "." & dtrFile("FormatoAttachment")
                 End If
 
                 OLdt4.Fields("NTESTATA").Value = IDT4
