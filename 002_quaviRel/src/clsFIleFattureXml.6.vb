@@ -464,6 +464,7 @@ Partial Public Class clsFIleFattureXml
                 If (numFilesAndDirsUnzipped = -1) Then
 
                     If SilenteAPI = False Then MsgBox(zip.LastErrorText, vbInformation + vbOKOnly, "Controllo:")
+                    zip.CloseZip()
                     frmA.Close()
                     Exit Function
                 End If
@@ -486,6 +487,7 @@ Partial Public Class clsFIleFattureXml
 
         Catch ex As Exception
 
+            zip.CloseZip()
             GestioneErroreNet(Err.Number, Err.Description, "EstraiFileZIP", False)
         End Try
 
@@ -516,7 +518,7 @@ Partial Public Class clsFIleFattureXml
                 ok = .UnlockComponent("CHILKAT_UNLOCK_CODE")
                 If (ok = False) Then
 
-                    MsgBox(zip.LastErrorText, vbInformation + vbOKOnly, "Controllo:")
+                    If SilenteAPI = False Then MsgBox(zip.LastErrorText, vbInformation + vbOKOnly, "Controllo:")
                     Exit Function
                 End If
 
@@ -611,8 +613,11 @@ Rettifica:
             objStreamReader = New StreamReader(nNomeFileXml)
 
             Dim x As New System.Xml.Serialization.XmlSerializer(GetType(FatturaElettronicaType))
-            Fattura = x.Deserialize(objStreamReader)
-            objStreamReader.Close()
+            Try
+                Fattura = x.Deserialize(objStreamReader)
+            Finally
+                objStreamReader.Close()
+            End Try
 
             Dim Ft As FatturaElettronicaBodyType = Fattura.FatturaElettronicaBody(0)
 
