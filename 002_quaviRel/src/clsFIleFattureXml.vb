@@ -26,8 +26,8 @@ Partial Public Class clsFIleFattureXml
 
         Try
 
-            ' Connection errors are swallowed here, so the settings below are stored even when the
-            ' database did not open.
+            ' Connection errors are passed on to the outer handler, so the settings below are
+            ' stored only when the database opened.
             Try
                 Base = Nothing
                 Base = New ADODB.ConnectionClass
@@ -36,7 +36,7 @@ Partial Public Class clsFIleFattureXml
                 Base.CursorLocation = CursorLocationEnum.adUseServer
 
             Catch ex As Exception
-
+                Throw
             End Try
             DomandaAutofattura = -1
             UtenteUI = mUtenteUI
@@ -406,7 +406,7 @@ Esci:
             docXMLFatture.Save(NomeFileXML)
 
             'rimuove il carattere &#x1F; (nessun dato da elaborare) inserito dal codice: Encoding.Unicode.GetString
-            My.Computer.FileSystem.WriteAllText(NomeFileXML, My.Computer.FileSystem.ReadAllText(NomeFileXML).Replace("&#x1F", ""), False)
+            My.Computer.FileSystem.WriteAllText(NomeFileXML, My.Computer.FileSystem.ReadAllText(NomeFileXML).Replace("&#x1F;", ""), False)
 
             ' Archiving happens before validation, so a non-conforming file is still archived and
             ' its path returned.
