@@ -182,15 +182,15 @@ Partial Public Class clsFIleFattureXml
 
 
             rs = New Recordset
-            ' The sending counter is keyed by the transmitter's code. The row is created when
-            ' missing and reset to zero either way.
+            ' The sending counter is keyed by the transmitter's code. The row is created with a
+            ' zero counter when missing, and an existing row keeps its counter.
             rs.Open("SELECT * FROM PROGRESSIVOINVIO WHERE CODICEFISCALE='" & Replace(CodiceFiscale, "'", "''") & "'", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
             If rs.EOF Then
                 rs.AddNew()
                 rs.Fields("CODICEFISCALE").Value = CodiceFiscale
+                rs.Fields("NRPROGRESSIVOINVIO").Value = 0
+                rs.Update()
             End If
-            rs.Fields("NRPROGRESSIVOINVIO").Value = 0
-            rs.Update()
             rs.Close()
             rs = Nothing
 
@@ -217,6 +217,7 @@ Partial Public Class clsFIleFattureXml
                     f.TopMost = True
                     f.ShowDialog()
                     esci = f.RestituisciRisposta()
+                    f.Dispose()
                 Else
                     esci = 1
                 End If
@@ -224,7 +225,7 @@ Partial Public Class clsFIleFattureXml
                 esci = 0
             End If
 
-            ' 0 deletes the stored document and jumps to L0, so this call writes no customer row.
+            ' 0 deletes the stored document and jumps to L2, so this call writes the new customer row.
             ' 1 falls through and adds a new customer row next to the existing document. 2 leaves
             ' everything as it is and reports success.
             Select Case esci
@@ -232,7 +233,7 @@ Partial Public Class clsFIleFattureXml
                     EliminaFattura(rs.Fields("ntestata").Value)
                     rs.Close()
                     rs = Nothing
-                    GoTo L0
+                    GoTo L2
 
                 Case 1
 
@@ -248,6 +249,7 @@ Partial Public Class clsFIleFattureXml
         rs.Close()
         rs = Nothing
 
+L2:
         Dim cessionarioCommittente = Fattura.FatturaElettronicaHeader.CessionarioCommittente
 
         rs = New Recordset
@@ -289,8 +291,8 @@ Partial Public Class clsFIleFattureXml
         If (Fattura.FatturaElettronicaHeader.TerzoIntermediarioOSoggettoEmittente.DatiAnagrafici.Anagrafica.ItemsElementName(0)).ToString = "Denominazione" Then
             rs.Fields("RAGIONESOCIALESE").Value = Fattura.FatturaElettronicaHeader.TerzoIntermediarioOSoggettoEmittente.DatiAnagrafici.Anagrafica.Items(0).ToString
         Else
-            rs.Fields("NOMESE").Value = Fattura.FatturaElettronicaHeader.TerzoIntermediarioOSoggettoEmittente.DatiAnagrafici.Anagrafica.Items(1).ToString
-            rs.Fields("COGNOMESE").Value = Fattura.FatturaElettronicaHeader.TerzoIntermediarioOSoggettoEmittente.DatiAnagrafici.Anagrafica.Items(0).ToString
+            rs.Fields("NOMESE").Value = Fattura.FatturaElettronicaHeader.TerzoIntermediarioOSoggettoEmittente.DatiAnagrafici.Anagrafica.Items(0).ToString
+            rs.Fields("COGNOMESE").Value = Fattura.FatturaElettronicaHeader.TerzoIntermediarioOSoggettoEmittente.DatiAnagrafici.Anagrafica.Items(1).ToString
         End If
         rs.Fields("CODEORISE").Value = Fattura.FatturaElettronicaHeader.TerzoIntermediarioOSoggettoEmittente.DatiAnagrafici.Anagrafica.CodEORI
 
@@ -326,8 +328,8 @@ Partial Public Class clsFIleFattureXml
         If (cessionarioCommittente.RappresentanteFiscale.ItemsElementName(0)).ToString = "Denominazione" Then
             rs.Fields("RAGIONESOCIALERF").Value = cessionarioCommittente.RappresentanteFiscale.Items(0).ToString
         Else
-            rs.Fields("NOMERF").Value = cessionarioCommittente.RappresentanteFiscale.Items(1).ToString
-            rs.Fields("COGNOMERF").Value = cessionarioCommittente.RappresentanteFiscale.Items(0).ToString
+            rs.Fields("NOMERF").Value = cessionarioCommittente.RappresentanteFiscale.Items(0).ToString
+            rs.Fields("COGNOMERF").Value = cessionarioCommittente.RappresentanteFiscale.Items(1).ToString
         End If
 
         CONTROLLOSTRINGENULLE(rs)
