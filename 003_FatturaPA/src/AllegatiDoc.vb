@@ -57,7 +57,7 @@ Public Class AllegatiDoc
                     ' Dropping an item onto itself ends the whole move, including any remaining
                     ' selected items.
                     If dragItem.Index = itemIndex Then
-                        Return
+                        Exit For
                     ElseIf dragItem.Index < itemIndex Then
                         itemIndex = itemIndex + 1
                     Else
@@ -130,12 +130,13 @@ Public Class AllegatiDoc
             End If
 
             Try
-                ' If the copy fails, the item points at the source file. Only Text is saved and
-                ' reloading rebuilds the path from PathAllegati.
+                ' If the copy fails, the file is not attached and the error is shown. Only Text is
+                ' saved and reloading rebuilds the path from PathAllegati.
                 FileCopy(NFile, PathAllegati & "\" & Cnome)
                 NomeFileSorgente = PathAllegati & "\" & Cnome
             Catch exError As Exception
-                NomeFileSorgente = NFile
+                MsgBox(exError.Message, MsgBoxStyle.Critical, "Controllo:")
+                Exit Sub
             End Try
 
             If System.IO.File.Exists(NomeFileSorgente) = True Then
@@ -158,7 +159,7 @@ Public Class AllegatiDoc
     Private Sub ListViewDragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles ListView2.DragEnter
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
             e.Effect = DragDropEffects.Copy
-        ElseIf e.Data.GetFormats()(1).Equals("System.Windows.Forms.ListViewItem") Then
+        ElseIf e.Data.GetFormats().Length > 1 AndAlso e.Data.GetFormats()(1).Equals("System.Windows.Forms.ListViewItem") Then
             e.Effect = DragDropEffects.Move
             InDrag = False
         Else
@@ -307,10 +308,6 @@ Public Class AllegatiDoc
             NomeNuovo = ""
             NomeFile = InputBox("Indicare il nome del file", "Indicare il nome del file", MyFile.Name)
             If Len(NomeFile) > 0 Then
-                If File.Exists(basModulo.PathAllegati & "\" & NomeFile) = True Then
-                    MsgBox("File già esistente, utlizzare un'altro nome", MsgBoxStyle.Information, "Controllo:")
-                    Exit Sub
-                End If
                 ' The original extension is added unless the fourth character from the end is a
                 ' dot. For example, "fattura" becomes "fattura.pdf", while "doc.xml" is kept.
                 If Len(NomeFile) > 3 Then
@@ -319,6 +316,10 @@ Public Class AllegatiDoc
                     End If
                 Else
                     NomeFile = NomeFile & MyFile.Extension
+                End If
+                If File.Exists(basModulo.PathAllegati & "\" & NomeFile) = True Then
+                    MsgBox("File già esistente, utlizzare un'altro nome", MsgBoxStyle.Information, "Controllo:")
+                    Exit Sub
                 End If
                 NomeNuovo = NomeFile
                 ' The new name is made by copying, so the old file stays in the folder. The new
@@ -433,6 +434,7 @@ Public Class AllegatiDoc
             ' database.
             If NtestataC > 0 Then
                 R1.Open("SELECT * FROM ALLEGATIDOC WHERE NTESTATA=" & NtestataC & "", basModulo.Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
+                Try
                 Do While R1.EOF = False
                     Item = New ListViewItem
                     Item.Text = R1.Fields("NOMEFILE").Value
@@ -454,6 +456,10 @@ Public Class AllegatiDoc
 
                     R1.MoveNext()
                 Loop
+                Catch
+                    R1.Close()
+                    Throw
+                End Try
                 R1.Close()
                 R1 = Nothing
 
