@@ -42,6 +42,8 @@ Public Class FileIcons
                  ByVal cbFileInfo As Integer,
                  ByVal uFlags As Integer) As IntPtr
 
+  Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
   Private Structure typFileType
     Dim Ext As String
     Dim Filename As String
@@ -100,7 +102,7 @@ Public Class FileIcons
         With FileTypes(lngX)
           typeLast = .Filename
         End With
-        imlIcons.Images.Add(GetIcon(typeLast, ISize))
+        AddIcon(imlIcons, GetIcon(typeLast, ISize))
         ' Image lists are zero-based while FileTypes starts at 1, e.g. entry 3 gets image 2.
         FileTypes(lngX).ImageIndex = lngX - 1
       Next
@@ -144,8 +146,8 @@ Public Class FileIcons
         With FileTypes(lngX)
           typeLast = .Filename
         End With
-        imlSmall.Images.Add(GetIcon(typeLast, IconSize.Small))
-        imlLarge.Images.Add(GetIcon(typeLast, IconSize.Large))
+        AddIcon(imlSmall, GetIcon(typeLast, IconSize.Small))
+        AddIcon(imlLarge, GetIcon(typeLast, IconSize.Large))
         FileTypes(lngX).ImageIndex = lngX - 1
       Next
 
@@ -185,12 +187,12 @@ Public Class FileIcons
         End With
         ' Each size has its own Try so one failed icon does not abandon the remaining types.
         Try
-          imlSmall.Images.Add(GetIcon(typeLast, IconSize.Small))
+          AddIcon(imlSmall, GetIcon(typeLast, IconSize.Small))
         Catch ex As Exception
         End Try
 
         Try
-          imlLarge.Images.Add(GetIcon(typeLast, IconSize.Large))
+          AddIcon(imlLarge, GetIcon(typeLast, IconSize.Large))
         Catch ex As Exception
 
         End Try
@@ -363,6 +365,14 @@ Public Class FileIcons
 
   End Function
 
+  Private Sub AddIcon(iml As ImageList, ico As Drawing.Icon)
+    If ico Is Nothing Then
+      iml.Images.Add(New Bitmap(iml.ImageSize.Width, iml.ImageSize.Height))
+    Else
+      iml.Images.Add(ico)
+    End If
+  End Sub
+
   Private Function GetIcon(Filename As String,
                            iSize As IconSize) As Drawing.Icon
 
@@ -386,9 +396,10 @@ Public Class FileIcons
       ' stays Nothing.
       Try
         GetIcon =
-          System.Drawing.Icon.FromHandle(shinfo.hIcon)
+          CType(System.Drawing.Icon.FromHandle(shinfo.hIcon).Clone(), Drawing.Icon)
       Catch ex As Exception
       End Try
+      If shinfo.hIcon <> IntPtr.Zero Then DestroyIcon(shinfo.hIcon)
     Catch ex As Exception
       ' If extraction fails, return Nothing
     End Try
