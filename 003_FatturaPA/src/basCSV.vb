@@ -72,7 +72,7 @@ Module basCSV
 
         Else
             If Len(NomeFileP) = 0 Then
-                strNomefileEst = CartellaDownload + "\" + CStr(Now.Year) + CStr(Now.Month) + CStr(Now.Date) + CStr(Now.Second) + CStr(Now.Minute) + CStr(Now.Day) + ".csv"
+                strNomefileEst = CartellaDownload + "\" + CStr(Now.Year) + CStr(Now.Month) + Now.Date.ToString("yyyyMMdd") + CStr(Now.Second) + CStr(Now.Minute) + CStr(Now.Day) + ".csv"
             Else
                 strNomefileEst = NomeFileP
             End If
@@ -589,6 +589,9 @@ continua:
 
             CreaFileCSV(rs, Directory + NomeFileTrasporto, FormBarra, Directory + NomeFileTrasporto, True, False, "T_TRASPORTO", ListaID)
 
+            rs.Close()
+            rs = Nothing
+
             'Dati Riepilogo
             rs = New ADODB.Recordset
             rs.Open("SELECT ALIQUOTAIVA AS DATAFATTURA, NATURA AS NUMEROFATTURA, ALIQUOTAIVA, NATURA, SPESEACCESSORIE, ARROTONDAMENTO, IMPONIBILEIMPORTO, IMPOSTA, ESIGIBILITAIVA, RIFERIMENTONORMATIVO, NTESTATA FROM R_DATIRIEPILOGO WHERE NTESTATA>=" + CStr(IdPartenza) + " AND CodiceAz='" + Replace(CodAnaAzienda, "'", "''") + "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
@@ -677,8 +680,11 @@ continua:
                     xmlOver1 = New XmlSerializer(GetType(FatturaElettronicaType))
                     ' The reader is closed right after deserializing, before any attachment is
                     ' written.
-                    overview1 = xmlOver1.Deserialize(reader)
-                    reader.Close()
+                    Try
+                        overview1 = xmlOver1.Deserialize(reader)
+                    Finally
+                        reader.Close()
+                    End Try
 
                     Dim Testata As FatturaElettronicaBodyType
                     ' Only the attachments of the first body are saved; those of any further
