@@ -176,9 +176,9 @@ Module basCheckCFPIVA
         If StatoPiva = "" Then StatoPiva = "IT"
         If StatoPiva = "IT" Then
             If Val3 = 0 Then CheckPartitaIVA = False
-            ' Fewer than 11 characters fails here, before any position is read for the check
-            ' digit.
-            If Len(PIVA) < 11 Then CheckPartitaIVA = False
+            ' Any length other than 11 characters fails here, before any position is read for the
+            ' check digit.
+            If Len(PIVA) <> 11 Then CheckPartitaIVA = False
             ' Values starting with 8 or 9 are rejected only when the call does not come from the
             ' tax code check.
             If Not ArrivaControlloCF Then
@@ -269,7 +269,7 @@ Module basCheckCFPIVA
 
         ' The code may contain only letters and digits; the first other character ends the
         ' function before any country pattern is tried.
-        ControlloCodiceIVAEuropeo = True
+        ControlloCodiceIVAEuropeo = False
 
         'verifica che la stringa contiene SOLO caratteri alfanumerici
         For posizione = 1 To Len(CodiceIVA)
