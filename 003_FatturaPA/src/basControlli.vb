@@ -98,12 +98,12 @@ Module basControlli
         Try
             Rstemp = New ADODB.RecordsetClass
             StringaFatt = CreaStringaFatt(RS.Fields("NTESTATA").Value)
-            ' Only a null code or one shorter than 5 characters is rejected; any longer length
+            ' Only a null code or one shorter than 6 characters is rejected; any longer length
             ' passes this check.
             If IsDBNull(RS.Fields("CODICEDESTINATARIOPA").Value) Then
                 Call ScriviLogImport("CESSIONARIO: Il codice ufficio amministrazione deve essere di 6 caratteri per fatture alla PA, 7 caratteri per fatture a privati " & StringaFatt)
                 ControlloT_Cessionario = False
-            ElseIf Len(RS.Fields("CODICEDESTINATARIOPA").Value) < 5 Then
+            ElseIf Len(RS.Fields("CODICEDESTINATARIOPA").Value) < 6 Then
                 Call ScriviLogImport("CESSIONARIO: Il codice ufficio amministrazione deve essere di 6 caratteri per fatture alla PA, 7 caratteri per fatture a privati " & StringaFatt)
                 ControlloT_Cessionario = False
             End If
@@ -1238,7 +1238,7 @@ Module basControlli
             RsDatiT = New ADODB.RecordsetClass()
             RsDatiT.Open("SELECT * FROM T_CESSIONARIO WHERE NTESTATA=" & Ntestata & " AND CODICEAZ='" & CodAnaAzienda & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
             Do While Not RsDatiT.EOF
-                ControlliSuper(0) = ControlloT_Cessionario(RsDatiT, semplificata, TipoDocTesta)
+                ControlliSuper(0) = ControlliSuper(0) And ControlloT_Cessionario(RsDatiT, semplificata, TipoDocTesta)
 
                 RsDatiT.MoveNext()
             Loop
@@ -1250,7 +1250,7 @@ Module basControlli
             RsDatiT.Open("SELECT * FROM T_DatiGenerali WHERE NTESTATA=" & Ntestata & " AND CODICEAZ='" & CodAnaAzienda & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
             Do While Not RsDatiT.EOF
-                ControlliSuper(1) = ControlloT_DatiGenerali(RsDatiT)
+                ControlliSuper(1) = ControlliSuper(1) And ControlloT_DatiGenerali(RsDatiT)
                 RsDatiT.MoveNext()
             Loop
             RsDatiT.Close()
@@ -1260,7 +1260,7 @@ Module basControlli
             RsDatiT = New ADODB.RecordsetClass()
             RsDatiT.Open("SELECT * FROM R_Cassa_previdenziale WHERE NTESTATA=" & Ntestata & " AND CODICEAZ='" & CodAnaAzienda & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             Do While Not RsDatiT.EOF
-                ControlliSuper(2) = ControlloR_Cassa_previdenziale(RsDatiT)
+                ControlliSuper(2) = ControlliSuper(2) And ControlloR_Cassa_previdenziale(RsDatiT)
 
                 RsDatiT.MoveNext()
             Loop
@@ -1293,7 +1293,7 @@ Module basControlli
                 RsDatiT.Open("SELECT * FROM " & s & " WHERE NTESTATA=" & Ntestata & " AND CODICEAZ='" & CodAnaAzienda & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
                 Do While Not RsDatiT.EOF
                     control = True
-                    ControlliSuper(cntC + 3) = ControlloR_OCCRF(RsDatiT, s, onesto)
+                    ControlliSuper(cntC + 3) = ControlliSuper(cntC + 3) And ControlloR_OCCRF(RsDatiT, s, onesto)
 
                     RsDatiT.MoveNext()
                 Loop
@@ -1322,7 +1322,7 @@ Module basControlli
                 RSesiste = New ADODB.RecordsetClass()
                 RSesiste.Open("SELECT * FROM R_ArticoliFornitore WHERE NTESTATA=" & Ntestata & " AND CODICEAZ='" & CodAnaAzienda & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
                 Do While Not RSesiste.EOF
-                    ControlliSuper(8) = ControlloR_ArticoliFornitore(RSesiste)
+                    ControlliSuper(8) = ControlliSuper(8) And ControlloR_ArticoliFornitore(RSesiste)
                     RSesiste.MoveNext()
                 Loop
                 RSesiste.Close()
@@ -1332,7 +1332,7 @@ Module basControlli
                 RSesiste = New ADODB.RecordsetClass()
                 RSesiste.Open("SELECT * FROM R_ScontiMaggiorazione WHERE NTESTATA=" & Ntestata & " AND CODICEAZ='" & CodAnaAzienda & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
                 Do While Not RSesiste.EOF
-                    ControlliSuper(9) = ControlloR_ScontiMaggiorazione(RSesiste)
+                    ControlliSuper(9) = ControlliSuper(9) And ControlloR_ScontiMaggiorazione(RSesiste)
                     RSesiste.MoveNext()
                 Loop
                 RSesiste.Close()
@@ -1342,13 +1342,13 @@ Module basControlli
                 RSesiste = New ADODB.RecordsetClass()
                 RSesiste.Open("SELECT * FROM R_altriDatiGestionali WHERE NTESTATA=" & Ntestata & " AND CODICEAZ='" & CodAnaAzienda & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
                 Do While Not RSesiste.EOF
-                    ControlliSuper(10) = ControlloR_AltridatiGestionali(RSesiste)
+                    ControlliSuper(10) = ControlliSuper(10) And ControlloR_AltridatiGestionali(RSesiste)
                     RSesiste.MoveNext()
                 Loop
                 RSesiste.Close()
                 RSesiste = Nothing
                 '---------------------------------------------------------------------------------------
-                ControlliSuper(11) = ControlloR_DatiBeniServizi(RsDatiT, semplificata)
+                ControlliSuper(11) = ControlliSuper(11) And ControlloR_DatiBeniServizi(RsDatiT, semplificata)
                 RsDatiT.MoveNext()
             Loop
             RsDatiT.Close()
@@ -1359,7 +1359,7 @@ Module basControlli
             RsDatiT = New ADODB.RecordsetClass()
             RsDatiT.Open("SELECT * FROM R_DATIRIEPILOGO WHERE NTESTATA=" & Ntestata & " AND CODICEAZ='" & CodAnaAzienda & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             Do While Not RsDatiT.EOF
-                ControlliSuper(12) = ControlloR_DATIRIEPILOGO(RsDatiT, semplificata)
+                ControlliSuper(12) = ControlliSuper(12) And ControlloR_DATIRIEPILOGO(RsDatiT, semplificata)
                 If semplificata = True Then
                     If IsDBNull(RsDatiT.Fields("IMPONIBILEIMPORTO").Value) = False Then
                         If Len(RsDatiT.Fields("IMPONIBILEIMPORTO").Value) > 0 Then
@@ -1390,7 +1390,7 @@ Module basControlli
                 ' Code 00440 cross-check. A nonzero line rate needs a summary row with the same
                 ' rate text. A zero rate with a natura needs a summary row with the same natura. A
                 ' zero rate with no natura is not checked.
-                If CType(RsDatiT.Fields("ALIQUOTAIVA").Value, Decimal) <> 0 Then
+                If IsNumeric(RsDatiT.Fields("ALIQUOTAIVA").Value) AndAlso CType(RsDatiT.Fields("ALIQUOTAIVA").Value, Decimal) <> 0 Then
                     RSesiste2 = New ADODB.RecordsetClass()
                     RSesiste2.Open("SELECT * FROM R_DATIRIEPILOGO WHERE NTESTATA=" & Ntestata & " AND CODICEAZ='" & CodAnaAzienda & "' AND ALIQUOTAIVA='" & Replace(RsDatiT.Fields("ALIQUOTAIVA").Value & "", "'", "''") & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
                     If RSesiste2.EOF Then
@@ -1436,12 +1436,12 @@ Module basControlli
                 RSesiste2 = New ADODB.RecordsetClass()
                 RSesiste2.Open("SELECT * FROM R_LINEADDT WHERE NTESTATA=" & Ntestata & " AND CODICEAZ='" & CodAnaAzienda & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
                 Do While Not RSesiste2.EOF
-                    ControlliSuper(13) = ControlloR_LINEADDT(RSesiste2)
+                    ControlliSuper(13) = ControlliSuper(13) And ControlloR_LINEADDT(RSesiste2)
                     RSesiste2.MoveNext()
                 Loop
                 RSesiste2.Close()
                 RSesiste2 = Nothing
-                ControlliSuper(14) = ControlloR_DDT(RsDatiT)
+                ControlliSuper(14) = ControlliSuper(14) And ControlloR_DDT(RsDatiT)
                 RsDatiT.MoveNext()
             Loop
             RsDatiT.Close()
@@ -1451,7 +1451,7 @@ Module basControlli
             RsDatiT = New ADODB.RecordsetClass()
             RsDatiT.Open("SELECT * FROM R_Sconti WHERE NTESTATA=" & Ntestata & " AND CODICEAZ='" & CodAnaAzienda & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             Do While Not RsDatiT.EOF
-                ControlliSuper(15) = ControlloR_Sconti(RsDatiT)
+                ControlliSuper(15) = ControlliSuper(15) And ControlloR_Sconti(RsDatiT)
                 RsDatiT.MoveNext()
             Loop
             RsDatiT.Close()
@@ -1461,7 +1461,7 @@ Module basControlli
             RsDatiT = New ADODB.RecordsetClass()
             RsDatiT.Open("SELECT * FROM T_DatiPagamento WHERE NTESTATA=" & Ntestata & " AND CODICEAZ='" & CodAnaAzienda & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             Do While Not RsDatiT.EOF
-                ControlliSuper(16) = ControlloT_DatiPagamento(RsDatiT)
+                ControlliSuper(16) = ControlliSuper(16) And ControlloT_DatiPagamento(RsDatiT)
                 RsDatiT.MoveNext()
             Loop
             RsDatiT.Close()
@@ -1471,7 +1471,7 @@ Module basControlli
             RsDatiT = New ADODB.RecordsetClass()
             RsDatiT.Open("SELECT * FROM T_TRASPORTO WHERE NTESTATA=" & Ntestata & " AND CODICEAZ='" & CodAnaAzienda & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             Do While Not RsDatiT.EOF
-                ControlliSuper(17) = ControlloT_TRASPORTO(RsDatiT)
+                ControlliSuper(17) = ControlliSuper(17) And ControlloT_TRASPORTO(RsDatiT)
                 RsDatiT.MoveNext()
             Loop
             RsDatiT.Close()
@@ -1510,6 +1510,7 @@ Module basControlli
             ' no log file exists and MessaggioControllOSuperato is True.
             If ApriFIleLog Then Call ApriLog(MessaggioControllOSuperato)
         Catch ex As Exception
+            ControlloFormale = False
             Call GestioneErroreNet(0, ex.Message, "ControlloFormale " & tabella, False)
         End Try
     End Function
@@ -1546,7 +1547,7 @@ Module basControlli
                         sommatot = FrmRigoImm.txtPREZZOTOTALE.Text
                     End If
                 End If
-                If Len(RsBenialt.Fields("PREZZOTOTALE").Value) > 0 Then
+                If Len(RsBenialt.Fields("PREZZOTOTALE").Value) > 0 AndAlso IsNumeric(FrmRigoImm.txtPREZZOTOTALE.Text) Then
                     If IsNumeric(RsBenialt.Fields("PREZZOTOTALE").Value) Then
                         ' Both values are taken to two decimals before subtracting, so a
                         ' difference of exactly one cent is tolerated.
@@ -1754,10 +1755,9 @@ Module basControlli
                 RS.Close()
                 RS = Nothing
             Else
-                ' The GROUP BY includes IMPONIBILEIMPORTO. Two summary rows with the same rate,
-                ' natura and amount therefore come back as a single row and are counted once. Rows
-                ' that differ in amount are summed into lstRiep below.
-                RS.Open("SELECT IMPONIBILEIMPORTO AS IMPORTO, ALIQUOTAIVA, NATURA  FROM R_DATIRIEPILOGO WHERE NTESTATA=" & Ntestata & " AND CODICEAZ='" & CodAnaAzienda & "' GROUP BY ALIQUOTAIVA, NATURA, IMPONIBILEIMPORTO", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
+                ' Every summary row is read on its own, and the amounts are summed per rate and
+                ' natura into lstRiep below.
+                RS.Open("SELECT IMPONIBILEIMPORTO AS IMPORTO, ALIQUOTAIVA, NATURA  FROM R_DATIRIEPILOGO WHERE NTESTATA=" & Ntestata & " AND CODICEAZ='" & CodAnaAzienda & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
                 Do While Not RS.EOF
 
                     objItm = lstRiep.FindItemWithText("§" & RS.Fields("ALIQUOTAIVA").Value & " " & RS.Fields("NATURA").Value & "§")
