@@ -8,8 +8,7 @@ Module basConversioni
         ' Errors raised inside any Conversioni step land here, because those steps have no handler
         ' of their own. Resume Next then continues with the step after the failing call, so the
         ' rest of that step is skipped and the remaining steps still run. The function returns
-        ' False, but Release is still rewritten at the end. A later start therefore skips all
-        ' steps unless the program version grows or the FC setting forces them.
+        ' False and Release is not rewritten at the end, so a later start runs the steps again.
         On Error GoTo ErrH
         Conversioni = True
         Dim RSLocal As New ADODB.Recordset
@@ -89,6 +88,7 @@ Module basConversioni
             VerificaCampoDescrzione1000()
             ConversioniCanaleInvio()
             'AGGIORNO NUMERO VERSIONE DATABASE
+            If Conversioni Then
             RSLocal.Open("SELECT * FROM Release", Base, CursorTypeEnum.adOpenKeyset, 3)
             ' Release holds a single row. Only the first row is read and updated, and it is
             ' created here on an empty table.
@@ -101,6 +101,7 @@ Module basConversioni
             RSLocal.Fields("Revision").Value = Format(My.Application.Info.Version.Revision, "000")
             RSLocal.Update(Reflection.Missing.Value, Reflection.Missing.Value)
             RSLocal.Close()
+            End If
         End If
         Exit Function
 ErrH:
@@ -430,6 +431,9 @@ ErrH:
         Catch ex As Exception
             VerificaEsistenzaTabella = False
         End Try
+        If (RSLocal.State And ObjectStateEnum.adStateOpen) <> 0 Then
+            RSLocal.Close()
+        End If
         RSLocal = Nothing
     End Function
     ''' <summary>
@@ -1145,8 +1149,13 @@ ErrH:
         End If
     End Sub
     Private Sub Conversioniv2174()
+        Dim TipoServer As String = GetSetting("FatturaPAUI", "Costanti", "TipoServer", "ACCESS")
         If Not VerificaDimensioneCampo("T_DatiGenerali", "IMPORTOTOTALEDOCUMENTO", "15") Then
-            Base.Execute("ALTER TABLE T_DatiGenerali ALTER COLUMN IMPORTOTOTALEDOCUMENTO NVARCHAR(15) NULL")
+            If TipoServer = "ACCESS" Then
+                Base.Execute("ALTER TABLE T_DatiGenerali ALTER COLUMN IMPORTOTOTALEDOCUMENTO TEXT(15)")
+            Else
+                Base.Execute("ALTER TABLE T_DatiGenerali ALTER COLUMN IMPORTOTOTALEDOCUMENTO NVARCHAR(15) NULL")
+            End If
         End If
     End Sub
     Private Sub Conversioniv2177()
@@ -1362,7 +1371,7 @@ ErrH:
         If TIPOSERVER = "ACCESS" Then
             Exit Sub
         End If
-        If Not VerificaDimensioneCampo("T_DatiPagamento", "CODICEPAGAMENTO", "1000") Then
+        If Not VerificaDimensioneCampo("R_DatiBeniServizi", "DESCRIZIONE", "1000") Then
             Base.Close() : Base.Open()
             Base.Execute("ALTER TABLE R_DatiBeniServizi ALTER COLUMN DESCRIZIONE NVARCHAR(1000)")
             Base.Close() : Base.Open()
