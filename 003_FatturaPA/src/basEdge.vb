@@ -19,7 +19,7 @@ Module basEdge
                 Exit Sub
             End If
 
-            Dim edgeProcess As New Process()
+            Using edgeProcess As New Process()
 
             edgeProcess.StartInfo.FileName = EdgePath
             ' Both paths are quoted so that folders with spaces still work.
@@ -36,6 +36,7 @@ Module basEdge
             If edgeProcess.ExitCode <> 0 Then
                 GestioneErroreNet(0, "Errore durante la creazione del PDF.", "StampaInPDFEdge", True)
             End If
+            End Using
 
         Catch ex As Exception
             GestioneErroreNet(0, ex.Message, "StampaInPDFEdge")
