@@ -251,7 +251,7 @@ Partial Module basModulo
             If Not Rs.EOF Then
                 If Not IsDBNull(Rs.Fields("NOMEFILESCARTO").Value) Then
                     If Len(Rs.Fields("NOMEFILESCARTO").Value) > 0 Then
-                        sPdfScartoFirmato = CartellaDtb & "\Email\" & Format(CLng(Rs.Fields("PROGRESSIVOINVIOZIP").Value), "0000000000") & "\" & Rs.Fields("NOMEFILERICEVUTA").Value
+                        sPdfScartoFirmato = CartellaDtb & "\Email\" & Format(CLng(Rs.Fields("PROGRESSIVOINVIOZIP").Value), "0000000000") & "\" & Rs.Fields("NOMEFILESCARTO").Value
                         If IO.File.Exists(sPdfScartoFirmato) Then
                             Accettato = True
                         End If
