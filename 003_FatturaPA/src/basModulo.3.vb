@@ -107,6 +107,7 @@ Partial Module basModulo
             ' If the open fails, the outer handler runs before CodAnaAzienda is cleared, so it
             ' keeps the previous company's code.
             BaseAzienda.Open()
+            Try
 
             ''leggo anagrafica azienda x CodiceFisc e PI
             RSAzienda = New ADODB.Recordset
@@ -163,6 +164,9 @@ Partial Module basModulo
                 RSAzienda = Nothing
             Catch ex As Exception
 
+            End Try
+            Finally
+                BaseAzienda.Close()
             End Try
             Message = ""
             ' With both codes missing, this message and the VAT one below both appear; each part
@@ -291,6 +295,7 @@ Partial Module basModulo
 
             BaseMA.ConnectionString = ConnVFP9
             BaseMA.Open()
+            Try
 
             'PARTITAIVA, CODICEFISCALE, RAGIONESOCIALE
 
@@ -326,6 +331,9 @@ Partial Module basModulo
 
             RSAzienda.Close()
             RSAzienda = Nothing
+            Finally
+                BaseMA.Close()
+            End Try
 
             Message = ""
             If Len(CodFiscAz) = 0 And Len(PIVAAz) = 0 Then
