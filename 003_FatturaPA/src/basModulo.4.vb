@@ -296,7 +296,7 @@ Partial Module basModulo
             Dim todo As Boolean = False
             ' The folder name is built from parts of the current time, so each run normally gets a
             ' new folder. Processed files are moved there so they are not imported again.
-            Dim pathDestination As String = path2 & "\cestino" & DateAndTime.Now.Millisecond & DateAndTime.Now.Second & DateAndTime.Now.Minute & DateAndTime.Now.Hour & DateAndTime.Now.Year & DateAndTime.Now.Month & DateAndTime.Now.Year
+            Dim pathDestination As String = path2 & "\cestino" & DateAndTime.Now.Millisecond & DateAndTime.Now.Second & DateAndTime.Now.Minute & DateAndTime.Now.Hour & DateAndTime.Now.Year & DateAndTime.Now.Month & DateAndTime.Now.Day
 
             For Each cFile In bFiles
                 ' This extension test is case-sensitive, unlike the lowercase match in the loop
