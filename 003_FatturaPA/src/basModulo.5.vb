@@ -348,8 +348,8 @@ uscita:
     Public Sub ImpostaUrlWebService()
         ' Service 0 is the default when no other rule below applies.
         NumeroWB = 0
+        Dim BaseCn As New ADODB.Connection
         Try
-            Dim BaseCn As New ADODB.Connection
             BaseCn.ConnectionString = StrConnessione
             BaseCn.Open()
 
@@ -382,6 +382,7 @@ uscita:
             BaseCn.Close()
             BaseCn = Nothing
         Catch ex As Exception
+            If BaseCn IsNot Nothing AndAlso (BaseCn.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then BaseCn.Close()
             GestioneErroreNet(Nothing, ex.Message, "ImpostaUrlWebService", False)
         End Try
 
