@@ -88,7 +88,7 @@ Partial Module basModulo
                             End If
                         End If
 
-                        If FileRC = True Then
+                        If FileRC = True Or FileNS = True Then
                             PInvio = RestituisciPInvioRicevuta(foundFile)
 
                             ' With no submission number the file is neither copied nor recorded.
@@ -279,10 +279,10 @@ SaltaCopia:
 
             For i = 0 To ListaR.RowCount - 1
                 MyGridView = ListaR.GetRow(i)
-                If MyGridView.Item(CInt(NColonna)).Value = Valore Then
-                    If MyGridView.Item(CInt(NColonna2)).Value = Valore2 Then
+                If MyGridView.Item(CInt(NColonna)) = Valore Then
+                    If MyGridView.Item(CInt(NColonna2)) = Valore2 Then
 
-                        CercaInItemDueValoriDEV = MyGridView.Item(i)
+                        CercaInItemDueValoriDEV = MyGridView.Row
                         Exit Function
                     End If
                 End If
@@ -384,6 +384,7 @@ SaltaCopia:
 
                 ConnessionBase.ConnectionString = "Provider=sqloledb;Data Source=" & RestituisciValoreXML("NomeServerSQL") & ";Initial Catalog=" & RestituisciValoreXML("NomeDBSQL") & ";User Id=ABACOAZIENDALE;Password=PASSWORD_DB"
                 ConnessionBase.Open()
+                Try
 
                 RecDTB = New ADODB.Recordset
 
@@ -416,11 +417,17 @@ SaltaCopia:
                 RecDTB = Nothing
                 ConnessionBase.Close()
                 ConnessionBase = Nothing
+                Finally
+                    If RecDTB IsNot Nothing AndAlso RecDTB.State <> ADODB.ObjectStateEnum.adStateClosed Then RecDTB.Close()
+                    If ConnessionBase IsNot Nothing AndAlso ConnessionBase.State <> ADODB.ObjectStateEnum.adStateClosed Then ConnessionBase.Close()
+                End Try
 
             End If
 
         Catch ex As Exception
             GestioneErroreNet(0, ex.Message, "RisettaDTB", False)
+        Finally
+            If Connessione IsNot Nothing AndAlso Connessione.State <> ADODB.ObjectStateEnum.adStateClosed Then Connessione.Close()
         End Try
     End Sub
 
