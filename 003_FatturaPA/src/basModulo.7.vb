@@ -361,6 +361,7 @@ Partial Module basModulo
             End If
 
         Catch ex As Exception
+            ControlloDataNumerFIle = False
             GestioneErroreNet(0, ex.Message, "FatturaSempificata", False)
         End Try
     End Function
