@@ -195,9 +195,10 @@ Partial Module basModulo
         Exit Function
 
 ErrorHandler:
+        Dim ErrCorrente As Exception = Err.GetException()
         basGestioneErrore.GestioneErroreNet(Err.Number, Err.Description, "CreaCodiceAzienda", False)
-        ' Errors are logged, and execution resumes at the statement after the one that failed.
-        Resume Next
+        ' Errors are logged and then passed on to the caller.
+        Throw ErrCorrente
     End Function
 
     ''' <summary>
@@ -303,7 +304,7 @@ ErrorHandler:
     Public Function StatoConValutaEuro(ByVal cStato As String) As Boolean
 
         Select Case cStato
-            Case "LT", "LV", "BG", "CZ", "DK", "EE", "GB", "HU", "PL", "RO", "SE", "HR"
+            Case "BG", "CZ", "DK", "GB", "HU", "PL", "RO", "SE"
                 Return False
         End Select
 
