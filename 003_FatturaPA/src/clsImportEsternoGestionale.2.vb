@@ -74,6 +74,7 @@ Partial Public Class clsImportEsternoGestionale
             Call VerificaAziendaMAGestionale(CodiceAzG, False)
 
             ConnessioneMAG = CostruisciConnessioneZallaFenGestionale()
+            BaseMAG = New ADODB.Connection
             BaseMAG.ConnectionString = ConnessioneMAG
             BaseMAG.Open()
 
@@ -160,7 +161,7 @@ Partial Public Class clsImportEsternoGestionale
                 RsScadDoc = New ADODB.Recordset
                 ' The sezionale SIGLA is appended to the invoice number. For example, number 15
                 ' with SIGLA "A" is stored as "15A".
-                RsScadDoc.Open("SELECT * FROM SEZIONALI WHERE CodiceAz=" & CodiceAzG & " AND CodiceSezionale=" & RsTestate.Fields("SEZIONALE").Value & "", BaseMAG, adOpenKeyset, adLockReadOnly)
+                RsScadDoc.Open("SELECT * FROM SEZIONALI WHERE CodiceAz=" & CodiceAzG & " AND CodiceSezionale=" & If(IsDBNull(RsTestate.Fields("SEZIONALE").Value), "NULL", RsTestate.Fields("SEZIONALE").Value) & "", BaseMAG, adOpenKeyset, adLockReadOnly)
 
 
                 If RsScadDoc.EOF = False Then
@@ -814,7 +815,7 @@ Partial Public Class clsImportEsternoGestionale
                                         If Len(RsRighe.Fields("CODICEART").Value) > 0 Then
 
                                             RsRigheNetti = New ADODB.Recordset
-                                            RsRigheNetti.Open("SELECT * FROM R_Articolifornitore WHERE NTESTATA=" & NTestata & " AND CODICEAZ='" & CodAnaAzienda & "  AND NRIGOPRINCIPALE=" & ricRigheNetti & "'", Base, adOpenKeyset, adLockOptimistic)
+                                            RsRigheNetti.Open("SELECT * FROM R_Articolifornitore WHERE NTESTATA=" & NTestata & " AND CODICEAZ='" & CodAnaAzienda & "'  AND NRIGOPRINCIPALE=" & ricRigheNetti & "", Base, adOpenKeyset, adLockOptimistic)
 
                                             If RsRigheNetti.EOF = True Then
                                                 RsRigheNetti.AddNew()
@@ -839,11 +840,11 @@ Partial Public Class clsImportEsternoGestionale
 
                                     End If
 
-                                    ' ImportoScontoRigaLetto carries the per-unit amount of the
-                                    ' discount just written into the next cascade step, and starts
-                                    ' at 0 on each line. Only the latest discount is subtracted,
-                                    ' not the running total. With Prezzo 100, a first discount of
-                                    ' 10 and a second of 9, PSc2 is applied to 90 and PSc3 to 91.
+                                    ' ImportoScontoRigaLetto carries the running total of the
+                                    ' per-unit discounts already written, before currency
+                                    ' conversion, into the next cascade step, and starts at 0 on
+                                    ' each line. With Prezzo 100, a first discount of 10 and a
+                                    ' second of 9, PSc2 is applied to 90 and PSc3 to 81.
                                     ImportoScontoRigaLetto = 0 'AGGIUNTO IL 13/05/2017
 
                                     If IsDBNull(RsRighe.Fields("PSc").Value) = False Then
@@ -868,13 +869,13 @@ Partial Public Class clsImportEsternoGestionale
 
                                             End If
 
+                                            ImportoScontoRigaLetto = ImportoScontoRigaLetto + CDec(RsRigheNetti.Fields("IMPORTOSCONTO").Value) 'AGGIUNTO IL 13/05/2017
+
                                             If Len(CodiceValutaLetta) > 0 Then
 
                                                 RsRigheNetti.Fields("IMPORTOSCONTO").Value = CalcolaCambio(RsRigheNetti.Fields("IMPORTOSCONTO").Value, CambioLetto, NumeroDecimaliValuta)
 
                                             End If
-
-                                            ImportoScontoRigaLetto = RsRigheNetti.Fields("IMPORTOSCONTO").Value 'AGGIUNTO IL 13/05/2017
 
                                             RsRigheNetti.Update()
                                             RsRigheNetti.Close()
@@ -954,13 +955,13 @@ Partial Public Class clsImportEsternoGestionale
 
                                                     End If
 
+                                                    ImportoScontoRigaLetto = ImportoScontoRigaLetto + CDec(RsRigheNetti.Fields("IMPORTOSCONTO").Value) 'AGGIUNTO IL 13/05/2017
+
                                                     If Len(CodiceValutaLetta) > 0 Then
 
                                                         RsRigheNetti.Fields("IMPORTOSCONTO").Value = CalcolaCambio(RsRigheNetti.Fields("IMPORTOSCONTO").Value, CambioLetto, NumeroDecimaliValuta)
 
                                                     End If
-
-                                                    ImportoScontoRigaLetto = RsRigheNetti.Fields("IMPORTOSCONTO").Value 'AGGIUNTO IL 13/05/2017
 
                                                     RsRigheNetti.Update()
                                                     RsRigheNetti.Close()
@@ -1003,13 +1004,13 @@ Partial Public Class clsImportEsternoGestionale
 
                                             End If
 
+                                            ImportoScontoRigaLetto = ImportoScontoRigaLetto + CDec(RsRigheNetti.Fields("IMPORTOSCONTO").Value) 'AGGIUNTO IL 13/05/2017
+
                                             If Len(CodiceValutaLetta) > 0 Then
 
                                                 RsRigheNetti.Fields("IMPORTOSCONTO").Value = CalcolaCambio(RsRigheNetti.Fields("IMPORTOSCONTO").Value, CambioLetto, NumeroDecimaliValuta)
 
                                             End If
-
-                                            ImportoScontoRigaLetto = RsRigheNetti.Fields("IMPORTOSCONTO").Value 'AGGIUNTO IL 13/05/2017
 
                                             RsRigheNetti.Update()
                                             RsRigheNetti.Close()
@@ -1043,13 +1044,13 @@ Partial Public Class clsImportEsternoGestionale
 
                                             End If
 
+                                            ImportoScontoRigaLetto = ImportoScontoRigaLetto + CDec(RsRigheNetti.Fields("IMPORTOSCONTO").Value) 'AGGIUNTO IL 13/05/2017
+
                                             If Len(CodiceValutaLetta) > 0 Then
 
                                                 RsRigheNetti.Fields("IMPORTOSCONTO").Value = CalcolaCambio(RsRigheNetti.Fields("IMPORTOSCONTO").Value, CambioLetto, NumeroDecimaliValuta)
 
                                             End If
-
-                                            ImportoScontoRigaLetto = RsRigheNetti.Fields("IMPORTOSCONTO").Value 'AGGIUNTO IL 13/05/2017
 
                                             RsRigheNetti.Update()
                                             RsRigheNetti.Close()
@@ -1281,7 +1282,7 @@ Partial Public Class clsImportEsternoGestionale
                             RsRigheNetti.Fields("RIFERIMENTOAMMINISTRAZIONE").Value = ""
                             RsRigheNetti.Fields("DATAINIZIOPERIODO").Value = ""
                             RsRigheNetti.Fields("DATAFINEPERIODO").Value = ""
-                            RsRigheNetti.Fields("TIPOCESSIONEPRESTAZIONE").Value = ""
+                            RsRigheNetti.Fields("TIPOCESSIONEPRESTAZIONE").Value = "AC"
                             RsRigheNetti.Fields("NTESTATA").Value = NTestata
                             RsRigheNetti.Fields("codiceaz").Value = CodAnaAzienda
                             RsRigheNetti.Fields("NUMEROLINEA").Value = rigo1
@@ -1356,7 +1357,7 @@ Partial Public Class clsImportEsternoGestionale
                         RsTemp.Fields("ESIGIBILITAIVA").Value = ""
                         ' When SP is True, the payability is "S". Otherwise the ESIGIBILITA read
                         ' from TESTATEDOC1 is used, and it may be empty.
-                        If IsDBNull(RsTestate1.Fields("SP").Value) = False Then
+                        If RsTestate1.EOF = False AndAlso IsDBNull(RsTestate1.Fields("SP").Value) = False Then
                             If RsTestate1.Fields("SP").Value = True Then
                                 RsTemp.Fields("ESIGIBILITAIVA").Value = "S"
                             End If
@@ -1414,7 +1415,7 @@ Partial Public Class clsImportEsternoGestionale
                         RsTemp.Fields("IMPONIBILEIMPORTO").Value = RsTestate.Fields("IMPONIBILE2").Value
                         RsTemp.Fields("IMPOSTA").Value = RsTestate.Fields("IMPOSTA2").Value
                         RsTemp.Fields("ESIGIBILITAIVA").Value = ""
-                        If IsDBNull(RsTestate1.Fields("SP").Value) = False Then
+                        If RsTestate1.EOF = False AndAlso IsDBNull(RsTestate1.Fields("SP").Value) = False Then
 
                             If RsTestate1.Fields("SP").Value = True Then
 
@@ -1471,7 +1472,7 @@ Partial Public Class clsImportEsternoGestionale
                         RsTemp.Fields("IMPONIBILEIMPORTO").Value = RsTestate.Fields("IMPONIBILE3").Value
                         RsTemp.Fields("IMPOSTA").Value = RsTestate.Fields("IMPOSTA3").Value
                         RsTemp.Fields("ESIGIBILITAIVA").Value = ""
-                        If IsDBNull(RsTestate1.Fields("SP").Value) = False Then
+                        If RsTestate1.EOF = False AndAlso IsDBNull(RsTestate1.Fields("SP").Value) = False Then
 
                             If RsTestate1.Fields("SP").Value = True Then
 
@@ -1529,7 +1530,7 @@ Partial Public Class clsImportEsternoGestionale
                         RsTemp.Fields("IMPONIBILEIMPORTO").Value = RsTestate.Fields("IMPONIBILE4").Value
                         RsTemp.Fields("IMPOSTA").Value = RsTestate.Fields("IMPOSTA4").Value
                         RsTemp.Fields("ESIGIBILITAIVA").Value = ""
-                        If IsDBNull(RsTestate1.Fields("SP").Value) = False Then
+                        If RsTestate1.EOF = False AndAlso IsDBNull(RsTestate1.Fields("SP").Value) = False Then
 
                             If RsTestate1.Fields("SP").Value = True Then
 
@@ -1587,7 +1588,7 @@ Partial Public Class clsImportEsternoGestionale
                         RsTemp.Fields("IMPONIBILEIMPORTO").Value = RsTestate.Fields("IMPONIBILE5").Value
                         RsTemp.Fields("IMPOSTA").Value = RsTestate.Fields("IMPOSTA5").Value
                         RsTemp.Fields("ESIGIBILITAIVA").Value = ""
-                        If IsDBNull(RsTestate1.Fields("SP").Value) = False Then
+                        If RsTestate1.EOF = False AndAlso IsDBNull(RsTestate1.Fields("SP").Value) = False Then
 
                             If RsTestate1.Fields("SP").Value = True Then
 
@@ -1919,7 +1920,7 @@ Partial Public Class clsImportEsternoGestionale
                     RsScadDoc = New ADODB.Recordset
                     RsTemp = New ADODB.Recordset
 
-                    RsScadDoc.Open("SELECT * FROM TESTATEDOCDDT WHERE NUMEROFATTURACOL=" & RsTestate.Fields("NUMEROFATTURA").Value & " AND CODICEAZ=" & CodiceAzG & " AND ANNO=" & RsTestate.Fields("ANNO").Value & " AND SEZIONALE=" & RsTestate.Fields("SEZIONALE").Value & "", BaseMAG, adOpenKeyset, adLockReadOnly)
+                    RsScadDoc.Open("SELECT * FROM TESTATEDOCDDT WHERE NUMEROFATTURACOL=" & RsTestate.Fields("NUMEROFATTURA").Value & " AND CODICEAZ=" & CodiceAzG & " AND ANNO=" & RsTestate.Fields("ANNO").Value & " AND SEZIONALE=" & If(IsDBNull(RsTestate.Fields("SEZIONALE").Value), "NULL", RsTestate.Fields("SEZIONALE").Value) & "", BaseMAG, adOpenKeyset, adLockReadOnly)
                     RsTemp.Open("SELECT * FROM R_DDT WHERE NTESTATA=" & NTestata & " AND CODICEAZ='" & CodAnaAzienda & "'", Base, adOpenKeyset, adLockOptimistic)
 
                     Do While RsScadDoc.EOF = False
