@@ -368,17 +368,18 @@ Partial Public Class clsImportEsternoGestionale
                     ' The invoice is deserialized only to read FormatoTrasmissione.
                     Dim xmls As New Xml.Serialization.XmlSerializer(GetType(FatturaElettronicaType))
                     Dim altreFatture As FatturaElettronicaType = Nothing
-                    Dim objStreamReader As New System.IO.StreamReader(FileDaImportare)
-                    altreFatture = CType(xmls.Deserialize(objStreamReader), FatturaElettronicaType)
-                    objStreamReader.Close()
+                    Using objStreamReader As New System.IO.StreamReader(FileDaImportare)
+                        altreFatture = CType(xmls.Deserialize(objStreamReader), FatturaElettronicaType)
+                        objStreamReader.Close()
+                    End Using
                     FormatoTrasmissione = altreFatture.FatturaElettronicaHeader.DatiTrasmissione.FormatoTrasmissione.ToString
                 Catch ex As Exception
                     ' Any read or parse failure, such as an unreadable file or a missing header,
                     ' falls back to this format.
                     FormatoTrasmissione = "FSM10"
                 End Try
-                ' Conversion and printing get the original file name, not the extracted file.
-                FileX = ConvertiFileStampa(NomeFilexml, FormatoTrasmissione, FoglioStile)
+                ' The extracted XML is converted; the preview also gets the original file name.
+                FileX = ConvertiFileStampa(FileDaImportare, FormatoTrasmissione, FoglioStile)
                 StampaXml(FileX, FoglioStile, NomeFilexml)
 
             Else
