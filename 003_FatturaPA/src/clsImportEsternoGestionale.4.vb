@@ -124,10 +124,10 @@ Partial Public Class clsImportEsternoGestionale
     ''' </summary>
     Private Function InportaRighiBolle(Ntestata As Long, NtestataVen As Long) As Boolean
         InportaRighiBolle = False
+        Dim RsBolle As New ADODB.Recordset
+        Dim RR As New ADODB.Recordset
         Try
             Dim TrovatoDDT As Boolean = False
-            Dim RsBolle As New ADODB.Recordset
-            Dim RR As New ADODB.Recordset
             Dim RR1 As New ADODB.Recordset
             Dim RR2 As New ADODB.Recordset
             Dim NUMERODDT As String = ""
@@ -196,17 +196,22 @@ Partial Public Class clsImportEsternoGestionale
 
         Catch ex As Exception
             GestioneErroreNet(0, ex.Message, "InportaRighiBolle", False)
+            If RsBolle IsNot Nothing AndAlso RsBolle.State = 1 Then RsBolle.Close()
+            If RR IsNot Nothing AndAlso RR.State = 1 Then
+                If RR.EditMode <> 0 Then RR.CancelUpdate()
+                RR.Close()
+            End If
         End Try
     End Function
 
     Public Sub VerificaCreazioneFatture(Da As Date, A As Date)
+        Dim CN As New ADODB.Connection
+        Dim RsFatture As New ADODB.Recordset
+        Dim RsFr As New ADODB.Recordset
         Try
             RiapriDTB()
-            Dim CN As New ADODB.Connection
             Dim Stringa As String
             Dim Serv As String
-            Dim RsFatture As New ADODB.Recordset
-            Dim RsFr As New ADODB.Recordset
             Dim PROGRINVIO As Long
             Dim Mess1 As String
             Dim cartellaFileXml As String
@@ -244,6 +249,7 @@ Partial Public Class clsImportEsternoGestionale
                         RsFr.Close()
                         RsFr = Nothing
                         RsFr = New ADODB.Recordset
+                        If Messs = "" Then Messs = "NULL"
                         'CODICESEZIONALE
                         RsFr.Open("SELECT * FROM SEZIONALI WHERE CODICEAZ=" & CLng(Serv) & " AND CODICESEZIONALE=" & Messs & " AND TIPO='Fatture elettroniche' AND ANNO<=" & Year(Da) & "", CN, 1, 1)
                         If RsFr.EOF Then
@@ -312,6 +318,9 @@ Partial Public Class clsImportEsternoGestionale
 
         Catch ex As Exception
             GestioneErroreNet(0, ex.Message, "VerificaCreazioneFatture", False)
+            If RsFr IsNot Nothing AndAlso RsFr.State = 1 Then RsFr.Close()
+            If RsFatture IsNot Nothing AndAlso RsFatture.State = 1 Then RsFatture.Close()
+            If CN.State = 1 Then CN.Close()
         End Try
     End Sub
     Public Function RestituisciNrTestataVendite(CodiceAzAE As String, NTestataJalvevio As Long) As Long

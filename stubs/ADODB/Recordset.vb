@@ -361,6 +361,30 @@ Namespace ADODB
             End Using
         End Sub
 
+        ' adEditNone, adEditInProgress or adEditAdd.
+        Public ReadOnly Property EditMode As Integer
+            Get
+                If Not Pending() Then Return 0
+                Return If(_rows(_pos).IsNew, 2, 1)
+            End Get
+        End Property
+
+        ' A new row is dropped and the last row becomes current; an edited row is read again.
+        Public Sub CancelUpdate()
+            CheckOpen()
+            If Not Pending() Then Return
+            Dim row As Row = _rows(_pos)
+            If row.IsNew Then
+                _rows.RemoveAt(_pos)
+                _pos = Math.Max(0, _rows.Count - 1)
+                Return
+            End If
+            For t As Integer = 0 To _tables.Count - 1
+                Reload(_conn.Sqlite, row, t)
+            Next
+            Array.Clear(row.Changed, 0, row.Changed.Length)
+        End Sub
+
         ' A row being edited and not yet saved is dropped.
         Public Sub Close()
             CheckOpen()
