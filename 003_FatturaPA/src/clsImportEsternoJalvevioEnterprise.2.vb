@@ -552,6 +552,8 @@ Partial Public Class clsImportEsternoJalvevioEnterprise
                             rsRigo.Fields("IMPORTOTOTALEDOCUMENTO").Value = rs.Fields("TOTALEEURO").Value
                         End If
                     End If
+                    rsVT.Close()
+                    rsVT = Nothing
                 Else
                     rsRigo.Fields("IMPORTOTOTALEDOCUMENTO").Value = rs.Fields("TOTALEEURO").Value
                 End If
@@ -589,7 +591,7 @@ Partial Public Class clsImportEsternoJalvevioEnterprise
 
                 End If
 
-                If CDec(rs.Fields("PercScEcobonus").Value) <> 0 Then
+                If Not IsDBNull(rs.Fields("PercScEcobonus").Value) AndAlso CDec(rs.Fields("PercScEcobonus").Value) <> 0 Then
 
                     'scontoEcobonus
                     rsRigo = New Recordset
@@ -641,6 +643,8 @@ Partial Public Class clsImportEsternoJalvevioEnterprise
                 Base.Execute(ConvSQL("DELETE * FROM R_DDT WHERE NTESTATA=" & NewNTestata & " AND CODICEAZ='" & SqlCodAnaAzienda & "'", True, False))
                 Base.Execute(ConvSQL("DELETE * FROM R_LINEADDT WHERE NTESTATA=" & NewNTestata & " AND CODICEAZ='" & SqlCodAnaAzienda & "'", True, False))
                 Base.Execute(ConvSQL("DELETE * FROM R_DATIBENISERVIZI WHERE NTESTATA=" & NewNTestata & " AND CODICEAZ='" & SqlCodAnaAzienda & "'", True, False))
+                EseguiConParametri("DELETE FROM R_Articolifornitore WHERE NTESTATA=? AND CODICEAZ=?", NewNTestata, CodAnaAzienda)
+                EseguiConParametri("DELETE FROM R_altriDatiGestionali WHERE NTESTATA=? AND CODICEAZ=?", NewNTestata, CodAnaAzienda)
 
 
                 ' Closing Base also closes every Recordset still open on it. No recordset
@@ -701,9 +705,9 @@ Partial Public Class clsImportEsternoJalvevioEnterprise
                             rsIva = Nothing
                             ' A line with an empty VAT code and price 0 also needs the 0%
                             ' summary row.
-                            If Trim(rsRigoV.Fields("CodiceIVA").Value) = "" And rsRigoV.Fields("Prezzo").Value = 0 Then AggiungiAliquota0 = True
+                            If Trim(rsRigoV.Fields("CodiceIVA").Value & "") = "" And rsRigoV.Fields("Prezzo").Value = 0 Then AggiungiAliquota0 = True
 
-                            rsRigo.Fields("NATURA").Value = TrovaNatura(rsRigoV.Fields("CodiceIVA").Value)
+                            rsRigo.Fields("NATURA").Value = TrovaNatura(rsRigoV.Fields("CodiceIVA").Value & "")
 
                             rsRigo.Fields("QTA").Value = rsRigoV.Fields("qta").Value
                             rsRigo.Fields("UM").Value = rsRigoV.Fields("um").Value
@@ -830,7 +834,7 @@ Partial Public Class clsImportEsternoJalvevioEnterprise
                                 rsRigo.Fields("TIPOSCONTO").Value = "SC"
                                 rsRigo.Fields("PERCENTUALESCONTO").Value = rsRigoV.Fields("Sconto2").Value
                                 rsRigo.Fields("IMPORTOSCONTO").Value = ConvertiScontoAPrezzoUnitario(rsRigoV.Fields("Prezzo").Value - ScontoIp, CDec(rsRigoV.Fields("Sconto2").Value))
-                                ScontoIp = rsRigo.Fields("IMPORTOSCONTO").Value
+                                ScontoIp = ScontoIp + CDec(rsRigo.Fields("IMPORTOSCONTO").Value)
                                 rsRigo.Update()
                                 rsRigo.Close()
                                 rsRigo = Nothing
@@ -958,6 +962,8 @@ Partial Public Class clsImportEsternoJalvevioEnterprise
                             nRigoVen = nRigoVen + 1
                             rsAltriDati.MoveNext()
                         End While
+                        rsAltriDati.Close()
+                        rsAltriDati = Nothing
 
                         rsDocCorrelati = New Recordset
                         rsDocCorrelati.Open("SELECT * FROM [RighiDocDatiDocumentiCorrelati] WHERE NTESTATA=" & NTestataJalvevio & " AND CODICEAZ='" & SqlCodiceAzJalvevio & "' AND ANNO='" & SqlAnnoJalvevio & "' AND RigoDoc=" & rsRigoV.Fields("Rigo").Value & "", BaseMAG, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
@@ -1084,8 +1090,9 @@ Partial Public Class clsImportEsternoJalvevioEnterprise
                     rsRigo.Fields("NTESTATA").Value = NewNTestata
                     rsRigo.Fields("codiceaz").Value = CodAnaAzienda
                     ' The expense line takes the number after the last item line.
-                    ' ContaRighiVen is not advanced by it.
+                    ' ContaRighiVen is then advanced past it.
                     rsRigo.Fields("NUMEROLINEA").Value = ContaRighiVen
+                    ContaRighiVen = ContaRighiVen + 1
                     rsRigo.Fields("DESCRIZIONE").Value = "Spese Aggiuntive"
                     rsRigo.Fields("PREZZOUNITARIO").Value = rs.Fields("TotaleSpese").Value
                     rsRigo.Fields("PREZZOTOTALE").Value = rs.Fields("TotaleSpese").Value
@@ -1427,6 +1434,7 @@ Partial Public Class clsImportEsternoJalvevioEnterprise
                         rsRigo.Fields("NTESTATA").Value = NewNTestata
                         rsRigo.Fields("CODICEAZ").Value = CodAnaAzienda
                         rsRigo.Fields("NRIGO").Value = nRigoVen
+                        rsRigo.Fields("ALIQUOTAIVA").Value = "0"
                         rsIva = New Recordset
                         vbCausale = ""
                         'DISCRIMINA IVA
@@ -1706,10 +1714,14 @@ Partial Public Class clsImportEsternoJalvevioEnterprise
             End If
 
         Catch ex As Exception
-            ' Exceptions are reported and not rethrown. The caller gets the last value
-            ' assigned to the function name, which may already be the new NTESTATA. An
-            ' exception also skips the closing of BaseMAG and of the open recordsets.
+            ' Exceptions are reported and not rethrown. The caller gets 0, so an incomplete
+            ' import is never returned as a valid header. BaseMAG is closed here, which also
+            ' closes the recordsets still open on it.
             GestioneErroreNet(0, ex.Message, "", False)
+            ImportaDaJalvevioEnterprise = 0
+            If BaseMAG IsNot Nothing Then
+                If BaseMAG.State <> ObjectStateEnum.adStateClosed Then BaseMAG.Close()
+            End If
         End Try
 
     End Function
