@@ -142,10 +142,10 @@ Partial Public Class clsImportEsternoJalvevioEnterprise
             RsComp = Nothing
 
             ' A blank VAT code with zero price also raises the zero-rate flag.
-            If Trim(Rs1.Fields("CodiceIVA").Value) = "" And Rs1.Fields("Prezzo").Value = 0 Then
+            If Trim(Rs1.Fields("CodiceIVA").Value & "") = "" And Rs1.Fields("Prezzo").Value = 0 Then
               AggiungiAliquota0 = True
             End If
-            Rs2.Fields("NATURA").Value = TrovaNatura(Rs1.Fields("CodiceIVA").Value)
+            Rs2.Fields("NATURA").Value = TrovaNatura(Rs1.Fields("CodiceIVA").Value & "")
             Rs2.Fields("QTA").Value = Rs1.Fields("qta").Value
             Rs2.Fields("UM").Value = Rs1.Fields("um").Value
             ' RITENUTA stays at the empty string set above unless ImponibileRitenuta is present
@@ -209,12 +209,13 @@ Partial Public Class clsImportEsternoJalvevioEnterprise
                 NumeroRigo = NumeroRigo + 1
               End If
             End If
-            ' The discount base is reset only for TipoRigo 0. For other row types, the value left
-            ' by the previous line is carried into the cascade.
+            ' The discount base is reset here for TipoRigo 0, and again below before the cascade
+            ' for every row type that has discounts.
             ScontoFisso_Appoggio = 0
           End If
 
           If Rs1.Fields("TipoRigo").Value <> "1" Then
+            ScontoFisso_Appoggio = 0
             'SCONTI
             If CDec(Rs1.Fields("Sconto1").Value) <> 0 Then
               Rs2 = New ADODB.Recordset
@@ -244,10 +245,10 @@ Partial Public Class clsImportEsternoJalvevioEnterprise
               Rs2.Fields("NRIGO").Value = NumeroRigo
               Rs2.Fields("TIPOSCONTO").Value = "SC"
               Rs2.Fields("PERCENTUALESCONTO").Value = Rs1.Fields("Sconto2").Value
-              ' This is a cascading discount. The base is Prezzo minus the amount stored by the
-              ' previous step, and this step's amount then replaces that base for the next one.
+              ' This is a cascading discount. The base is Prezzo minus the amounts stored by the
+              ' earlier steps, and this step's amount is then added to them for the next one.
               Rs2.Fields("IMPORTOSCONTO").Value = ConvertiScontoAPrezzoUnitario(Rs1.Fields("Prezzo").Value - ScontoFisso_Appoggio, Rs1.Fields("Sconto2").Value)
-              ScontoFisso_Appoggio = Rs2.Fields("IMPORTOSCONTO").Value
+              ScontoFisso_Appoggio = ScontoFisso_Appoggio + CDec(Rs2.Fields("IMPORTOSCONTO").Value)
               Rs2.Update()
               Rs2.Close()
               Rs2 = Nothing
