@@ -211,16 +211,16 @@ Partial Public Class clsImportEsternoJalvevioEnterprise
                         Dim serialisattore As New System.Xml.Serialization.XmlSerializer(GetType(FatturaElettronicaType))
                         Dim recuperato As FatturaElettronicaType
                         ' legge da file
-                        Dim lettore As New System.IO.StreamReader(NomeFileDaLeggere)
-                        recuperato = DirectCast(serialisattore.Deserialize(lettore), FatturaElettronicaType)
-                        lettore.Close()
+                        Using lettore As New System.IO.StreamReader(NomeFileDaLeggere)
+                            recuperato = DirectCast(serialisattore.Deserialize(lettore), FatturaElettronicaType)
+                        End Using
                         txtFormatoTrasmissione = recuperato.FatturaElettronicaHeader.DatiTrasmissione.FormatoTrasmissione.ToString
                     Catch ex As Exception
                         ' Any failure to extract, open or deserialize the file falls back to this
                         ' format, so printing still goes ahead.
                         txtFormatoTrasmissione = "FSM10"
                     End Try
-                    NomeFileXmlDaStampare = ConvertiFileStampa(NomeFileXmlDaLeggere, txtFormatoTrasmissione, FoglioStile)
+                    NomeFileXmlDaStampare = ConvertiFileStampa(NomeFileDaLeggere, txtFormatoTrasmissione, FoglioStile)
 
                     StampaXml(NomeFileXmlDaStampare, FoglioStile, NomeFileXmlDaLeggere)
                 Else
