@@ -102,10 +102,10 @@ NonEnAbilitato:
     ''' XML file is missing or does not match, shows a warning form and stops.
     ''' </summary>
     Sub VerificaCreazioneFatture(Da As Date, A As Date)
+        Dim Connessione As New ADODB.Connection
         Try
             RiapriDTB()
 
-            Dim Connessione As New ADODB.Connection
             Dim ConnessioneDati As String
             Dim Rstest As New ADODB.Recordset
             Dim ldata As New ADODB.Recordset
@@ -183,6 +183,8 @@ NonEnAbilitato:
                             End If
                         End If
                     End If
+                    ldata.Close()
+                    ldata = Nothing
 
                 End If
 
@@ -204,6 +206,7 @@ ProxFat2:
 
         Catch ex As Exception
             GestioneErroreNet(0, ex.Message, "VerificaCreazioneFatture", False)
+            If (Connessione.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then Connessione.Close()
         End Try
     End Sub
 
