@@ -745,9 +745,14 @@ Partial Public Class clsImportEsternoJalvevioEnterprise
 
         Catch ex As Exception
 
-            ' Errors are reported here and not rethrown. The caller receives whatever NTestataFT
-            ' held when the error occurred.
+            ' Errors are reported here and not rethrown. The caller receives 0 when an error
+            ' occurred, so an incomplete import is never returned as a valid header. BaseMAG is
+            ' closed here, which also closes the recordsets still open on it.
             GestioneErroreNet(0, ex.Message, "", False)
+            NTestataFT = 0
+            If BaseMAG IsNot Nothing Then
+                If BaseMAG.State <> ObjectStateEnum.adStateClosed Then BaseMAG.Close()
+            End If
 
         End Try
 
