@@ -59,21 +59,23 @@ Partial Public Class clsImportEsternoJalvevioEnterprise
             ' through the steps below.
             RiapriDTB()
 
-            AggiornaFoglioDiStile()
-
-            Conversioni(ForzaConversioni)
-
-            ' Close and release errors are ignored so they cannot reach the outer handler.
             Try
-                Base.Close()
-            Catch ex As Exception
+                AggiornaFoglioDiStile()
 
-            End Try
+                Conversioni(ForzaConversioni)
+            Finally
+                ' Close and release errors are ignored so they cannot reach the outer handler.
+                Try
+                    Base.Close()
+                Catch ex As Exception
 
-            Try
-                Base = Nothing
-            Catch ex As Exception
+                End Try
 
+                Try
+                    Base = Nothing
+                Catch ex As Exception
+
+                End Try
             End Try
 
         Catch ex As Exception
