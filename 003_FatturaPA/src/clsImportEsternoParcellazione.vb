@@ -103,15 +103,17 @@ Public Class clsImportEsternoParcellazione
                     ' The transmission format is read from the XML header. If the file cannot be
                     ' read as an invoice, "FSM10" is used instead.
                     Dim serializer As New System.Xml.Serialization.XmlSerializer(GetType(FatturaElettronicaType))
-                    Dim fileStream As System.IO.StreamReader = New StreamReader(NomeFilexml)
-                    Dim InfoFattura As FatturaElettronicaType = serializer.Deserialize(fileStream)
-                    fileStream.Close()
+                    Dim InfoFattura As FatturaElettronicaType
+                    Using fileStream As System.IO.StreamReader = New StreamReader(NomeFilexmlDaStampare)
+                        InfoFattura = serializer.Deserialize(fileStream)
+                        fileStream.Close()
+                    End Using
                     TipoDoc = InfoFattura.FatturaElettronicaHeader.DatiTrasmissione.FormatoTrasmissione.ToString
                 Catch ex As Exception
                     TipoDoc = "FSM10"
                 End Try
 
-                PdfGenerato = ConvertiFileStampa(NomeFilexml, TipoDoc, FogliodiStile)
+                PdfGenerato = ConvertiFileStampa(NomeFilexmlDaStampare, TipoDoc, FogliodiStile)
                 StampaXml(PdfGenerato, FogliodiStile, NomeFilexml)
             Else
                 MsgBox("Generare il file xml prima di stampare", vbInformation Or vbOKOnly, "Controllo:")
@@ -194,6 +196,7 @@ Public Class clsImportEsternoParcellazione
             CodiceAzG = CodiceAzAE
             VerificaAziendaMAParcellazione(CodiceAzG, False)
             ConnessioneMAG = CostruisciConnessioneZallaFenParcellazione()
+            BaseMAG = New ADODB.Connection
             BaseMAG.ConnectionString = ConnessioneMAG
             BaseMAG.Open()
 
@@ -279,7 +282,7 @@ Public Class clsImportEsternoParcellazione
             If Not Rs1.EOF Then
 
                 Dim RsNatura As New ADODB.Recordset
-                RsNatura.Open("SELECT * FROM SEZIONALI WHERE CodiceAz=" & CodiceAzG & " AND CodiceSezionale=" & Rs1.Fields("SEZIONALE").Value & "", BaseMAG, 1, 1)
+                RsNatura.Open("SELECT * FROM SEZIONALI WHERE CodiceAz=" & CodiceAzG & " AND CodiceSezionale=" & If(IsDBNull(Rs1.Fields("SEZIONALE").Value), "NULL", Rs1.Fields("SEZIONALE").Value) & "", BaseMAG, 1, 1)
                 Dim SiglaSezionale As String = ""
                 If Not RsNatura.EOF Then
                     If IsDBNull(RsNatura.Fields("SIGLA").Value) = False Then
@@ -865,7 +868,7 @@ Public Class clsImportEsternoParcellazione
                         RsGenerali.Update()
                         If RsGenerali.Fields("ALIQUOTAIVA").Value = 0 Then
                             If RsGenerali.Fields("NATURA").Value = "N2.2" Then
-                                NatureFissaImportoZero = True
+                                NatureFissaImportoZero = False
                             End If
                         End If
                         NRigo = NRigo + 1
@@ -984,8 +987,8 @@ Public Class clsImportEsternoParcellazione
                     End If
                 End If
                 ' The extra zero-amount N2.2 summary row is added only while the flag is still
-                ' set. Any imported line or the first VAT slot with rate 0 and nature N2.2 sets
-                ' it. A rate 0, N2.2 entry in slots 2 to 5 clears it.
+                ' set. Any imported line with rate 0 and nature N2.2 sets it. A rate 0, N2.2
+                ' entry in slots 1 to 5 clears it.
                 If NatureFissaImportoZero = True Then
                     RsGenerali.AddNew()
                     RsGenerali.Fields("NTESTATA").Value = NTestataGenerali
@@ -1189,6 +1192,10 @@ Public Class clsImportEsternoParcellazione
 
             End If
         Catch ex As Exception
+            Try
+                If BaseMAG IsNot Nothing AndAlso BaseMAG.State <> ADODB.ObjectStateEnum.adStateClosed Then BaseMAG.Close()
+            Catch
+            End Try
             ' TestoControllo names the step that failed. Errors are reported here and not
             ' rethrown, so the caller gets whatever number was set before the failure.
             GestioneErroreNet(0, ex.Message, "ImportaDaJalvevioParcellazione " & TestoControllo, False)
@@ -1254,7 +1261,7 @@ Public Class clsImportEsternoParcellazione
         End Try
     End Function
     ''' <summary>
-    ''' Filters on CodAnaAzienda and TIPODOCP 1. Returns True only when PERCCASSAPREVIDENZA is above
+    ''' Filters on CodiceAzG and TIPODOCP 1. Returns True only when PERCCASSAPREVIDENZA is above
     ''' 0.
     ''' </summary>
     Private Function TipoCalcoloRitenutaConPrevidenza() As Boolean
@@ -1267,7 +1274,7 @@ Public Class clsImportEsternoParcellazione
 
             Rs1 = New ADODB.Recordset
 
-            Rs1.Open("SELECT PERCCASSAPREVIDENZA FROM AZIENDE WHERE CODICEANA=" & CodAnaAzienda & " AND TIPODOCP=1", BaseMAG, 1, 1)
+            Rs1.Open("SELECT PERCCASSAPREVIDENZA FROM AZIENDE WHERE CODICEANA=" & CodiceAzG & " AND TIPODOCP=1", BaseMAG, 1, 1)
             If Rs1.EOF = False Then
                 If IsDBNull(Rs1.Fields("PERCCASSAPREVIDENZA").Value) = False Then
                     If Rs1.Fields("PERCCASSAPREVIDENZA").Value > 0 Then
@@ -1622,7 +1629,7 @@ Public Class clsImportEsternoParcellazione
             Exit Function
 
         Catch ex As Exception
-            GestioneErroreNet(0, RestituisciDescrizioneConto, "", False)
+            GestioneErroreNet(0, ex.Message, "", False)
         End Try
     End Function
 
@@ -1639,11 +1646,11 @@ Public Class clsImportEsternoParcellazione
     ''' does not match.
     ''' </summary>
     Public Sub VerificaCreazioneFatture(ByVal Da As Date, ByVal A As Date)
+        ' This local connection hides the class field, so the import's connection is not
+        ' touched.
+        Dim BaseMAG As New ADODB.Connection
         Try
             RiapriDTB()
-            ' This local connection hides the class field, so the import's connection is not
-            ' touched.
-            Dim BaseMAG As New ADODB.Connection
             Dim ConnessioneMAG As String
             Dim Rs1 As ADODB.Recordset
             Dim Rs2 As ADODB.Recordset
@@ -1679,6 +1686,7 @@ Public Class clsImportEsternoParcellazione
                 If IsDBNull(Rs1.Fields("SEZIONALE").Value) = False Then
                     AnnoSezionale = Rs1.Fields("SEZIONALE").Value
                 End If
+                If AnnoSezionale = "" Then AnnoSezionale = "NULL"
                 Rs2 = New ADODB.Recordset
                 Rs2.Open("SELECT * FROM SEZIONALI WHERE CODICEAZ=" & WkCodiceAz & " AND CODICESEZIONALE=" & AnnoSezionale & " AND TIPO='Fatture elettroniche' AND ANNO<=" & Year(Da) & "", BaseMAG, 1, 1)
 
@@ -1742,6 +1750,10 @@ PassoSuccessivo2:
             Rs1 = Nothing
 
         Catch ex As Exception
+            Try
+                If BaseMAG.State <> ADODB.ObjectStateEnum.adStateClosed Then BaseMAG.Close()
+            Catch
+            End Try
             GestioneErroreNet(0, ex.Message, "VerificaCreazioneFatture", False)
         End Try
 
