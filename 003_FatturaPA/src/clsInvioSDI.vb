@@ -238,8 +238,13 @@ Public Class clsInvioSDI
             client.Endpoint.Binding.CloseTimeout = New System.TimeSpan(0, 3, 0)
             client.Endpoint.Binding.SendTimeout = New System.TimeSpan(0, 3, 0)
             client.Endpoint.Binding.ReceiveTimeout = New System.TimeSpan(0, 3, 0)
-            client.Open()
-            Response = client.RiceviFile(Request)
+            Try
+                client.Open()
+                Response = client.RiceviFile(Request)
+            Catch
+                client.Abort()
+                Throw
+            End Try
             DataOraRicezione = Response.DataOraRicezione
             IdentificativoSdI = Response.IdentificativoSdI
 
@@ -415,6 +420,7 @@ Public Class clsInvioSDI
             ' When there is no row or no usable file name, nothing is downloaded and no message is
             ' shown; the flag is cleared before leaving.
             If Len(ID) = 0 Then
+                Connessione.Close()
                 FaseScaricamentoSDI = False
                 Exit Function
             End If
@@ -991,7 +997,7 @@ Public Class clsInvioSDI
             X = New X509Certificate2(My.Resources.sogei_authclient, "<PASSWORD_CERTIFICATO>", X509KeyStorageFlags.DefaultKeySet)
             client.ClientCredentials.ClientCertificate.Certificate = X
             client.Open()
-            ResponseError = client.NotificaEsito(ProgressivoInvio, Path.GetFileName(Nomefilexml), byteFile, Request1)
+            ResponseError = client.NotificaEsito(IdentificativoSDI, Path.GetFileName(Nomefilexml), byteFile, Request1)
             Esito = ResponseError.ToString
             ' Any other result leaves the function False and shows no message.
             Select Case Esito
@@ -1053,7 +1059,7 @@ Public Class clsInvioSDI
             X = New X509Certificate2(My.Resources.sogei_authclient, "<PASSWORD_CERTIFICATO>", X509KeyStorageFlags.DefaultKeySet)
             client.ClientCredentials.ClientCertificate.Certificate = X
             client.Open()
-            ResponseError = client.NotificaEsito(ProgressivoInvio, Path.GetFileName(Nomefilexml), byteFile, Request1)
+            ResponseError = client.NotificaEsito(IdentificativoSDI, Path.GetFileName(Nomefilexml), byteFile, Request1)
             Esito = ResponseError.ToString
             Select Case Esito
                 Case "ES01"
