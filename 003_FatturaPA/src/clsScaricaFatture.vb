@@ -45,6 +45,7 @@ Public Class clsScaricaFatture
 
   Function VerificaFattureAcqusti(CodiceAz As Long) As Boolean
     SilenteAPI = True
+    Try
     ' Written before PROGRAMMADIORIGINE is set, so this marker carries whatever prefix was there
     ' before.
     GestioneErroreNet(0, PROGRAMMADIORIGINE & "0 ", "VerificaFattureAcqusti", True)
@@ -67,8 +68,10 @@ Public Class clsScaricaFatture
 
     GestioneErroreNet(0, PROGRAMMADIORIGINE & "4 ", "VerificaFattureAcqusti", True)
 
-    SilenteAPI = False
-    Return retB
+      Return retB
+    Finally
+      SilenteAPI = False
+    End Try
 
   End Function
 
