@@ -60,7 +60,7 @@ Partial Public Class frmElencoFattureContabilita
                                 RegistraInZallaFenGestionale()
                             Case "ENTERPRISE"
                                 RegistraInJalvevioEnterprise()
-                            Case "ParcellazioneUI"
+                            Case "PARCELLAZIONE"
                                 RegistraInZallaFenParcellazione()
                         End Select
                     Else
@@ -155,10 +155,8 @@ Partial Public Class frmElencoFattureContabilita
                             End If
                             BRig = GR.GetChildRows
                             ' Account updates take the line rows from the first child row of the
-                            ' header. A header without child rows raises an exception here, and
-                            ' the outer handler then stops the loop for all remaining checked
-                            ' rows.
-                            BRRad = BRig(0).GetChildRows
+                            ' header. A header without child rows has no lines to update.
+                            If BRig IsNot Nothing AndAlso BRig.Length > 0 Then BRRad = BRig(0).GetChildRows Else BRRad = New GridEXRow() {}
                             For R = 0 To BRRad.Length - 1
                                 GRRad = BRRad(R)
                                 If IsNothing(GRRad.Cells("CONTO").Value) = True Then
@@ -817,8 +815,11 @@ Partial Public Class frmElencoFattureContabilita
                         Dim Reader As New System.IO.StreamReader(GRig.Cells("NOMEFILEXML").Value.ToString)
                         Dim serializer As System.Xml.Serialization.XmlSerializer = New System.Xml.Serialization.XmlSerializer(GetType(FatturaElettronicaType))
                         Dim fatturaelettronica As FatturaElettronicaType
-                        fatturaelettronica = CType(serializer.Deserialize(Reader), FatturaElettronicaType)
-                        Reader.Close()
+                        Try
+                            fatturaelettronica = CType(serializer.Deserialize(Reader), FatturaElettronicaType)
+                        Finally
+                            Reader.Close()
+                        End Try
                         ' Only the first invoice body is read, so attachments of any further
                         ' bodies in the same file are not exported.
                         Dim FatturaElettronicaBody01 As FatturaElettronicaBodyType = fatturaelettronica.FatturaElettronicaBody(0)
@@ -988,8 +989,8 @@ Partial Public Class frmElencoFattureContabilita
                             Exit Sub
                         End If
                     End If
-                    ' Errors while staging or zipping are swallowed, so the "export finished"
-                    ' message below is shown even if nothing was written.
+                    ' Errors while staging or zipping are logged and end the command before
+                    ' the "export finished" message below.
                     Try
                         If Directory.Exists(NomeFileConf) = False Then
                             Directory.CreateDirectory(NomeFileConf)
@@ -1027,9 +1028,11 @@ Partial Public Class frmElencoFattureContabilita
                                                                 Kill(PathNomeFile)
                                                             Catch ex As Exception
                                                                 GestioneErroreNet(0, ex.Message, Me.Text & " Esporta file")
+                                                                RsUP.Close()
                                                                 Continue For
                                                             End Try
                                                         Else
+                                                            RsUP.Close()
                                                             Continue For
                                                         End If
                                                     End If
@@ -1065,7 +1068,8 @@ Partial Public Class frmElencoFattureContabilita
                         End If
                         classeFIleFatture = Nothing
                     Catch ex As Exception
-
+                        GestioneErroreNet(0, ex.Message, Me.Text & " Esporta file")
+                        Exit Sub
                     End Try
                     Try
                         If TsPlus = False Then
