@@ -161,7 +161,7 @@ Partial Public Class frmElencoFattureContabilita
                         Case "GESTIONALE"
                             UiCommandManager1.Commands("Apri in ZallaFen Gestionale").IsEnabled = True
                             UiCommandManager1.Commands("Registra in ZallaFen Gestionale").IsEnabled = True
-                        Case "ParcellazioneUI"
+                        Case "PARCELLAZIONE"
                             UiCommandManager1.Commands("Apri in ZallaFen Parcellazione").IsEnabled = True
                             UiCommandManager1.Commands("Registra in ZallaFen Parcellazione").IsEnabled = True
                     End Select
@@ -199,6 +199,7 @@ Partial Public Class frmElencoFattureContabilita
             '
             On Error GoTo ERR_ElencaFatture
 
+            If RecFatture.State = ADODB.ObjectStateEnum.adStateClosed Then GoTo PROSSIMO
             Do While RecFatture.EOF = False
                 NomeFile = xmlPath & "\" & RecFatture.Fields("NOMEFILE").Value
                 'CONTROLLO SE E' UNA FATTURA SEMPLIFICATA
@@ -358,8 +359,10 @@ Partial Public Class frmElencoFattureContabilita
                     ' One file may hold several bodies under one header. Each body becomes its own
                     ' grid row with the same NTESTATA, parties and file name, and each body counts
                     ' once more in the supplier and customer tallies.
+                    DatiFat = Nothing
                     DatiFat = MyXmlSer.Deserialize(Reader)
                     Reader.Close()
+                    If IsNothing(DatiFat) Then GoTo PROSS
                     '
                     For i As Integer = 0 To DatiFat.FatturaElettronicaBody.Count - 1 'FACCIO UN CICLO COME SE CI FOSSERO PIU TESTATE IN CASO FOSSERO PIU FATTURE NEL FILE XML
                         FatturaElettronicaLinee = DatiFat.FatturaElettronicaBody(i)
