@@ -107,6 +107,7 @@ On Error GoTo errlocal
             StringaWait = "Caricamento in corso... " & RsApp.RecordCount & "-"
             On Error GoTo 0
             On Error GoTo errlocal
+            If RsApp.State = ADODB.ObjectStateEnum.adStateClosed Then GoTo ProssimoRegistro
             Do While Not RsApp.EOF
                 ' NOMEFILE is relative to the folder of the current pass. A row whose file no
                 ' longer exists is skipped with no message.
@@ -130,14 +131,14 @@ On Error GoTo errlocal
                     riga("CEDENTE") = RagioneSocialeCedente
                     riga("ANNOABACO") = ""
                     riga("NTESTATAABACO") = "0"
-                    riga("Registrata") = "No"
+                    riga("Registrata") = False
 
                     If Not IsDBNull(RsApp.Fields("ANNOABACO").Value) Then riga("ANNOABACO") = RsApp.Fields("ANNOABACO").Value
                     If Not IsDBNull(RsApp.Fields("NTESTATAABACO").Value) Then riga("NTESTATAABACO") = RsApp.Fields("NTESTATAABACO").Value
                     ' NTESTATAABACO defaults to "0", so a null value reads as not posted. A
                     ' non-numeric value fails here and, through the handler, also leaves it
                     ' unposted.
-                    If CLng(riga("NTESTATAABACO")) <> 0 Then riga("Registrata") = "Si"
+                    If CLng(riga("NTESTATAABACO")) <> 0 Then riga("Registrata") = True
                     RagioneSocialeCedente = Trim(RagioneSocialeCedente)
 
                     riga("CODICEFISCALECEDENTE") = ""
@@ -199,8 +200,12 @@ On Error GoTo errlocal
                 Else
                     fileLetto = New System.IO.StreamReader(NomeFileLetto)
                     serializzatore = New XmlSerializer(GetType(FatturaElettronicaType))
+                    ModuloFatturaElettroncai = Nothing
                     ModuloFatturaElettroncai = CType(serializzatore.Deserialize(fileLetto), FatturaElettronicaType)
                     fileLetto.Close()
+                    If ModuloFatturaElettroncai Is Nothing Then
+                        GoTo Successivo
+                    End If
                     ' Each body in the file gets its own header row. A file holding three invoices
                     ' yields three TESTATE rows with the same NTESTATA and file name.
                     For c As Integer = 0 To ModuloFatturaElettroncai.FatturaElettronicaBody.Count - 1
@@ -523,7 +528,9 @@ errlocal:
                 Err.Number = 0
                 Resume Next
             Case Else
-                SplashScreenManager1.CloseWaitForm()
+                If SplashScreenManager1.IsSplashFormVisible Then
+                    SplashScreenManager1.CloseWaitForm()
+                End If
                 GestioneErroreNet(Err.Number,
                                 Err.Description, "elencafatture", False)
                 Err.Number = 0
