@@ -237,7 +237,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
             rs.Open("SELECT * FROM R_DATIRIEPILOGO WHERE CODICEAZ='" & Replace(basModulo.CodAnaAzienda, "'", "''") & "' AND NTESTATA=" & RW("NTESTATA") & "", basModulo.Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
             Do While Not rs.EOF
                 If Not IsDBNull(rs.Fields("DETRAIBILE").Value) Then
-                    If Dettraibile = 0 Then
+                    If Len(DettraibileTestata) = 0 Then
                         Dettraibile = rs.Fields("DETRAIBILE").Value
                         DettraibileTestata = rs.Fields("DETRAIBILE").Value
                     End If
