@@ -59,7 +59,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
                                 RegistraInZallaFenGestionale()
                             Case "ENTERPRISE"
                                 RegistraInJalvevioEnterprise()
-                            Case "ParcellazioneUI"
+                            Case "PARCELLAZIONE"
                                 RegistraInZallaFenParcellazione()
                         End Select
                     Else
@@ -153,7 +153,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
                                 ' An empty account is always filled. An existing one is
                                 ' replaced only when the dialog's Sovrascrivi option is set.
                                 ' The same rule applies to the lines below.
-                                If IsNothing(row.Item("CONTOTESTATA")) Then
+                                If IsNothing(row.Item("CONTOTESTATA")) OrElse IsDBNull(row.Item("CONTOTESTATA")) Then
                                     row.BeginEdit()
                                     row.Item("CONTOTESTATA") = txt
                                     row.EndEdit()
@@ -178,7 +178,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
                             DR = DS.Tables(1).Select("NTESTATA=" & rowView("NTESTATA"))
                             For J = 0 To DR.Length - 1
                                 row = DR(J)
-                                If IsNothing(row.Item("CONTO")) Then
+                                If IsNothing(row.Item("CONTO")) OrElse IsDBNull(row.Item("CONTO")) Then
                                     row.BeginEdit()
                                     row.Item("CONTO") = txt
                                     row.Item("CONTODESCRIZIONE") = txt
@@ -858,9 +858,12 @@ Partial Public Class frmElencoFattureContabilitaDEV
                     Dim PathCompleto As String
                     If System.IO.File.Exists(row("NOMEFILEXML")) = True Then
                         Stream1 = New StreamReader(row("NOMEFILEXML").ToString)
-                        Serializer1 = New XmlSerializer(GetType(FatturaElettronicaType))
-                        udtFatturaZ = Serializer1.Deserialize(Stream1)
-                        Stream1.Close()
+                        Try
+                            Serializer1 = New XmlSerializer(GetType(FatturaElettronicaType))
+                            udtFatturaZ = Serializer1.Deserialize(Stream1)
+                        Finally
+                            Stream1.Close()
+                        End Try
                         Dim FatturaElettronicaBodyT As FatturaElettronicaBodyType
                         FatturaElettronicaBodyT = udtFatturaZ.FatturaElettronicaBody(0)
                         Dim AllegatiArray As AllegatiType()
@@ -1034,8 +1037,8 @@ Partial Public Class frmElencoFattureContabilitaDEV
                         End If
                     End If
 
-                    ' Any exception in the copy or ZIP step is swallowed. The message
-                    ' "Esportazione terminata" is still shown below.
+                    ' Any exception in the copy or ZIP step is reported and ends the command,
+                    ' so "Esportazione terminata" below is shown only without errors.
                     Try
                         If Not Directory.Exists(Cartellaexpcommercialisti) Then
                             Directory.CreateDirectory(Cartellaexpcommercialisti)
@@ -1075,9 +1078,11 @@ Partial Public Class frmElencoFattureContabilitaDEV
                                                             Kill(PathFileDest)
                                                         Catch ex As Exception
                                                             GestioneErroreNet(0, ex.Message, Me.Text & " Esporta file")
+                                                            Rec.Close()
                                                             Continue For
                                                         End Try
                                                     Else
+                                                        Rec.Close()
                                                         Continue For
                                                     End If
                                                 End If
@@ -1112,7 +1117,8 @@ Partial Public Class frmElencoFattureContabilitaDEV
 
                         ClsImportaFatture = Nothing
                     Catch ex As Exception
-
+                        GestioneErroreNet(0, ex.Message, Me.Text & " Esporta file")
+                        Exit Sub
                     End Try
                     Try
                         If Not TsPlus Then
