@@ -332,12 +332,14 @@ Partial Public Class frmElencoFattureContabilitaDEV
 
                     Dim PercorsoFileXml As String = r.Item("NOMEFILEXML").ToString
                     Dim objStreamReader As New StreamReader(PercorsoFileXml)
-
-                    Dim x As New System.Xml.Serialization.XmlSerializer(GetType(FatturaElettronicaType))
-
                     Dim FatturaElX As FatturaElettronicaType
-                    FatturaElX = x.Deserialize(objStreamReader)
-                    objStreamReader.Close()
+                    Try
+                        Dim x As New System.Xml.Serialization.XmlSerializer(GetType(FatturaElettronicaType))
+
+                        FatturaElX = x.Deserialize(objStreamReader)
+                    Finally
+                        objStreamReader.Close()
+                    End Try
 
                     ' Only the first invoice body in the file is searched for attachments.
                     Dim myBody As FatturaElettronicaBodyType = FatturaElX.FatturaElettronicaBody(0)
@@ -569,7 +571,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
 
 
         Catch ex As Exception
-
+            GestioneErroreNet(0, ex.Message, "GridViewRiepilogo_CellValueChanged", False)
         End Try
     End Sub
 
