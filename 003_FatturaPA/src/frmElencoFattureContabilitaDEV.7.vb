@@ -228,7 +228,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
                 CONTO = RACCORDOGESTIONALI.ApriCodiciIVA("GESTIONALE")
 
                 RACCORDOGESTIONALI = Nothing
-            Case "ParcellazioneUI"
+            Case "PARCELLAZIONE"
 
                 Dim RACCORDOGESTIONALI As New clsRaccordoGestionali.RaccordoGestionali
                 RACCORDOGESTIONALI.InizializzaDll(StrConnessione, StrConnessioneTMP, CodAnaAzienda)
@@ -327,7 +327,7 @@ Partial Public Class frmElencoFattureContabilitaDEV
 
             Me.GridListaView.RefreshData()
         Catch ex As Exception
-
+            GestioneErroreNet(0, ex.Message, "Letto", False)
         End Try
 
     End Sub
