@@ -88,8 +88,8 @@ Partial Public Class frmElencoFattureContabilitaDEV
                 ' success.
                 RiapriDTB()
                 If TuttoOk = True Then
-                    ' After a successful single-invoice posting, only the first selected grid row
-                    ' is deleted and the list is not reloaded. With several invoices the whole
+                    ' After a successful single-invoice posting, only the grid row of the posted
+                    ' invoice is deleted and the list is not reloaded. With several invoices the whole
                     ' list is rebuilt.
                     If NumeriTestate.Count = 1 Then
                         Do While Registrata = False
@@ -97,8 +97,10 @@ Partial Public Class frmElencoFattureContabilitaDEV
                             For i = 0 To Selezionati.Count - 1
                                 DettaglioFocus = GridListaView.GetRow(Selezionati(i))
                                 Registrata = True
-                                DettaglioFocus.Delete()
-                                Exit For
+                                If DettaglioFocus.Item("NTESTATA") = NumeriTestate(1) Then
+                                    DettaglioFocus.Delete()
+                                    Exit For
+                                End If
                             Next
                         Loop
 
@@ -357,12 +359,14 @@ Partial Public Class frmElencoFattureContabilitaDEV
                                     If File.Exists(PathDestinazione) = True Then
                                         ' Declining here moves on to the next selected row.
                                         If MsgBox("Il file " & PathDestinazione & " esiste già, vuoi sovrascriverlo?", MsgBoxStyle.Information + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2) <> MsgBoxResult.Yes Then
+                                            RecfileXlm.Close()
                                             Continue For
                                         Else
                                             Try
                                                 Kill(PathDestinazione)
                                             Catch Err As Exception
                                                 GestioneErrorenet(0, Err.Message, Me.Text & " Esporta file")
+                                                RecfileXlm.Close()
                                                 Continue For
                                             End Try
                                         End If
