@@ -50,12 +50,12 @@ Partial Public Class frmFTRigheDEV
                 If Rs.Fields("RITENUTA").Value & "" = "SI" Then
                     chkRITENUTA.Checked = True
                 End If
-                txtRIFERIMENTOAMMINISTRAZIONE.Text = Rs.Fields("RIFERIMENTOAMMINISTRAZIONE").Value
-                txtQta.Text = Rs.Fields("QTA").Value
-                txtUM.Text = Rs.Fields("UM").Value
+                txtRIFERIMENTOAMMINISTRAZIONE.Text = Rs.Fields("RIFERIMENTOAMMINISTRAZIONE").Value & ""
+                txtQta.Text = Rs.Fields("QTA").Value & ""
+                txtUM.Text = Rs.Fields("UM").Value & ""
 
-                txtInizioPeriodo.Text = Rs.Fields("DATAINIZIOPERIODO").Value
-                txtFinePeriodo.Text = Rs.Fields("DATAFINEPERIODO").Value
+                txtInizioPeriodo.Text = Rs.Fields("DATAINIZIOPERIODO").Value & ""
+                txtFinePeriodo.Text = Rs.Fields("DATAFINEPERIODO").Value & ""
             End If
             Rs.Close()
             Rs = Nothing
@@ -102,6 +102,10 @@ Partial Public Class frmFTRigheDEV
             End If
             Caricamento = False
         Catch ex As Exception
+            If Rs IsNot Nothing AndAlso Rs.State <> ObjectStateEnum.adStateClosed Then
+                Rs.Close()
+            End If
+            Rs = Nothing
             GestioneErroreNet(0, ex.Message, "RIGO", False)
         End Try
     End Sub
