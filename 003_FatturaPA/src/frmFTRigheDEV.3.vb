@@ -13,8 +13,8 @@ Partial Public Class frmFTRigheDEV
     ''' current company.
     ''' </summary>
     Private Sub CaricaR_altriDatiGestionali()
+        Dim dbConn As New OleDBConnection
         Try
-            Dim dbConn As New OleDBConnection
             Dim dbAdoDA As New OleDbDataAdapter
             Dim dbAdoCB As New OleDbCommandBuilder
             Dim dbAdoDS As New DataSet
@@ -38,6 +38,8 @@ Partial Public Class frmFTRigheDEV
             dbConn.Close()
         Catch ex As Exception
             GestioneErroreNet(0, ex.Message, "CaricaR_altriDatiGestionali", False)
+        Finally
+            dbConn.Close()
         End Try
     End Sub
 
@@ -49,8 +51,8 @@ Partial Public Class frmFTRigheDEV
         Try
 
             ' A typed period becomes a comma, so the keypad dot enters the decimal separator of
-            ' the Italian locale.
-            If e.KeyChar = "." Then
+            ' the Italian locale. The free-text columns keep the period.
+            If e.KeyChar = "." AndAlso Not {"TIPODATO", "RIFERIMENTOTESTO"}.Contains(GrAltriView.FocusedColumn.FieldName) Then
                 e.KeyChar = ","
             End If
 
@@ -167,9 +169,10 @@ Partial Public Class frmFTRigheDEV
                 Me.Dispose()
                 Me.DialogResult = Windows.Forms.DialogResult.Cancel
             Case MsgBoxResult.Yes
-                ' This path saves without MemorizzaDatiRiepilogo, which only the OK button calls.
+                ' This path saves and updates the summary, as the OK button does.
                 If ControllaDati() = True Then
                     Salva()
+                    MemorizzaDatiRiepilogo()
                     Me.Close()
                     Me.Dispose()
                 End If
