@@ -26,9 +26,10 @@ Partial Public Class frmFatturadev
                     ' only NTestata, not the selected rows.
                     Dim rows As Integer() = grLineeView.GetSelectedRows()
                     If rows.Length = 0 Then Exit Sub
-                    Dim f As New frmAltriDatiGestionali
-                    f.ImpostaTestata(NTestata)
-                    f.ShowDialog()
+                    Using f As New frmAltriDatiGestionali
+                        f.ImpostaTestata(NTestata)
+                        f.ShowDialog()
+                    End Using
             End Select
         Catch ex As Exception
             Call GestioneErroreNet(0, ex.Message, "UiCommandManager1_CommandClick", False)
