@@ -141,7 +141,7 @@ Partial Public Class frmFatturadev
             grCassapCombo1.Items.Add("N1 escluse ex art.15")
             grCassapCombo1.Items.Add("N2 non soggette")
             grCassapCombo1.Items.Add("N2.1 non soggette ad IVA ai sensi degli artt. da 7 a 7-septies del DPR 633/72")
-            grCassapCombo1.Items.Add("N2.2 non soggette ad IVA ai sensi degli artt. da 7 a 7-septies del DPR 633/72")
+            grCassapCombo1.Items.Add("N2.2 non soggette altri casi")
             grCassapCombo1.Items.Add("N3 non imponibili")
             grCassapCombo1.Items.Add("N3.1 non imponibili - esportazioni")
             grCassapCombo1.Items.Add("N3.2 non imponibili - cessioni intracomunitarie")
