@@ -313,6 +313,8 @@ Partial Public Class frmFatturadev
                         txtPARTITAIVA.Focus()
                     Catch
                     End Try
+                    appRs1.Close()
+                    appRs1 = Nothing
                     Exit Function
                 End If
                 appRs1.Close()
@@ -339,7 +341,7 @@ Partial Public Class frmFatturadev
                     Try
                         tabFattura.SelectedIndex = 0
                         UiTabCess.SelectedIndex = 3
-                        txtCODEORI.Focus()
+                        txtCODEORISE.Focus()
                     Catch
                     End Try
                     Exit Function
@@ -1164,7 +1166,7 @@ Partial Public Class frmFatturadev
                 Try
                     tabFattura.SelectedIndex = 1
                     UiTabDG.SelectedIndex = 2
-                    txtVEICOLOTOTALEPERCORSO.Focus()
+                    txtVEICOLODATA.Focus()
                 Catch
                 End Try
                 ControllaDati = False
@@ -1176,7 +1178,7 @@ Partial Public Class frmFatturadev
                     Try
                         tabFattura.SelectedIndex = 1
                         UiTabDG.SelectedIndex = 2
-                        txtVEICOLOTOTALEPERCORSO.Focus()
+                        txtVEICOLODATA.Focus()
                     Catch
                     End Try
                     ControllaDati = False
@@ -1969,9 +1971,10 @@ Partial Public Class frmFatturadev
 
         Catch ex As Exception
             ' Every exception in the checks lands here and is logged with the name of the section
-            ' that was running. The function then returns whatever ControllaDati held at that
-            ' moment, so the caller gets no separate signal that the validation was cut short.
+            ' that was running. The function then returns False, so a validation that was cut
+            ' short is treated as failed.
             GestioneErroreNet(0, ex.Message, "controlladati " & appControllo, False)
+            ControllaDati = False
         End Try
 
 
