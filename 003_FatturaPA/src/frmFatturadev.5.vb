@@ -31,12 +31,13 @@ Partial Public Class frmFatturadev
     Inherits DevExpress.XtraEditors.XtraForm
 
     Private Sub CaricaCessionario()
+        Dim rs As ADODB.Recordset = Nothing
         Try
             ' The lookup only runs while NTestata is 0. Any other value leaves every field as it
             ' is.
             If NTestata <> 0 Then Exit Sub
             Dim Ntestatafat As Long
-            Dim rs As New ADODB.Recordset
+            rs = New ADODB.Recordset
             ' The three lookups run in order: VAT number, then tax code, then company name. A hit
             ' fills RAGIONESOCIALE, and the later blocks test that field, so after a hit none of
             ' them runs. The tax-code lookup runs only if the VAT lookup filled nothing. The name
@@ -176,6 +177,8 @@ Partial Public Class frmFatturadev
             ' Errors are reported and not rethrown. Fields filled before the failure keep their
             ' values.
             GestioneErroreNet(0, ex.Message, "CaricaCessionario", False)
+        Finally
+            If rs IsNot Nothing AndAlso (rs.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then rs.Close()
         End Try
     End Sub
 
