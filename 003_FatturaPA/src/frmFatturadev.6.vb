@@ -87,7 +87,7 @@ Partial Public Class frmFatturadev
                 GridPagamentoControl.RefreshDataSource()
             End If
         Catch ex As System.Exception
-
+            GestioneErroreNet(0, ex.Message, "ControlloPagamento", False)
         End Try
     End Sub
 
@@ -283,6 +283,8 @@ End_Function:
                 TRiepilogo.Columns.Add(OrsR.Fields(nC).Name, System.Type.GetType("System.String"))
 
             Next
+            OrsR.Close()
+            OrsR = Nothing
 
             Dim rowR() As DataRow
             Dim Dr As DataRow
