@@ -83,11 +83,10 @@ Partial Public Class frmFatturadev
             GestioneErroreNet(0, ex.Message, "cmdQRCode_Click", False)
         End Try
     End Sub
-    Private Sub ControlloNCR()
-        ' Company name and person name are mutually exclusive, and the company name wins. It
-        ' clears name and surname first, so the two checks below find them empty and leave it
-        ' alone.
-        If Len(txtRAGIONESOCIALE.Text) > 0 Then
+    Private Sub ControlloNCR(Optional DaNome As Boolean = False)
+        ' Company name and person name are mutually exclusive: the field being typed in wins. A
+        ' name or surname typed clears the company name, a company name typed clears both.
+        If Len(txtRAGIONESOCIALE.Text) > 0 And Not DaNome Then
             txtNome.Text = ""
             txtCognome.Text = ""
         End If
@@ -99,10 +98,10 @@ Partial Public Class frmFatturadev
         End If
     End Sub
     Private Sub txtCognome_KeyUp(sender As Object, e As KeyEventArgs) Handles txtCognome.KeyUp
-        ControlloNCR()
+        ControlloNCR(True)
     End Sub
     Private Sub txtNome_KeyUp(sender As Object, e As KeyEventArgs) Handles txtNome.KeyUp
-        ControlloNCR()
+        ControlloNCR(True)
     End Sub
     ''' <summary>
     ''' Marks which party fields are required. The company name is required by default, but once
@@ -197,19 +196,18 @@ Partial Public Class frmFatturadev
                     ' If no row matches, the party fields keep their current values.
                     rs.Open("SELECT * FROM AZIENDE WHERE CODICEAZ='" & Replace(CodAnaAzienda, "'", "''") & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
                     If rs.EOF = False Then
-                        ' A null column raises here. The outer handler reports it, and the fields
-                        ' already assigned stay filled.
-                        txtRAGIONESOCIALE.Text = rs.Fields("RagioneSociale").Value
+                        ' A null column is shown as an empty field.
+                        txtRAGIONESOCIALE.Text = "" & rs.Fields("RagioneSociale").Value
                         txtNome.Text = ""
                         txtCognome.Text = ""
-                        txtCODICEFISCALE.Text = rs.Fields("CodiceFiscale").Value
-                        txtPARTITAIVA.Text = rs.Fields("PartitaIVA").Value
+                        txtCODICEFISCALE.Text = "" & rs.Fields("CodiceFiscale").Value
+                        txtPARTITAIVA.Text = "" & rs.Fields("PartitaIVA").Value
                         txtCODEORI.Text = ""
-                        txtINDIRIZZO.Text = rs.Fields("Indirizzo").Value
-                        txtNUMEROCIVICO.Text = rs.Fields("NumeroCivico").Value
-                        txtCAP.Text = rs.Fields("CAP").Value
-                        txtCOMUNE.Text = rs.Fields("Comune").Value
-                        txtPROVINCIA.Text = rs.Fields("Provincia").Value
+                        txtINDIRIZZO.Text = "" & rs.Fields("Indirizzo").Value
+                        txtNUMEROCIVICO.Text = "" & rs.Fields("NumeroCivico").Value
+                        txtCAP.Text = "" & rs.Fields("CAP").Value
+                        txtCOMUNE.Text = "" & rs.Fields("Comune").Value
+                        txtPROVINCIA.Text = "" & rs.Fields("Provincia").Value
                         txtCodiceUffAmm.Text = ""
                         TXTPec.Text = ""
                     End If
@@ -279,11 +277,11 @@ Partial Public Class frmFatturadev
                 ar = ""
                 ' Only the code before the first space is stored. For example, "RT01 description"
                 ' is saved as "RT01", and the causale column is cut the same way.
-                Num = InStr(1, CampoAr(0), " ")
+                Num = InStr(1, "" & CampoAr(0), " ")
                 If Num > 0 Then
                     ar = Trim(Mid(CampoAr(0), 1, Num - 1))
                 Else
-                    ar = CampoAr(0)
+                    ar = "" & CampoAr(0)
                 End If
                 rs.Fields("TIPORITENUTA").Value = ar
                 rs.Fields("ALIQUOTARITENUTA").Value = CampoAr(1)
@@ -291,11 +289,11 @@ Partial Public Class frmFatturadev
                 rs.Fields("IMPORTORITENUTA").Value = CampoAr(2)
 
                 ar1 = ""
-                Num = InStr(1, CampoAr(3), " ")
+                Num = InStr(1, "" & CampoAr(3), " ")
                 If Num > 0 Then
                     ar1 = Trim(Mid(CampoAr(3), 1, Num - 1))
                 Else
-                    ar1 = CampoAr(3)
+                    ar1 = "" & CampoAr(3)
                 End If
                 rs.Fields("CAUSALEPAGAMENTO").Value = ar1
 
