@@ -373,7 +373,8 @@ Partial Public Class frmFatturadev
 
     ''' <summary>
     ''' Applies the document discounts and surcharges in cascade on Imponibile: each row with a
-    ''' percentage gets its amount from what the rows above left; SC lowers and MG raises the base.
+    ''' non-zero percentage gets its amount from what the rows above left; SC lowers and MG raises
+    ''' the base.
     ''' </summary>
     Private Sub CalcolaScontiScalare(ByVal Imponibile As Decimal)
         Dim Resto As Decimal = Imponibile
@@ -381,7 +382,7 @@ Partial Public Class frmFatturadev
             Dim R As DataRowView = grScontiView.GetRow(i)
             If R Is Nothing Then Continue For
             Dim Importo As Decimal = 0
-            If IsNumeric(R(1) & "") Then
+            If IsNumeric(R(1) & "") AndAlso CDec(R(1)) <> 0 Then
                 Importo = Math.Round(Resto * CDec(R(1)) / 100, 2)
                 R.BeginEdit()
                 R(2) = FormatNumber(Importo, 2)

@@ -55,7 +55,7 @@ Partial Public Class frmFatturadev
             End If
 
         Catch ex As Exception
-
+            GestioneErroreNet(0, ex.Message, "InserisciLineaDaFuori", False)
         End Try
 
     End Sub
@@ -95,6 +95,7 @@ Partial Public Class frmFatturadev
 
             frmMen.CortruisciRicerca("Cessionario", "", Nothing)
             frmMen.ShowDialog()
+            frmMen.Dispose()
 
             Ris = RisultatoRicerca
 
@@ -437,7 +438,7 @@ Partial Public Class frmFatturadev
                         R = rView.Row
                         If Not R Is Nothing Then
                             R.BeginEdit()
-                            R(2) = "0,00"
+                            R(1) = "0,00"
                             R.EndEdit()
                         End If
                     End If
