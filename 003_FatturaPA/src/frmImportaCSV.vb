@@ -14,6 +14,9 @@ Partial Public Class frmImportaCSV
         Dim clngNumeroRigo As Long
         Dim cnnConnessioneText As New ADODB.Connection
         Dim nomefile As String = "INIZIO"
+        Dim rstCsv As New ADODB.Recordset
+        Dim rstTemp As New ADODB.Recordset
+        Dim cnnConnessioneTemp As New ADODB.Connection
         Try
             Dim nomeFilecessionario As String = "Cessionario.csv"
             Dim nomeFileDatiGen As String = "DatiGenerali.csv"
@@ -38,7 +41,6 @@ Partial Public Class frmImportaCSV
             Dim CartellaImportazioni As String = ""
             Dim CartellaTemplate As String = Environment.GetFolderPath(Environment.SpecialFolder.Templates) & "\"
             Dim CartellaPrg As String = My.Application.Info.DirectoryPath & "\"
-            Dim rstCsv As New ADODB.Recordset
             Dim strUltimaPathImport As String = GetSetting("FatturaPAUI", "Costanti", "UltimaPath", "")
             Dim ListaFT As New ListView
             Dim ListaDdT As New ListView
@@ -51,8 +53,6 @@ Partial Public Class frmImportaCSV
             Dim lvwItemFT As New ListViewItem
             Dim lvwItemDDT As New ListViewItem
             Dim lvwItemLDT As New ListViewItem
-            Dim rstTemp As New ADODB.Recordset
-            Dim cnnConnessioneTemp As New ADODB.Connection
             Dim cnt As Long
             Dim IDX As System.Int16
             Dim nomeTabella As String = ""
@@ -764,6 +764,9 @@ Partial Public Class frmImportaCSV
                             rstTemp.AddNew()
                             rstTemp.Fields("NTESTATA").Value = 0
                             rstTemp.Fields("NTESTATA").Value = CLng(lvwItemFT.SubItems(1).Text)
+                        Else
+                            MsgBox("Non è stato trovato nessun rigo nel file " & nomeFileDatiRiep & ", per la fattura " & strNumeroFattura & " " & strDataFattura & " riga " & clngNumeroRigo & ". L'importazione non è andata a buon fine.", MsgBoxStyle.Critical, "Controllo:")
+                            GoTo Salta
                         End If
                         rstTemp.Fields("CODICEAZ").Value = FatturaPA.basModulo.CodAnaAzienda
                         rstTemp.Fields("NRIGO").Value = clngNumeroRigo
@@ -1331,11 +1334,11 @@ SaltaSconti:
 
                         strNumeroDDT = ""
                         strDataDDT = ""
-                        If IsDBNull(rstCsv.Fields(3).Value) = False Then
-                            strNumeroDDT = rstCsv.Fields(3).Value
-                        End If
                         If IsDBNull(rstCsv.Fields(2).Value) = False Then
-                            strDataDDT = rstCsv.Fields(2).Value
+                            strNumeroDDT = rstCsv.Fields(2).Value
+                        End If
+                        If IsDBNull(rstCsv.Fields(3).Value) = False Then
+                            strDataDDT = rstCsv.Fields(3).Value
                         End If
 
                         If lvwItemFT Is Nothing = False Then
@@ -1490,6 +1493,7 @@ SaltaDDT:
                             ' A line whose DDT is not in ListaDdT is reported and skipped. The
                             ' message does not stop the import, and later rows are still read.
                             MsgBox("Non è stato indicato il DDT nel file " & nomeFileDDT & ", per la DDT " & strNumeroDDT & " " & strDataDDT & " riga " & clngNumeroRigo & ".", MsgBoxStyle.Critical, "Controllo:")
+                            rstTemp.CancelUpdate()
                             GoTo SaltaLineaDDT
                         End If
 
@@ -2068,6 +2072,7 @@ SaltaArticoli:
                         If lvwItemLDT Is Nothing = False Then
                             rstTemp.Fields("NRIGOPRINCIPALE").Value = CLng(lvwItemLDT.SubItems(1).Text)
                         Else
+                            rstTemp.CancelUpdate()
                             GoTo SaltaScontiMagg
                         End If
                         rstTemp.Fields("TIPOSCONTO").Value = ""
@@ -2188,6 +2193,7 @@ SaltaScontiMagg:
                         If lvwItemLDT Is Nothing = False Then
                             rstTemp.Fields("NRIGOPRINCIPALE").Value = CLng(lvwItemLDT.SubItems(1).Text)
                         Else
+                            rstTemp.CancelUpdate()
                             GoTo SaltaAltriDati
                         End If
                         rstTemp.Fields("TIPODATO").Value = ""
@@ -2521,6 +2527,16 @@ Salta:
 
             End Try
             Try
+                rstCsv.Close()
+            Catch ex As Exception
+
+            End Try
+            Try
+                cnnConnessioneText.Close()
+            Catch ex As Exception
+
+            End Try
+            Try
                 cnnConnessioneTemp = Nothing
                 cnnConnessioneText = Nothing
                 rstCsv = Nothing
@@ -2545,6 +2561,26 @@ Salta:
         ' These lines run after both normal and error exits, because the Catch above does not
         ' rethrow. Closing a connection that is already closed or released throws, and that is
         ' ignored.
+        Try
+            rstTemp.CancelUpdate()
+        Catch ex As Exception
+
+        End Try
+        Try
+            rstTemp.Close()
+        Catch ex As Exception
+
+        End Try
+        Try
+            rstCsv.Close()
+        Catch ex As Exception
+
+        End Try
+        Try
+            cnnConnessioneTemp.Close()
+        Catch ex As Exception
+
+        End Try
         Try
             cnnConnessioneText.Close()
         Catch ex As Exception
