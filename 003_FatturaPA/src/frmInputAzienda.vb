@@ -133,7 +133,7 @@ Public Class frmInputAzienda
             SaveSetting("FatturaPAUI", "Costanti", "NuovaForm", "SI")
         End If
         Dim R As Data.DataRow
-        Do While Rs.EOF = False
+        Do While Rs.State = ObjectStateEnum.adStateOpen AndAlso Rs.EOF = False
             R = dt.Rows.Add()
             R.BeginEdit()
             If Not IsDBNull(Rs.Fields("PARTITAIVA").Value) Then
@@ -322,7 +322,7 @@ errori:
             Dim Invio As New frmImportIniziale
             Invio.ShowDialog(Me)
         Catch ex As Exception
-
+            Call GestioneErroreNet(0, ex.Message, "cmbImporta_Click", False)
         End Try
     End Sub
     Private Sub lblSalvataggio_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblSalvataggio.LinkClicked
