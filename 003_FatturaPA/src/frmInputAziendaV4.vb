@@ -14,8 +14,7 @@ Public Class frmInputAziendaV4
         AggiornaFoglioDiStile()
         ListaEmesse.AttivaGestione(0)
         ListaRicevute.AttivaGestione()
-        ' Any exception in this block is swallowed. The remaining steps are skipped, including
-        ' enabling TimerAPI.
+        ' Any exception in this block is reported, and the remaining steps are skipped.
         Try
             Dim arlDocumento As String = ""
             Dim rst As ADODB.Recordset
@@ -28,9 +27,10 @@ Public Class frmInputAziendaV4
             rst = Nothing
             StampaXmlPrimoAvvio(arlDocumento)
             VerificaNoteDiRilascio()
-            TimerAPI.Enabled = Paprika
         Catch ex As Exception
+            GestioneErroreNet(0, ex.Message, "AttivaProgramma", False)
         End Try
+        TimerAPI.Enabled = Paprika
         ' This is outside the Try, so it runs even if the start-up steps failed. Index 1 is the
         ' invoices-issued tab.
         If ListaEmesse.ImportateFatturedaWB() = True Then tabpCRM.SelectedPageIndex = 1
