@@ -370,10 +370,16 @@ Partial Public Class frmInvioMassivoXMLDEV
                             End If
                             If RicevScarto = False And RicevXml = False And AltraRicevuta = False Then
                                 MsgBox("Formato della ricevuta non riconoscuito", MsgBoxStyle.Information, "Controllo:")
+                                Rs.Close()
+                                Rs = Nothing
                                 Exit Sub
                             End If
                             RicevutaInserita = True
-                            If ControlloImportRicevuta(NomefileRicevuta, Pinvionome) = False Then Exit Sub
+                            If ControlloImportRicevuta(NomefileRicevuta, Pinvionome) = False Then
+                                Rs.Close()
+                                Rs = Nothing
+                                Exit Sub
+                            End If
                             ' Receipts are filed under PathAllegati\RicevuteSDI\ in a folder named
                             ' by PROGRESSIVOINVIO padded to ten digits, so 123 becomes
                             ' "0000000123".
