@@ -48,9 +48,10 @@ Public Class frmRicerca
     End Sub
     Private Sub CaricaArticoli()
 
+        Dim cn As OleDb.OleDbConnection = Nothing
         Try
 
-            Dim cn As New OleDb.OleDbConnection(StrConnessione)
+            cn = New OleDb.OleDbConnection(StrConnessione)
             Dim da As New OleDbDataAdapter
             Dim cb As New OleDbCommandBuilder
             Dim ds As New DataSet
@@ -78,14 +79,17 @@ Public Class frmRicerca
 
             Call GestioneErroreNet(0, ex.Message, "CaricaArticoli", False)
 
+        Finally
+            If cn IsNot Nothing Then cn.Dispose()
         End Try
 
     End Sub
         Private Sub CaricaCessionarioDS()
 
+        Dim cn As OleDb.OleDbConnection = Nothing
         Try
 
-            Dim cn As New OleDb.OleDbConnection(StrConnessione)
+            cn = New OleDb.OleDbConnection(StrConnessione)
             Dim da As New OleDbDataAdapter
             Dim cb As New OleDbCommandBuilder
             Dim ds As New DataSet
@@ -125,14 +129,17 @@ Public Class frmRicerca
 
             Call GestioneErroreNet(0, ex.Message, "CaricaCessionarioDS", False)
 
+        Finally
+            If cn IsNot Nothing Then cn.Dispose()
         End Try
 
     End Sub
     Private Sub CaricaCessionarioIPA(DsIpa As DataSet)
 
+        Dim cn As OleDb.OleDbConnection = Nothing
         Try
 
-            Dim cn As New OleDb.OleDbConnection(StrConnessione)
+            cn = New OleDb.OleDbConnection(StrConnessione)
             Dim da As New OleDbDataAdapter
             Dim cb As New OleDbCommandBuilder
             Dim ds As New DataSet
@@ -162,6 +169,8 @@ Public Class frmRicerca
 
             Call GestioneErroreNet(0, ex.Message, "CaricaDatasetIPA", False)
 
+        Finally
+            If cn IsNot Nothing Then cn.Dispose()
         End Try
 
     End Sub
@@ -197,21 +206,22 @@ Public Class frmRicerca
                     ' Writes straight into the owner form. Any error is caught and the window
                     ' stays open.
                     With CType(Me.Owner, frmFatturadev)
-                        .txtCODICEFISCALE.Text = Riga.Item("CODICEFISCALE")
-                        .txtPARTITAIVA.Text = Riga.Item("PARTITAIVA")
-                        .txtRAGIONESOCIALE.Text = Riga.Item("RAGIONESOCIALE")
-                        .txtCodiceUffAmm.Text = Riga.Item("CODICEDESTINATARIOPA")
-                        .txtPROVINCIA.Text = Riga.Item("PROVINCIA")
-                        .txtCOMUNE.Text = Riga.Item("COMUNE")
-                        .txtCAP.Text = Riga.Item("CAP")
+                        .txtCODICEFISCALE.Text = "" & Riga.Item("CODICEFISCALE")
+                        .txtPARTITAIVA.Text = "" & Riga.Item("PARTITAIVA")
+                        .txtRAGIONESOCIALE.Text = "" & Riga.Item("RAGIONESOCIALE")
+                        .txtCodiceUffAmm.Text = "" & Riga.Item("CODICEDESTINATARIOPA")
+                        .txtPROVINCIA.Text = "" & Riga.Item("PROVINCIA")
+                        .txtCOMUNE.Text = "" & Riga.Item("COMUNE")
+                        .txtCAP.Text = "" & Riga.Item("CAP")
                         ' Splits at the first comma: "Via Roma, 12" gives n = 9, address "Via
                         ' Roma", number "12".
-                        Dim n As Int16 = InStr(1, Riga.Item("INDIRIZZO"), ",")
+                        Dim n As Int16 = InStr(1, "" & Riga.Item("INDIRIZZO"), ",")
                         If n > 0 Then
-                            .txtINDIRIZZO.Text = Mid(Riga.Item("INDIRIZZO"), 1, n - 1)
-                            .txtNUMEROCIVICO.Text = Trim(Mid(Riga.Item("INDIRIZZO"), n + 1, 255))
+                            .txtINDIRIZZO.Text = Mid("" & Riga.Item("INDIRIZZO"), 1, n - 1)
+                            .txtNUMEROCIVICO.Text = Trim(Mid("" & Riga.Item("INDIRIZZO"), n + 1, 255))
                         Else
-                            .txtINDIRIZZO.Text = Riga.Item("INDIRIZZO")
+                            .txtINDIRIZZO.Text = "" & Riga.Item("INDIRIZZO")
+                            .txtNUMEROCIVICO.Text = ""
 
                         End If
 
@@ -246,9 +256,10 @@ Public Class frmRicerca
     Private Sub CaricaStatiDS()
 
 
+        Dim cn As OleDb.OleDbConnection = Nothing
         Try
 
-            Dim cn As New OleDb.OleDbConnection(StrConnessione)
+            cn = New OleDb.OleDbConnection(StrConnessione)
             Dim da As New OleDbDataAdapter
             Dim cb As New OleDbCommandBuilder
             Dim ds As New DataSet
@@ -273,6 +284,8 @@ Public Class frmRicerca
 
             Call GestioneErroreNet(0, ex.Message, "CaricaStatiDS", False)
 
+        Finally
+            If cn IsNot Nothing Then cn.Dispose()
         End Try
 
     End Sub

@@ -23,6 +23,10 @@ Namespace ADODB.OleDb
             If Cn IsNot Nothing Then Cn.Close()
             Cn = Nothing
         End Sub
+
+        Public Sub Dispose()
+            Close()
+        End Sub
     End Class
 
     Public Class OleDbCommand
