@@ -74,6 +74,8 @@ Public Class frmGestioneErrore
             Next
         Catch ex As Exception
         End Try
+        If ObjectCollection IsNot Nothing Then ObjectCollection.Dispose()
+        WSObject.Dispose()
         WSObject = Nothing
         ManagementObj = Nothing
         ' An empty or unconvertible code sets the flag for later calls; a convertible one clears
