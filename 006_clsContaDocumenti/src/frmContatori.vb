@@ -35,6 +35,7 @@ Public Class frmContatori
             dtsFiglio.TableName = "FIGLIO"
 
             objFatt.ApriConnessione()
+            Try
 
             Dim intI As Integer
             Dim intCounter As Integer
@@ -96,13 +97,15 @@ Public Class frmContatori
             dtsDocumenti.Relations(0).RelationName = "Documenti"
 
             GridControl1.Visible = True
-            objFatt.ChiudiConnessione()
+            Finally
+                objFatt.ChiudiConnessione()
+            End Try
             objFatt = Nothing
             GridControl1.DataMember = "PADRE"
             GridControl1.DataSource = dtsDocumenti
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
