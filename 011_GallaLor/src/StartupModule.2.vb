@@ -600,6 +600,10 @@ Partial Module StartupModule
 
                             SaveSetting("CU2024", "Costanti", "UltimoBKP", ultimobkp)
 
+                        Case "IMPCORXML"
+
+                            SaveSetting("IMPCORXML", "Costanti", "UltimoBKP", ultimobkp)
+
                     End Select
                 End If
 
