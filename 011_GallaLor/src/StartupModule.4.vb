@@ -312,11 +312,11 @@ Partial Module StartupModule
                 ' no entries returns 0, passes this test, and is then stopped by the database
                 ' check below.
                 rc2 = ZipArchive.Unzip(connessione)
-                ' On -1 only the error text is shown and RipristinaErrore is not called. The
-                ' partly filled folder stays at connessione and the previous data stays under
-                ' pathridotto.
+                ' On -1 the error text is shown and RipristinaErrore receives both folders, as
+                ' when the expected database is missing after extraction.
                 If (rc2 = -1) Then
                     MsgBox(ZipArchive.LastErrorText)
+                    RipristinaErrore(connessione, pathridotto)
                 Else
                 ' The file names checked here must match the ones stripped from the Connessione
                 ' setting in the first Select Case. A program code added to one Select needs its
@@ -329,8 +329,8 @@ Partial Module StartupModule
                         ' subfolder the archive may have created.
                         If File.Exists(connessione & "\DatiNet.mdb") = False Then
                             MsgBox("Ripristino non effettuato, impossibile trovare il file " & connessione & "\DatiNet.mdb", MsgBoxStyle.Critical, "Controllo:")
-                            ' This is the only call that receives pathridotto. It is reached only
-                            ' when the expected database is missing after extraction.
+                            ' RipristinaErrore receives pathridotto here because the expected
+                            ' database is missing after extraction.
                             RipristinaErrore(connessione, pathridotto)
                             ' Exit Select skips the tmp.zip step and the success message, then
                             ' falls through to the cursor reset and End.
