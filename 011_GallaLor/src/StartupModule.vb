@@ -241,6 +241,10 @@ Partial Module StartupModule
                             SaveSetting("FatturaPAUI", "Costanti", "UltimoBKP", Salva)
                         Case "TS2023"
                             SaveSetting("TesseraSanitariaMAMensile2023", "Costanti", "UltimoBKP", Salva)
+                        Case "TS2024"
+                            SaveSetting("TesseraSanitariaMAMensile2024", "Costanti", "UltimoBKP", Salva)
+                        Case "TS2025"
+                            SaveSetting("TesseraSanitariaMA2025", "Costanti", "UltimoBKP", Salva)
                         Case "IVAP2023"
                             SaveSetting("IVAPeriodica2023", "Costanti", "UltimoBKP", Salva)
                         Case "IVAP2024"
@@ -259,6 +263,8 @@ Partial Module StartupModule
                             SaveSetting("CU2023", "Costanti", "UltimoBKP", Salva)
                         Case "CU2024"
                             SaveSetting("CU2024", "Costanti", "UltimoBKP", Salva)
+                        Case "IMPCORXML"
+                            SaveSetting("IMPCORXML", "Costanti", "UltimoBKP", Salva)
                     End Select
 
                 End If
