@@ -29,7 +29,7 @@ Public Class frmStart
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         ' Disabled first so the job runs only once.
         Timer1.Enabled = False
-        If Azione = "BACKUP" Then
+        If String.Equals(Azione.Trim, "BACKUP", StringComparison.OrdinalIgnoreCase) Then
             StartBackup(Me)
         Else
             AvviaRipristino(Me)
