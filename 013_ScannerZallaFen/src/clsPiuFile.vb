@@ -38,6 +38,7 @@ Public Class clsPiuFile
                     pages = CType(Image.FromFile(s), Bitmap)
                 Catch ex As Exception
                     MsgBox(ex.Message, vbInformation, "Controllo:")
+                    Exit Sub
                 End Try
                 Try
                     pages.Save(NomeFileM, Ci, ep)
@@ -48,8 +49,9 @@ Public Class clsPiuFile
                 Try
                     ' Every file after the first is appended to the same file as a new page frame.
                     ep.Param(0) = New EncoderParameter(enc, EncoderValue.FrameDimensionPage)
-                    Dim PaginaAggiunta As Bitmap = CType(Image.FromFile(s), Bitmap)
-                    pages.SaveAdd(PaginaAggiunta, ep)
+                    Using PaginaAggiunta As Bitmap = CType(Image.FromFile(s), Bitmap)
+                        pages.SaveAdd(PaginaAggiunta, ep)
+                    End Using
                 Catch ex As Exception
                     MsgBox(ex.Message, vbInformation, "Controllo:")
                 End Try
@@ -66,6 +68,9 @@ Public Class clsPiuFile
             End If
             frame += 1
         Next s
+        If pages IsNot Nothing Then
+            pages.Dispose()
+        End If
     End Sub
 
 

@@ -6,12 +6,13 @@ Imports System.Runtime.InteropServices
 ' clsPiuFile's "Bitmap" binds to this class (the project's namespace comes before its Imports); the pages are kept
 ' and, on Flush, written as one uncompressed RGB TIFF, one image file directory per page.
 Public Class Bitmap
+    Implements IDisposable
     Private Immagine As Global.System.Drawing.Bitmap
     Private NomeFile As String
     Private ReadOnly Pagine As New List(Of Global.System.Drawing.Bitmap)
 
     Public Shared Narrowing Operator CType(Origine As Global.System.Drawing.Image) As Bitmap
-        Return New Bitmap With {.Immagine = New Global.System.Drawing.Bitmap(Origine)}
+        Return New Bitmap With {.Immagine = If(TryCast(Origine, Global.System.Drawing.Bitmap), New Global.System.Drawing.Bitmap(Origine))}
     End Operator
 
     Public Sub Save(Percorso As String, Codificatore As ImageCodecInfo, Parametri As EncoderParameters)
@@ -20,7 +21,7 @@ Public Class Bitmap
     End Sub
 
     Public Sub SaveAdd(Pagina As Bitmap, Parametri As EncoderParameters)
-        Pagine.Add(Pagina.Immagine)
+        Pagine.Add(New Global.System.Drawing.Bitmap(Pagina.Immagine))
     End Sub
 
     ' Flush: the file is written.
@@ -61,5 +62,9 @@ Public Class Bitmap
                 F.Write(0UI)
             Next
         End Using
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Immagine.Dispose()
     End Sub
 End Class
