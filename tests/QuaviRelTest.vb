@@ -270,6 +270,46 @@ Public Class QuaviRelTest
     End Sub
 
     <Fact>
+    Public Sub UnaNotaSemplificataTD08PortaLaFatturaRettificataEUnRiepilogoSenzaAliquota()
+        UnaFattura()
+        DatiMdb.Cambia(Connessione, "T_DATIGENERALI", "TIPODOC", "TD08")
+        DatiMdb.Cambia(Connessione, "T_DATIGENERALI", "NUMEROFR", "FT/3")
+        DatiMdb.Cambia(Connessione, "T_DATIGENERALI", "ELEMENTIRETTIFICATI", "Prezzo")
+        DatiMdb.Cambia(Connessione, "R_DATIRIEPILOGO", "ALIQUOTAIVA", DBNull.Value)
+        Dim c = Apri()
+        Dim nome = Path.Combine(Cartella, "IT01234567890_00005.xml")
+        ' silent, as the program's API callers run it: an error is not shown, and the checks below see its result
+        c.ImpostaSilenteApi(True)
+        Try
+            c.CreaFile("IT01234567890", "5", False, nome)
+            c.CreaFileFattureXML(5, "00005", 1)
+        Finally
+            c.ImpostaSilenteApi(False)
+        End Try
+        Dim x As New Xml.XmlDocument
+        x.Load(nome)
+        Assert.Equal("FT/3", x.SelectSingleNode("//DatiFatturaRettificata/NumeroFR").InnerText)
+        Assert.Equal("Prezzo", x.SelectSingleNode("//DatiFatturaRettificata/ElementiRettificati").InnerText)
+        Assert.Equal("44.00", x.SelectSingleNode("//DatiBeniServizi/DatiIVA/Imposta").InnerText)
+    End Sub
+
+    <Fact>
+    Public Sub UnaFatturaSemplificataAUnPrivatoPortaIlSuoCodiceFiscale()
+        UnaFattura()
+        DatiMdb.Cambia(Connessione, "T_DATIGENERALI", "TIPODOC", "TD07")
+        DatiMdb.Cambia(Connessione, "T_CESSIONARIO", "PARTITAIVA", "")
+        DatiMdb.Cambia(Connessione, "T_CESSIONARIO", "CODICEFISCALE", "RSSMRA80A01H501U")
+        Dim c = Apri()
+        Dim nome = Path.Combine(Cartella, "IT01234567890_00005.xml")
+        c.CreaFile("IT01234567890", "5", False, nome)
+        c.CreaFileFattureXML(5, "00005", 1)
+        Dim x As New Xml.XmlDocument
+        x.Load(nome)
+        Assert.Equal("RSSMRA80A01H501U", x.SelectSingleNode("//CessionarioCommittente/IdentificativiFiscali/CodiceFiscale").InnerText)
+        Assert.Null(x.SelectSingleNode("//CessionarioCommittente//IdFiscaleIVA"))
+    End Sub
+
+    <Fact>
     Public Sub UnAutofatturaChiedeSeEVenditaOAcquisto()
         ' a self-billing document (TD17) that the company, the buyer, issues: the code asks which side it is
         LAziendaCheCompra()
