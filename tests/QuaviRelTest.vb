@@ -220,6 +220,22 @@ Public Class QuaviRelTest
     End Sub
 
     <Fact>
+    Public Sub DueAllegatiSenzaEstensioneConLoStessoNomeRestanoDue()
+        LAziendaCheCompra()
+        Dim entrata = Path.Combine(Cartella, "entrata")
+        Directory.CreateDirectory(entrata)
+        Directory.CreateDirectory(Path.Combine(Cartella, "Allegati"))
+        For Each n In {"31", "32"}
+            File.WriteAllText(Path.Combine(entrata, "IT01234567890_000" & n & ".xml"), FileFattura("FT/" & n).Replace("</FatturaElettronicaBody>",
+                "<Allegati><NomeAttachment>documento</NomeAttachment><FormatoAttachment>PDF</FormatoAttachment><Attachment>" & Convert.ToBase64String(Text.Encoding.ASCII.GetBytes(n)) & "</Attachment></Allegati></FatturaElettronicaBody>"))
+        Next
+        Dim c = Apri()
+        c.CancellaCollTestateImportEmesse()
+        Risposte.Tutte(Sub() c.ImportazioneFatture(New Form, False, "", entrata, True, "import.txt"), "OK")
+        Assert.Equal({"31", "32"}, Directory.GetFiles(Path.Combine(Cartella, "Allegati")).Select(Function(f) File.ReadAllText(f)).OrderBy(Function(t) t))
+    End Sub
+
+    <Fact>
     Public Sub UnaFatturaGiaPresenteSovrascrittaRestaUnaSola()
         LaSolaAzienda()
         Dim entrata = Path.Combine(Cartella, "entrata")
@@ -235,6 +251,17 @@ Public Class QuaviRelTest
         End Using
         Assert.Equal(1, CInt(DatiMdb.Valore(Connessione, "SELECT COUNT(*) FROM T_DATIGENERALI WHERE NUMERO=?", "FT/31")))
         Assert.Equal(1, CInt(DatiMdb.Valore(Connessione, "SELECT COUNT(*) FROM R_DATIBENISERVIZI")))
+    End Sub
+
+    <Fact>
+    Public Sub UnCarattereDiControlloNonLasciaUnPuntoEVirgolaNelFile()
+        UnaFattura()
+        DatiMdb.Cambia(Connessione, "R_DATIBENISERVIZI", "DESCRIZIONE", "Consu" & ChrW(&H1F) & "lenza")
+        Dim c = Apri()
+        Dim nome = Path.Combine(Cartella, "IT01234567890_00005.xml")
+        c.CreaFile("IT01234567890", "5", False, nome)
+        c.CreaFileFattureXML(5, "00005", 1)
+        Assert.Equal("Consulenza", Leggi(nome).FatturaElettronicaBody(0).DatiBeniServizi.DettaglioLinee.Single().Descrizione)
     End Sub
 
     <Fact>
