@@ -141,6 +141,19 @@ Public Class QuaviRelTest
     End Sub
 
     <Fact>
+    Public Sub UnaSolaFaseSalNonRiempieLeAltre()
+        LaSolaAzienda()
+        Dim entrata = Path.Combine(Cartella, "entrata")
+        Directory.CreateDirectory(entrata)
+        File.WriteAllText(Path.Combine(entrata, "IT01234567890_00009.xml"), FileFattura("FT/31").Replace("</DatiGeneraliDocumento>", "</DatiGeneraliDocumento><DatiSAL><RiferimentoFase>1</RiferimentoFase></DatiSAL>"))
+        Dim c = Apri()
+        c.CancellaCollTestateImportEmesse()
+        Risposte.Tutte(Sub() c.ImportazioneFatture(New Form, False, "", entrata, True, "import.txt"), "OK", "Si")
+        Assert.Equal("1", DatiMdb.Valore(Connessione, "SELECT RIFERIMENTOFASE1 FROM T_DATIGENERALI WHERE NUMERO=?", "FT/31"))
+        Assert.Equal("", DatiMdb.Valore(Connessione, "SELECT RIFERIMENTOFASE2 FROM T_DATIGENERALI WHERE NUMERO=?", "FT/31") & "")
+    End Sub
+
+    <Fact>
     Public Sub UnFileConLaTestataRovinataVieneRifiutato()
         LaSolaAzienda()
         Dim entrata = Path.Combine(Cartella, "entrata")
