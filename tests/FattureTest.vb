@@ -95,6 +95,19 @@ Public Class FattureTest
     End Sub
 
     <Fact>
+    Public Sub IlControlloFormaleRifiutaUnRiepilogoErratoAncheSeIlSeguenteEGiusto()
+        If Lavoro IsNot Nothing Then
+            Dim n = Salva(NuovaFattura())
+            ' the first of the two summary rows with its accessory costs in words
+            Sql("UPDATE R_DATIRIEPILOGO SET SPESEACCESSORIE='dieci' WHERE NTESTATA=" & n & " AND NRIGO=1")
+            Assert.False(GetType(FatturaPA.frmFatturadev).Assembly.GetType("FatturaPA.basControlli").GetMethod("ControlloFormale").Invoke(Nothing, New Object() {n, "False", "False", False}))
+            Assert.Equal("-1", Sql("SELECT ERRORI FROM T_DATIGENERALI WHERE NTESTATA=" & n))
+            Fine()
+        End If
+        Esegui(NameOf(IlControlloFormaleRifiutaUnRiepilogoErratoAncheSeIlSeguenteEGiusto))
+    End Sub
+
+    <Fact>
     Public Sub IlFileXmlDiUnaFatturaSalvataNePortaNumeroPartiRigheETotali()
         If Lavoro IsNot Nothing Then
             Dim f = NuovaFattura()
