@@ -59,6 +59,7 @@ Public Class RicevuteTest
         Dim impostazioni = GetType(FatturaPA.clsScaricaFatture).Assembly.GetType("FatturaPA.My.MySettings")
         Dim predefinite As Object = impostazioni.GetProperty("Default").GetValue(Nothing)
         predefinite.Item("FatturaPA_ScaricaRicevutaMAJ_ScaricaRicevutaMA") = "http://127.0.0.1:" & porta & "/ScaricaRicevutaMA.asmx"
+        predefinite.Item("IndirizzoSdI") = "http://127.0.0.1:" & porta & "/"
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -249,5 +250,16 @@ Public Class RicevuteTest
             f.Dispose()
         End Try
                        End Sub, "Si")
+    End Sub
+
+    <Fact>
+    Public Sub LaNotificaDiEsitoNominaLaFatturaColSuoIdentificativoSdI()
+        ' the outcome file of the invoice that SDI numbered 4321, sent with the company's send progressive 7
+        Dim ec = Path.Combine(Cartella, "IT" & PIva & "_EC_001.xml")
+        File.WriteAllText(ec, "<NotificaEsitoCommittente/>")
+        Using r As New Risposte("OK")
+            Assert.True(New FatturaPA.clsInvioSDI().InviaNotificaASDI(ec, "4321", 7))
+        End Using
+        Assert.Contains("|4321|", File.ReadAllText(Path.Combine(Cartella, "servizi", "notifiche", "notifiche.log")))
     End Sub
 End Class
