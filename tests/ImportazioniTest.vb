@@ -112,6 +112,27 @@ Public Class ImportazioniTest
     End Sub
 
     <Fact>
+    Public Sub UnaSecondaFatturaNonIvaSiImportaConUnSoloRiepilogo()
+        If Lavoro IsNot Nothing Then
+            Dim parc = Parcellazione()
+            ' invoice 8 (number 16): one line and one VAT slot of the code NI, rate 0, "Non IVA" (nature N2.2)
+            Sqlite3(Path.Combine(Lavoro, "parcellazione", "DatiParcNET.mdb"), "INSERT INTO CODICIIVA VALUES (1,'NI','Non IVA',0,NULL,'Non IVA');" &
+                "INSERT INTO TESTATEDOC (CODICEAZ, NTESTATA, TIPODOC, SEZIONALE, CODICEANA, TITOLO, RAGIONESOCIALE, PARTITAIVA, CODICEFISCALE, INDIRIZZO, NUMEROCIVICO, COMUNE, CAP, PROVINCIA, SIGLAESTERO, ESIGIBILITA, BOLLO, DATAFATTURA, NUMEROFATTURA, TOTALEDOCUMENTO, IMPRITENUTA, PERCRITACCONTO, PERCPREVIDENZA, TOTPREVIDENZA, CODIVA1, ALIQUOTA1, IMPONIBILE1, IMPOSTA1) " &
+                "VALUES (1,8,'1',1,100,'','Beta Spa','09876543217','09876543217','Via Milano','2','Milano','20100','MI','IT','I',0,'2024-03-11 00:00:00','16',20,0,0,0,0,'NI',0,20,0);" &
+                "INSERT INTO RIGHIDOC VALUES (1,8,1,'Rimborso',NULL,'NI',0,20,20,'1','',0,0);")
+            ' the program imports invoice 7, then invoice 8, through the same instance
+            Dim visti = Rispondi(Sub()
+                                     Assert.True(parc.ImportaDaJalvevioParcellazione(1, 7, False, False, False, False, False, "GUID-PARC", "", False) > 0)
+                                     Assert.True(parc.ImportaDaJalvevioParcellazione(1, 8, False, False, False, False, False, "GUID-PARC", "", False) > 0)
+                                 End Sub)
+            Assert.Empty(visti)
+            Assert.Equal("16/A|0|N2.2|20", Sql("SELECT G.NUMERO || '|' || R.ALIQUOTAIVA || '|' || R.NATURA || '|' || R.IMPONIBILEIMPORTO FROM R_DATIRIEPILOGO R JOIN T_DATIGENERALI G ON G.NTESTATA=R.NTESTATA WHERE G.NTESTATAABACO=8").Replace(",00", "").Replace(vbLf, ";"))
+            Fine()
+        End If
+        Esegui(NameOf(UnaSecondaFatturaNonIvaSiImportaConUnSoloRiepilogo))
+    End Sub
+
+    <Fact>
     Public Sub UnFileXmlSiImportaTraLeEmesse()
         If Lavoro IsNot Nothing Then
             ' the calling program's environment and company (as its ApriInviMassivoXML sets them before the list's import)
