@@ -79,6 +79,30 @@ Public Class ImportazioniTest
     End Sub
 
     <Fact>
+    Public Sub LaLineaDiUnDdtSiImportaColSuoDdtDaiFileCsv()
+        If Lavoro IsNot Nothing Then
+            Avvia()
+            Dim cartella = Path.Combine(Lavoro, "csv")
+            Directory.CreateDirectory(cartella)
+            File.WriteAllText(Path.Combine(cartella, "Cessionario.csv"), "DATA;NUMERO" & vbCrLf & "2024-01-15;1;Beta Spa;09876543217" & vbCrLf)
+            File.WriteAllText(Path.Combine(cartella, "DatiGenerali.csv"), "DATA;NUMERO" & vbCrLf & "2024-01-15;1;TD01;EUR" & vbCrLf)
+            File.WriteAllText(Path.Combine(cartella, "DatiRiepilogo.csv"), "DATA;NUMERO" & vbCrLf & "2024-01-15;1;22,00;;;;100,00;22,00;I" & vbCrLf)
+            File.WriteAllText(Path.Combine(cartella, "DatibeniServizi.csv"), "DATA;NUMERO" & vbCrLf & "2024-01-15;1;1;;Consulenza;100,00;100,00;22,00" & vbCrLf)
+            ' the delivery note 5 of 10 January, and line 1 of the invoice that refers to it (the columns of DescImport.rtf)
+            File.WriteAllText(Path.Combine(cartella, "DDT.csv"), "DATA;NUMERO" & vbCrLf & "2024-01-15;1;5;2024-01-10" & vbCrLf)
+            File.WriteAllText(Path.Combine(cartella, "LineaDDT.csv"), "DATA;NUMERO" & vbCrLf & "2024-01-15;1;5;2024-01-10;1" & vbCrLf)
+            Dim frm As New FatturaPA.frmImportaCSV
+            frm.Show()
+            Dim visti = Rispondi(Sub() frm.ImportaDaCSV(cartella))
+            frm.Close()
+            Assert.True(visti.Single().Contains("Importazione terminata."), String.Join(" / ", visti))
+            Assert.Equal("5|2024-01-10|1", Sql("SELECT D.NUMERODDT || '|' || D.DATADDT || '|' || L.RIFERIMENTONUMEROLINEADDT FROM R_LINEADDT L JOIN R_DDT D ON D.IDDDT=L.IDDDT AND D.NTESTATA=L.NTESTATA"))
+            Fine()
+        End If
+        Esegui(NameOf(LaLineaDiUnDdtSiImportaColSuoDdtDaiFileCsv))
+    End Sub
+
+    <Fact>
     Public Sub SenzaLicenzaLImportXmlDalHubERifiutato()
         If Lavoro IsNot Nothing Then
             Dim hub = Avvia()
