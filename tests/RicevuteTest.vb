@@ -224,6 +224,23 @@ Public Class RicevuteTest
     End Sub
 
     <Fact>
+    Public Sub DueDetraibilitaDiverseSiVedonoInDettaglio()
+        Fattura("IT01234567890_00001.xml", "Alfa Srl", "01234567890", "A/15", "61.00", {"Manutenzione"})
+        Scarica()
+        ' its summary row not deductible, and a second one fully deductible
+        DatiMdb.Cambia(Connessione, "R_DATIRIEPILOGO", "DETRAIBILE", "0")
+        DatiMdb.Riga(Connessione, "R_DATIRIEPILOGO", "CODICEAZ", "1", "NTESTATA", DatiMdb.Valore(Connessione, "SELECT NTESTATA FROM T_DATIGENERALI WHERE NUMERO=?", "A/15"), "NRIGO", 2, "DETRAIBILE", "100")
+        Risposte.Tutte(Sub()
+        Dim f = Lista()
+        Try
+            Assert.Equal("Vedi dettaglio", CStr(Righe(f).Single()("DETRAIBILETESTATA")))
+        Finally
+            f.Dispose()
+        End Try
+                       End Sub, "Si")
+    End Sub
+
+    <Fact>
     Public Sub UnaRicevutaSemplificataSiLeggeCon004()
         File.WriteAllText(Path.Combine(Inbox, "IT01234567890_00012.xml"), "<?xml version=""1.0"" encoding=""UTF-8""?>" &
             "<p:FatturaElettronicaSemplificata versione=""FSM10"" xmlns:p=""http://ivaservizi.agenziaentrate.gov.it/docs/xsd/fatture/v1.0"">" &
