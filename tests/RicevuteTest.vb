@@ -263,6 +263,7 @@ Public Class RicevuteTest
             Assert.Equal("TD07 fattura semplificata", CStr(r("TIPO")))
             Assert.Equal("Alfa Srl", CStr(r("CEDENTE")))
             Assert.Equal("S/3", CStr(r("NUMERO")))
+            Assert.False(CBool(r("Registrata")))
         Finally
             f.Dispose()
         End Try
