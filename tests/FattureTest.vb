@@ -108,6 +108,22 @@ Public Class FattureTest
     End Sub
 
     <Fact>
+    Public Sub UnaRigaSenzaUnitaNeRiferimentiSiRiapreIntera()
+        If Lavoro IsNot Nothing Then
+            Dim n = Salva(NuovaFattura())
+            ' a line as the integration invoice of a received one writes it: no unit, reference or period
+            Sql("UPDATE R_DATIBENISERVIZI SET RIFERIMENTOAMMINISTRAZIONE=NULL, UM=NULL, DATAINIZIOPERIODO=NULL, DATAFINEPERIODO=NULL WHERE NTESTATA=" & n & " AND NRIGO=1")
+            Dim riga As New FatturaPA.frmFTRigheDEV
+            riga.CaricaRigo(n, 1, False, True, False, "TD01")
+            Assert.Equal(Sql("SELECT QTA FROM R_DATIBENISERVIZI WHERE NTESTATA=" & n & " AND NRIGO=1"), Trova(Of Control)(riga, "txtQta").Text)
+            Assert.Equal(1, Tabella(riga, "grScontiControl").Rows.Count)
+            riga.Dispose()
+            Fine()
+        End If
+        Esegui(NameOf(UnaRigaSenzaUnitaNeRiferimentiSiRiapreIntera))
+    End Sub
+
+    <Fact>
     Public Sub IlFileXmlDiUnaFatturaSalvataNePortaNumeroPartiRigheETotali()
         If Lavoro IsNot Nothing Then
             Dim f = NuovaFattura()
