@@ -48,6 +48,26 @@ Public Class GallaLorTest
         Assert.Equal(New List(Of String) From {"note.txt=senza database"}, Contenuto(scartata))
     End Sub
 
+    <Fact>
+    Public Sub UnRipristinoDaUnArchivioGuastoRimetteLaCartellaDiPrima()
+        If Lavoro IsNot Nothing Then Figlio() : Return
+        Prepara()
+        Dim prima = Contenuto(Dati)
+        ' a backup whose index reads but whose data was damaged in the copy
+        Dim altro = Path.Combine(Radice, "altro")
+        Directory.CreateDirectory(altro)
+        File.WriteAllText(Path.Combine(altro, "Dati.mdb"), String.Join(",", Enumerable.Range(0, 20000)))
+        Dim z As New Chilkat.Zip
+        z.NewZip(Archivio)
+        z.AppendFiles(altro, True)
+        z.WriteZipAndClose()
+        Dim b = File.ReadAllBytes(Archivio)
+        Array.Clear(b, 100, 300)
+        File.WriteAllBytes(Archivio, b)
+        Esegui(NameOf(UnRipristinoDaUnArchivioGuastoRimetteLaCartellaDiPrima), "RIPRISTINO")
+        Assert.Equal(prima, Contenuto(Dati))
+    End Sub
+
     ' The program's registry values as they were before the test (Chr(0): absent); they are put back afterwards.
     Private ReadOnly Prima As New Dictionary(Of String, String)
 
