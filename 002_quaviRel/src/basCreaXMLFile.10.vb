@@ -19,9 +19,10 @@ Partial Module basCreaXMLFile
         ' Simplified and Ribaltato document types are handed off to their own builders, and this
         ' method then appends nothing itself. Any exception is reported and not rethrown, so the
         ' caller carries on with whatever nodes were appended before the failure.
+        Dim RelT As New ADODB.Recordset
+        Dim RelAz As New ADODB.Recordset
         Try
 
-            Dim RelT As New ADODB.Recordset
             RelT = New ADODB.Recordset
 
             'Leggo il tipo documenti per verificare se è semplificato
@@ -105,7 +106,6 @@ Partial Module basCreaXMLFile
             Dim NodoCODICEFISCALETT As XmlNode = docXMLFatture.CreateNode("element", "IdFiscaleIVA", "")
             Dim NodoANAGRAFICATT As XmlNode = docXMLFatture.CreateNode("element", "Anagrafica", "")
 
-            Dim RelAz As New ADODB.Recordset
             Dim RFBool As Boolean = False
 
             Dim strRiferimentoAmministrazione As String = ""
@@ -820,8 +820,9 @@ Partial Module basCreaXMLFile
             RelAz = Nothing
 
         Catch ex As Exception
-            ' Reported under the name CreaIntestazione. The recordsets opened above are not closed
-            ' on this path.
+            ' Reported under the name CreaIntestazione, after any recordset still open is closed.
+            If RelT IsNot Nothing AndAlso RelT.State = ADODB.ObjectStateEnum.adStateOpen Then RelT.Close()
+            If RelAz IsNot Nothing AndAlso RelAz.State = ADODB.ObjectStateEnum.adStateOpen Then RelAz.Close()
             Call GestioneErroreNet(0, ex.Message, "CreaIntestazione", False)
         End Try
 
