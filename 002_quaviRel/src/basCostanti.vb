@@ -89,7 +89,7 @@ Public Module basCostanti
     ''' </summary>
     Function FormattaNr(ByVal NumeroC As String, Optional ContaDec As Boolean = False) As String
         Dim x As Short
-        Dim eureche As String = ""
+        Dim NumeroFormattato As String = ""
 
         If Len(NumeroC) > 0 Then
             If Not IsNumeric(NumeroC) Then
@@ -107,16 +107,16 @@ Public Module basCostanti
                 End If
 
                 NumeroC = Replace(NumeroC, ".", "")
-                eureche = Replace(NumeroC, ",", ".")
-                x = InStr(1, eureche, ".")
+                NumeroFormattato = Replace(NumeroC, ",", ".")
+                x = InStr(1, NumeroFormattato, ".")
                 If x = 0 Then
-                    eureche = eureche & ".00"
+                    NumeroFormattato = NumeroFormattato & ".00"
                 End If
 
             End If
         End If
 
-        FormattaNr = eureche
+        FormattaNr = NumeroFormattato
 
     End Function
 
@@ -163,26 +163,26 @@ Public Module basCostanti
     ''' gives "0,00". "12" gives "12,00" and "12,5" gives "12,50".
     ''' </summary>
     Function FormattaPrezzoTotale(ByVal Prezzototale As String) As String
-        Dim eureche As String
+        Dim NumeroFormattato As String
         Dim ContaZ As Short
         Dim vuoto As Boolean
         Dim x As Short
 
-        eureche = Prezzototale
+        NumeroFormattato = Prezzototale
 
-        If Len(Prezzototale) = 0 Then eureche = "0,00" : GoTo ESCI
-        If Not IsNumeric(Prezzototale) Then eureche = "0,00" : GoTo ESCI
-        If CDec(eureche) = 0 Then eureche = "0,00" : GoTo ESCI
+        If Len(Prezzototale) = 0 Then NumeroFormattato = "0,00" : GoTo ESCI
+        If Not IsNumeric(Prezzototale) Then NumeroFormattato = "0,00" : GoTo ESCI
+        If CDec(NumeroFormattato) = 0 Then NumeroFormattato = "0,00" : GoTo ESCI
         Try
 
             vuoto = False
             x = InStr(Prezzototale, ",")
 
             If x = 0 Then
-                eureche = FormatNumber(CDec(Prezzototale), 2)
+                NumeroFormattato = FormatNumber(CDec(Prezzototale), 2)
             Else
                 If Len(Trim(Mid(Prezzototale, x + 1, 8))) = 1 Then
-                    eureche = FormatNumber(CDec(Prezzototale), 2)
+                    NumeroFormattato = FormatNumber(CDec(Prezzototale), 2)
                 Else
                     ' With more than two decimals, trailing zeros are trimmed and significant
                     ' digits kept. "12,3400" gives "12,34", "12,345" stays, and "12,000" gives
@@ -190,20 +190,20 @@ Public Module basCostanti
                     If Len(Trim(Mid(Prezzototale, x + 1, 8))) > 2 Then
                         Do While vuoto = False
                             vuoto = True
-                            If Mid(eureche, Len(eureche), 1) = "0" Then
-                                eureche = Mid(eureche, 1, Len(eureche) - 1)
+                            If Mid(NumeroFormattato, Len(NumeroFormattato), 1) = "0" Then
+                                NumeroFormattato = Mid(NumeroFormattato, 1, Len(NumeroFormattato) - 1)
                                 vuoto = False
                             End If
                         Loop
-                        If Mid(eureche, Len(eureche), 1) = "," Then
-                            eureche = eureche & "00"
+                        If Mid(NumeroFormattato, Len(NumeroFormattato), 1) = "," Then
+                            NumeroFormattato = NumeroFormattato & "00"
                         End If
                     End If
                 End If
                 ' x still points at the comma, because trimming only removed characters after it.
                 ' "12,5000" trimmed to "12,5" is padded here to "12,50".
-                If Len(Trim(Mid(eureche, x + 1, 8))) = 1 Then
-                    eureche = FormatNumber(CDec(eureche), 2)
+                If Len(Trim(Mid(NumeroFormattato, x + 1, 8))) = 1 Then
+                    NumeroFormattato = FormatNumber(CDec(NumeroFormattato), 2)
                 End If
             End If
 
@@ -211,7 +211,7 @@ Public Module basCostanti
             GestioneErroreNet(0, ex.Message, "Prezzototale", True)
         End Try
 ESCI:
-        FormattaPrezzoTotale = eureche
+        FormattaPrezzoTotale = NumeroFormattato
     End Function
 
     ''' <summary>

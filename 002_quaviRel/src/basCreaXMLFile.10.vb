@@ -101,9 +101,8 @@ Partial Module basCreaXMLFile
             Dim NodoTERZOTRASM As XmlNode = docXMLFatture.CreateNode("element", "TerzoIntermediarioOSoggettoEmittente", "")
             Dim NodoDatiAnagraficiTT As XmlNode = docXMLFatture.CreateNode("element", "DatiAnagrafici", "")
             Dim NodoIDFISCALEIVATT As XmlNode = docXMLFatture.CreateNode("element", "IdFiscaleIVA", "")
-            ' Despite its name this element is called IdFiscaleIVA. It holds IdPaese/IdCodice of
-            ' the representative under the customer.
-            Dim NodoCODICEFISCALETT As XmlNode = docXMLFatture.CreateNode("element", "IdFiscaleIVA", "")
+            ' IdPaese/IdCodice of the representative under the customer.
+            Dim NodoIdFiscaleIVARF2 As XmlNode = docXMLFatture.CreateNode("element", "IdFiscaleIVA", "")
             Dim NodoANAGRAFICATT As XmlNode = docXMLFatture.CreateNode("element", "Anagrafica", "")
 
             Dim RFBool As Boolean = False
@@ -714,16 +713,16 @@ Partial Module basCreaXMLFile
                     If IsDBNull(RelAz("NAZIONERF").Value) = False Then
                         Elemento1.InnerText = ControlloCaratteri(RelAz("NAZIONERF").Value, False)
                     End If
-                    NodoCODICEFISCALETT.AppendChild(Elemento1)
+                    NodoIdFiscaleIVARF2.AppendChild(Elemento1)
 
                     Elemento1 = docXMLFatture.CreateElement("IdCodice")
                     If IsDBNull(RelAz("PARTITAIVARF").Value) = False Then
                         If Len(RelAz("PARTITAIVARF").Value) > 0 Then
                             Elemento1.InnerText = ControlloCaratteri(RelAz("PARTITAIVARF").Value, False)
-                            NodoCODICEFISCALETT.AppendChild(Elemento1)
+                            NodoIdFiscaleIVARF2.AppendChild(Elemento1)
                         End If
                     End If
-                    NodoRappresentanteFiscale2.AppendChild(NodoCODICEFISCALETT)
+                    NodoRappresentanteFiscale2.AppendChild(NodoIdFiscaleIVARF2)
 
                     Elemento1 = docXMLFatture.CreateElement("Denominazione")
                     If IsDBNull(RelAz("RAGIONESOCIALERF").Value) = False Then

@@ -199,11 +199,11 @@ Partial Public Class clsFIleFattureXml
 
         ' Only the first invoice body is read. Its date and number, together with the company
         ' code, form the duplicate key checked below.
-        Dim aaaDocument As FatturaElettronicaBodyType() = Fattura.FatturaElettronicaBody
+        Dim Corpi As FatturaElettronicaBodyType() = Fattura.FatturaElettronicaBody
 
-        Dim aaaElement As FatturaElettronicaBodyType = aaaDocument(0)
-        Data = aaaElement.DatiGenerali.DatiGeneraliDocumento.Data
-        Numero = aaaElement.DatiGenerali.DatiGeneraliDocumento.Numero
+        Dim Corpo As FatturaElettronicaBodyType = Corpi(0)
+        Data = Corpo.DatiGenerali.DatiGeneraliDocumento.Data
+        Numero = Corpo.DatiGenerali.DatiGeneraliDocumento.Numero
 
         rs = New Recordset
         rs.Open("SELECT * FROM T_DatiGenerali WHERE DATAREALE=" & DQ(Data, "MM/dd/yyyy") & " AND NUMERO='" & Replace(Numero, "'", "''") & "' AND CodiceAz='" & CodAnaAzienda & "'", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)

@@ -1174,7 +1174,7 @@ Module basControlli
         ControlloFormale = True
         Dim RsDatiT As ADODB.Recordset
         Dim tabella As String = "INIZIO"
-        Dim onesto As Boolean = False
+        Dim Controllo418 As Boolean = False
         Dim StringaFatt As String = CreaStringaFatt(Ntestata)
         Dim semplificata As Boolean = False
         Dim TipoDoc As String
@@ -1182,7 +1182,6 @@ Module basControlli
         Dim TotTestata As Decimal = 0
         Dim Controllo421 As Boolean
         Dim TabellaO As String
-        Dim Controllo418 As Boolean
         Dim control As Boolean
         ' Unless one shared file is requested, each call gets a fresh log name built from the
         ' current time. When UnicoFile asks for a shared file, NfileLOG keeps its earlier value
@@ -1271,7 +1270,7 @@ Module basControlli
             ' The five linked-document tables share ControlloR_OCCRF and write slots 3 to 7. Only
             ' R_Fatturecollegate (cntC = 4) gets the credit-note date check.
             For cntC = 0 To 4
-                onesto = False
+                Controllo418 = False
                 Select Case cntC
                     Case 0
                         s = "R_Ordini"
@@ -1283,7 +1282,7 @@ Module basControlli
                         s = "R_Ricezioni"
                     Case 4
                         s = "R_Fatturecollegate"
-                        onesto = True
+                        Controllo418 = True
                 End Select
                 tabella = s
                 ' control is reset for every table. After the loop it is True only if
@@ -1293,7 +1292,7 @@ Module basControlli
                 RsDatiT.Open("SELECT * FROM " & s & " WHERE NTESTATA=" & Ntestata & " AND CODICEAZ='" & CodAnaAzienda & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
                 Do While Not RsDatiT.EOF
                     control = True
-                    ControlliSuper(cntC + 3) = ControlliSuper(cntC + 3) And ControlloR_OCCRF(RsDatiT, s, onesto)
+                    ControlliSuper(cntC + 3) = ControlliSuper(cntC + 3) And ControlloR_OCCRF(RsDatiT, s, Controllo418)
 
                     RsDatiT.MoveNext()
                 Loop

@@ -232,11 +232,11 @@ ErrorHandler:
 
     End Function
 
-    Public Sub Aspetta(Secondi As Long)
+    Public Sub Aspetta(Millisecondi As Long)
 
         ' Thread.Sleep counts milliseconds, so Aspetta(1500) pauses 1.5 seconds and blocks the
         ' calling thread.
-        System.Threading.Thread.Sleep(Secondi)
+        System.Threading.Thread.Sleep(Millisecondi)
 
     End Sub
 

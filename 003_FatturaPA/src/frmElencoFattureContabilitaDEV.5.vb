@@ -672,10 +672,10 @@ Partial Public Class frmElencoFattureContabilitaDEV
                     End If
                     ' An empty ANNOABACO means the invoice has no registration to open.
                     If Len(row("ANNOABACO")) > 0 Then
-                        Dim Ronneby As New clsRaccordoGestionali.RaccordoGestionali
-                        Ronneby.InizializzaDll(StrConnessione, StrConnessioneTMP, CodAnaAzienda)
-                        Ronneby.ApriRegistrazioneInZallaFenEnterprise(DBAziendaJalvevio, row("ANNOABACO"), row("NTESTATAABACO"))
-                        Ronneby = Nothing
+                        Dim RaccordoG As New clsRaccordoGestionali.RaccordoGestionali
+                        RaccordoG.InizializzaDll(StrConnessione, StrConnessioneTMP, CodAnaAzienda)
+                        RaccordoG.ApriRegistrazioneInZallaFenEnterprise(DBAziendaJalvevio, row("ANNOABACO"), row("NTESTATAABACO"))
+                        RaccordoG = Nothing
                     Else
                         MsgBox("Nessuna registrazione presente", MsgBoxStyle.Information, "Controllo:")
                     End If
@@ -791,10 +791,10 @@ Partial Public Class frmElencoFattureContabilitaDEV
                         MsgBox("E' stata selezionata una fattura emessa", MsgBoxStyle.Information, "Controllo:")
                         Exit Sub
                     End If
-                    Dim Ronneby As New clsRaccordoGestionali.RaccordoGestionali
-                    Ronneby.InizializzaDll(StrConnessione, StrConnessioneTMP, CodAnaAzienda)
-                    Ronneby.DettagliContabiliFornitoreEnterprise(PIVA, CF)
-                    Ronneby = Nothing
+                    Dim RaccordoG As New clsRaccordoGestionali.RaccordoGestionali
+                    RaccordoG.InizializzaDll(StrConnessione, StrConnessioneTMP, CodAnaAzienda)
+                    RaccordoG.DettagliContabiliFornitoreEnterprise(PIVA, CF)
+                    RaccordoG = Nothing
 
                 Case "Registra in ZallaFen Gestionale"
                     RegistraInZallaFenGestionale()
@@ -806,10 +806,10 @@ Partial Public Class frmElencoFattureContabilitaDEV
                     ' Only positive values open a registration. 0 (to register) and -1 (forced
                     ' by "Segna come già registrata") both show the message.
                     If CLng(row("NTESTATAABACO")) > 0 Then
-                        Dim Ronneby As New clsRaccordoGestionali.RaccordoGestionali
-                        Ronneby.InizializzaDll(StrConnessione, StrConnessioneTMP, CodAnaAzienda)
-                        Ronneby.ApriRegistrazioneInZallaFenGestionale(row("NTESTATAABACO"))
-                        Ronneby = Nothing
+                        Dim RaccordoG As New clsRaccordoGestionali.RaccordoGestionali
+                        RaccordoG.InizializzaDll(StrConnessione, StrConnessioneTMP, CodAnaAzienda)
+                        RaccordoG.ApriRegistrazioneInZallaFenGestionale(row("NTESTATAABACO"))
+                        RaccordoG = Nothing
                     Else
                         MsgBox("Nessuna registrazione presente", MsgBoxStyle.Information, "Controllo:")
                     End If
@@ -821,10 +821,10 @@ Partial Public Class frmElencoFattureContabilitaDEV
                         Exit Sub
                     End If
                     If CLng(row("NTESTATAABACO")) > 0 Then
-                        Dim Ronneby As New clsRaccordoGestionali.RaccordoGestionali
-                        Ronneby.InizializzaDll(StrConnessione, StrConnessioneTMP, CodAnaAzienda)
-                        Ronneby.ApriRegistrazioneInZallaFenParcellazione(row("NTESTATAABACO"))
-                        Ronneby = Nothing
+                        Dim RaccordoG As New clsRaccordoGestionali.RaccordoGestionali
+                        RaccordoG.InizializzaDll(StrConnessione, StrConnessioneTMP, CodAnaAzienda)
+                        RaccordoG.ApriRegistrazioneInZallaFenParcellazione(row("NTESTATAABACO"))
+                        RaccordoG = Nothing
                     Else
                         MsgBox("Nessuna registrazione presente", MsgBoxStyle.Information, "Controllo:")
                     End If

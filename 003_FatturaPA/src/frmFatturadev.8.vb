@@ -340,8 +340,8 @@ Partial Public Class frmFatturadev
     Private Sub CalcolaRitenutaRigo(Optional rigoMod As Boolean = False)
         'ritenuta sull'importo (PREZZO TOTALE)
         Try
-            Dim Mpnto As Decimal = 0
-            Dim Rstro As Decimal = 0
+            Dim Imponibile As Decimal = 0
+            Dim ImportoRitenuta As Decimal = 0
             Dim CampoAr As System.Data.DataRowView
             Dim rs As New ADODB.Recordset
             Dim Tipo As String = ""
@@ -365,7 +365,7 @@ Partial Public Class frmFatturadev
                         End Try
                     End If
                     ActRt = ""
-                    Mpnto = 0
+                    Imponibile = 0
                     rs = New ADODB.Recordset
                     ' The lines query runs again for every withholding row, so each row gets its
                     ' own base.
@@ -377,14 +377,14 @@ Partial Public Class frmFatturadev
                                     Case "RT01", "RT02"
                                         If IsDBNull(rs.Fields("RITENUTA").Value) = False Then
                                             If Len(rs.Fields("RITENUTA").Value) > 0 Then
-                                                Mpnto = Mpnto + CDec(rs.Fields(0).Value)
+                                                Imponibile = Imponibile + CDec(rs.Fields(0).Value)
                                             End If
                                         End If
                                     Case Else
                                         If rigoMod Then
                                             ActRt = "ZO titolo diverso dai precedenti."
                                         End If
-                                        Mpnto += CDec(rs.Fields(0).Value)
+                                        Imponibile += CDec(rs.Fields(0).Value)
                                 End Select
                             End If
                         End If
@@ -400,15 +400,15 @@ Partial Public Class frmFatturadev
                                 If IsNumeric(ActAl) = True Then
                                     ' Example: a base of 1000 at a rate of 20 gives 200, written
                                     ' as "200.00".
-                                    Rstro = Mpnto * CDec(ActAl) / 100
+                                    ImportoRitenuta = Imponibile * CDec(ActAl) / 100
                                 Else
-                                    Rstro = CDec("0")
+                                    ImportoRitenuta = CDec("0")
                                 End If
                             Else
-                                Rstro = CDec("0")
+                                ImportoRitenuta = CDec("0")
                             End If
                             CampoAr.BeginEdit()
-                            CampoAr(2) = FormatNumber(Rstro, 2)
+                            CampoAr(2) = FormatNumber(ImportoRitenuta, 2)
                             If Len(ActRt) > 0 Then
                                 ' The default causale is written only when rigoMod is set, the
                                 ' type is not RT01/RT02 and the cell is empty, so a causale the

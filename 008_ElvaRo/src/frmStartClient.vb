@@ -51,13 +51,13 @@ Public Class frmStartClient
                 On Error GoTo ERR_cmdA_Click
                 Dim LoGdS As New DataSet
                 Dim LoRow As DataRow
-                Dim FoundAnag As Boolean
-                FoundAnag = False
+                Dim AggiornamentoDisponibile As Boolean
+                AggiornamentoDisponibile = False
                 LoGdS = WbS.RestituisciDataset("SELECT * FROM Release WHERE NomeProgramma='" & Replace(NomeProgramma, "'", "''") & "' AND DataInizioValitida<=#" & Format(Now, "MM/dd/yyyy") & "# AND Priorita>=" & Val(Priorita) & " ORDER BY RelDisponibile DESC;", "Release")
                 If LoGdS.Tables("Release").Rows.Count > 0 Then
                     LoRow = LoGdS.Tables("Release").Rows(0)
                     If CLng(RelProgramma) < LoRow("RelDisponibile") Then
-                        FoundAnag = True
+                        AggiornamentoDisponibile = True
                         lblMessaggio.Text = Nome & " Versione " & Mid(LoRow("RelDisponibile"), 1, Len(CStr(LoRow("RelDisponibile"))) - 6) & "." & CInt(Mid(LoRow("RelDisponibile"), 1 + Len(CStr(LoRow("RelDisponibile"))) - 6, 3)) & "." & CInt(Mid(LoRow("RelDisponibile"), 4 + Len(CStr(LoRow("RelDisponibile"))) - 6, 3))
                         URLAggiornamento = LoRow("URLAggiornamento")
                     End If
@@ -66,7 +66,7 @@ Public Class frmStartClient
                 LoGdS.Clear()
                 LoGdS.Dispose()
 
-                If FoundAnag = True Then
+                If AggiornamentoDisponibile = True Then
                     NotifyIcon.BalloonTipTitle = Nome
                     NotifyIcon.Text = "Aggiornamento " & Nome & " disponibile"
                     NotifyIcon.Visible = True
