@@ -58,7 +58,7 @@ Public Class ListeCorpoDEV
     Public Sub Salva(ByVal NTestata As Long)
         GrigliaView.PostEditor()
         GrigliaView.UpdateCurrentRow()
-        EseguiConParametri("DELETE FROM " & Tabella & " WHERE NTESTATA=? AND CODICEAZ=?", CLng(NTestata), CodAnaAzienda)
+        EseguiConParametri("DELETE FROM " & Tabella & " WHERE NTESTATA=? AND CODICEAZ=?", NTestata, CodAnaAzienda)
         If Righe Is Nothing Then Exit Sub
         Dim cmd As New ADODB.Command With {.ActiveConnection = Base, .CommandText = "SELECT * FROM " & Tabella & " WHERE NTESTATA=? AND CODICEAZ=?"}
         cmd.Parameters.Append(cmd.CreateParameter("NTESTATA", ADODB.DataTypeEnum.adInteger, ADODB.ParameterDirectionEnum.adParamInput, 0, NTestata))

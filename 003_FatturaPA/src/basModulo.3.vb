@@ -102,8 +102,7 @@ Partial Module basModulo
             End If
 
             ''legge anagrafica az in base al codice letto nel registro
-            Dim SQLString As String = ConnVFP
-            BaseAzienda.ConnectionString = SQLString
+            BaseAzienda.ConnectionString = ConnVFP
             ' If the open fails, the outer handler runs before CodAnaAzienda is cleared, so it
             ' keeps the previous company's code.
             BaseAzienda.Open()

@@ -552,8 +552,7 @@ Partial Module basModulo
             CostruisciConnessione = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & ConnessioneDTB & ";Mode=ReadWrite|Share Deny None;Persist Security Info=False;Jet OLEDB:Database Password=<DB_PASSWORD>;"
 
         Else
-            Dim CadStringaSql As String = "Provider=sqloledb;Data Source=" & NomeServerSql & ";Initial Catalog=" & NomeDBSql & ";User Id=<DB_USER>;Password=<DB_PASSWORD>;"
-            CostruisciConnessione = CadStringaSql
+            CostruisciConnessione = "Provider=sqloledb;Data Source=" & NomeServerSql & ";Initial Catalog=" & NomeDBSql & ";User Id=<DB_USER>;Password=<DB_PASSWORD>;"
         End If
 
     End Function

@@ -148,7 +148,7 @@ Partial Public Class frmFatturadev
             ' other lines gives "520.00". A total of 0, a non-numeric total, or one fully covered
             ' returns "".
             If ImportoTotDoc > 0 Then ImportoTotDoc = ImportoTotDoc - RTotPag
-            If ImportoTotDoc > 0 Then Ris = CStr(FormatNumber(ImportoTotDoc, 2))
+            If ImportoTotDoc > 0 Then Ris = FormatNumber(ImportoTotDoc, 2)
 
         Catch ex As Exception
             GestioneErroreNet(0, ex.Message, "CalcolaImportoPagamento", False)
@@ -224,7 +224,7 @@ End_Function:
             GestioneErroreNet(0, ex.Message, "CalcolaImportoTOTPagamento", False)
         End Try
 End_Function:
-        Return CDec(ImportoTotDocRes)
+        Return ImportoTotDocRes
     End Function
     Private Sub CaricaCastelletto()
 

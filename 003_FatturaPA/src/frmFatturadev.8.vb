@@ -360,7 +360,7 @@ Partial Public Class frmFatturadev
                         Try
                             ' The type is matched on its first four characters, so a grid value
                             ' like "RT01 description" still selects the RT01 branch.
-                            Tipo = Mid$(Tipo, 1, CInt("4"))
+                            Tipo = Mid$(Tipo, 1, 4)
                         Catch ex As Exception
                         End Try
                     End If
@@ -402,10 +402,10 @@ Partial Public Class frmFatturadev
                                     ' as "200.00".
                                     ImportoRitenuta = Imponibile * CDec(ActAl) / 100
                                 Else
-                                    ImportoRitenuta = CDec("0")
+                                    ImportoRitenuta = 0
                                 End If
                             Else
-                                ImportoRitenuta = CDec("0")
+                                ImportoRitenuta = 0
                             End If
                             CampoAr.BeginEdit()
                             CampoAr(2) = FormatNumber(ImportoRitenuta, 2)

@@ -614,9 +614,9 @@ Partial Public Class frmInvioMassivoXMLDEV
         Next
         ' The deletes go through Execute, as in EliminaFatt, since a command cannot run them.
         For Each T As String In {"R_altriDatiGestionali", "R_ArticoliFornitore", "R_Cassa_previdenziale", "R_Contratti", "R_Convenzioni", "R_DatiBeniServizi", "R_DATIRIEPILOGO", "R_DDT", "R_Fatturecollegate", "R_LineaDDT", "R_Ordini", "R_Ricezioni", "R_Sconti", "R_ScontiMaggiorazione", "T_Cessionario", "T_DatiGenerali", "T_DatiPagamento", "T_TRASPORTO"}
-            Base.Execute(ConvSQL("DELETE * FROM " & T & " WHERE CODICEAZ='" & CodAzSql & "' AND NTESTATA=" & CLng(Ntestata), True, False))
+            Base.Execute(ConvSQL("DELETE * FROM " & T & " WHERE CODICEAZ='" & CodAzSql & "' AND NTESTATA=" & Ntestata, True, False))
         Next
-        If PI >= 0 Then Base.Execute(ConvSQL("DELETE * FROM FILECREATI WHERE CODICEAZ='" & CodAzSql & "' AND PROGRESSIVOINVIO=" & CLng(PI), True, False))
+        If PI >= 0 Then Base.Execute(ConvSQL("DELETE * FROM FILECREATI WHERE CODICEAZ='" & CodAzSql & "' AND PROGRESSIVOINVIO=" & PI, True, False))
     End Sub
 
     Private Sub ImportDaCSV()
