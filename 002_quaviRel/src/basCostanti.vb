@@ -826,7 +826,7 @@ ESCI:
         Dim fatto As Boolean = False
 
         For CNT = 0 To RS.Fields.Count - 1
-            If RS.Fields(CNT).Type = 11 Then
+            If RS.Fields(CNT).Type = ADODB.DataTypeEnum.adBoolean Then
                 If Len(RS.Fields(CNT).Value) = 0 Then
                     RS.Fields(CNT).Value = False
                     fatto = True

@@ -196,8 +196,8 @@ Partial Public Class clsImportEsternoGestionale
 
         Catch ex As Exception
             GestioneErroreNet(0, ex.Message, "InportaRighiBolle", False)
-            If RsBolle IsNot Nothing AndAlso RsBolle.State = 1 Then RsBolle.Close()
-            If RR IsNot Nothing AndAlso RR.State = 1 Then
+            If RsBolle IsNot Nothing AndAlso RsBolle.State = ADODB.ObjectStateEnum.adStateOpen Then RsBolle.Close()
+            If RR IsNot Nothing AndAlso RR.State = ADODB.ObjectStateEnum.adStateOpen Then
                 If RR.EditMode <> 0 Then RR.CancelUpdate()
                 RR.Close()
             End If
@@ -318,9 +318,9 @@ Partial Public Class clsImportEsternoGestionale
 
         Catch ex As Exception
             GestioneErroreNet(0, ex.Message, "VerificaCreazioneFatture", False)
-            If RsFr IsNot Nothing AndAlso RsFr.State = 1 Then RsFr.Close()
-            If RsFatture IsNot Nothing AndAlso RsFatture.State = 1 Then RsFatture.Close()
-            If CN.State = 1 Then CN.Close()
+            If RsFr IsNot Nothing AndAlso RsFr.State = ADODB.ObjectStateEnum.adStateOpen Then RsFr.Close()
+            If RsFatture IsNot Nothing AndAlso RsFatture.State = ADODB.ObjectStateEnum.adStateOpen Then RsFatture.Close()
+            If CN.State = ADODB.ObjectStateEnum.adStateOpen Then CN.Close()
         End Try
     End Sub
     Public Function RestituisciNrTestataVendite(CodiceAzAE As String, NTestataJalvevio As Long) As Long
