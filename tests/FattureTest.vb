@@ -1,4 +1,4 @@
-' FatturaPA (003), the invoice (issue 12): frmFatturadev opened by the hub's "Nuova fattura", its lines
+' FatturaPA (003), the invoice: frmFatturadev opened by the hub's "Nuova fattura", its lines
 ' in frmFTRigheDEV, saving and reopening, the formal check, the FatturaPA file and the attachments.
 ' As in FatturaPATest, each test runs the program in a child run of itself (xunit console, -method) on a
 ' new database in a temporary folder named in the registry; the child writes a mark when it reaches its end.

@@ -134,7 +134,6 @@ Partial Public Class clsFIleFattureXml
             RsW.Open("SELECT FOGLIOSTILE FROM AZIENDE WHERE CODICEAZ='" & Replace(CodAnaAzienda, "'", "''") & "'", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
             If Not RsW.EOF Then
                 If Not IsDBNull(RsW.Fields("FOGLIOSTILE").Value) Then
-                    'Rif. JIRA-370 
                     Select Case RsW.Fields("FOGLIOSTILE").Value
                         Case "AssoSoftware"
                             SWFoglioStileAssoSoftware = True
@@ -143,12 +142,9 @@ Partial Public Class clsFIleFattureXml
             End If
             RsW.Close()
             RsW = Nothing
-            'Rif. JIRA-274: 2015-02-16
             '-> anche il formato 1.0 è stato reso non utilizzabile come da tabella "Elenco dei controlli evidenziati dalla classe di errore 2"
             If CDate(FormatDateTime(Now, DateFormat.ShortDate)) >= CDate(FormatDateTime(CDate("02/02/2015"), DateFormat.ShortDate)) Then versionedati = "11"
-            'Rif. JIRA-62
             '-> dal 01/01/2017 passiamo alla 1.2 
-            'Rif. JIRA-153
             If CDate(FormatDateTime(Now, DateFormat.ShortDate)) >= CDate(FormatDateTime(CDate("01/01/2017"), DateFormat.ShortDate)) Then versionedati = "12"
             mNomeFileXML = NomeFile
             ' If the old file cannot be deleted, the function returns False before anything is
@@ -372,12 +368,9 @@ Esci:
         Try
             Dim versionedati As String = "10"
 
-            'Rif. JIRA-274: 2015-02-16
             '-> anche il formato 1.0 è stato reso non utilizzabile come da tabella "Elenco dei controlli evidenziati dalla classe di errore 2"
             If CDate(FormatDateTime(Now, DateFormat.ShortDate)) >= CDate(FormatDateTime(CDate("02/02/2015"), DateFormat.ShortDate)) Then versionedati = "11"
-            'Rif. JIRA-62
             '-> dal 01/01/2017 passiamo alla 1.2 
-            'Rif. JIRA-153
             If CDate(FormatDateTime(Now, DateFormat.ShortDate)) >= CDate(FormatDateTime(CDate("01/01/2017"), DateFormat.ShortDate)) Then versionedati = "12"
             ' This threshold exists only here: CreaFile still writes the 1.2 skeleton, and the
             ' "121" builders fill it, taking NrTestata as well.

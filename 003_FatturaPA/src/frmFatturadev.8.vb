@@ -170,7 +170,7 @@ Partial Public Class frmFatturadev
                     Try
                         ' Tab selection has its own handler so that a failure there does not stop
                         ' the fields from being cleared.
-                        tabFattura.SelectedIndex = 0 ' WF-9372
+                        tabFattura.SelectedIndex = 0
                         UiTabCess.SelectedIndex = 0
                     Catch ex As Exception
                     End Try
@@ -216,7 +216,7 @@ Partial Public Class frmFatturadev
                 Case "TD28"
                     MsgBox("In caso di " & cmbTipoDoc.Text & " indicare i dati del fornitore residente nella Repubblica di San Marino", MsgBoxStyle.Information, "Controllo:")
                     Try
-                        tabFattura.SelectedIndex = 0 ' WF-9372
+                        tabFattura.SelectedIndex = 0
                         UiTabCess.SelectedIndex = 0
                     Catch ex As Exception
                     End Try
@@ -414,7 +414,7 @@ Partial Public Class frmFatturadev
                                 ' type is not RT01/RT02 and the cell is empty, so a causale the
                                 ' user chose is never overwritten.
                                 If Len(CampoAr(3)) = 0 Then
-                                    CampoAr(3) = ActRt    ' 4.4.29 29/09/2022  WF-9523
+                                    CampoAr(3) = ActRt
                                 End If
                             End If
                             CampoAr.EndEdit()
