@@ -171,6 +171,25 @@ Public Class QuaviRelTest
     End Sub
 
     <Fact>
+    Public Sub ImportaFileXmlNewSaltaLeSezioniAssentiERifiutaUnFileMancanteORovinato()
+        Dim c = Apri()
+        Dim buono = Path.Combine(Cartella, "IT01234567890_00009.xml")
+        File.WriteAllText(buono, FileFattura("FT/31"))
+        File.WriteAllText(Path.Combine(Cartella, "rotto.xml"), FileFattura("FT/32").Substring(0, 300))
+        Dim esito As Boolean
+        ' the sections the file leaves out raise no error notice
+        Assert.Empty(Risposte.Tutte(Sub() esito = c.ImportaFileXmlNew(buono), "Si"))
+        Assert.True(esito)
+        Assert.Empty(Risposte.Tutte(Sub() esito = c.ImportaFileXmlNew(Path.Combine(Cartella, "rotto.xml")), "Si"))
+        Assert.False(esito)
+        Assert.Contains("Errore: 53", Risposte.Tutte(Sub() esito = c.ImportaFileXmlNew(Path.Combine(Cartella, "manca.xml")), "Si").Single())
+        Assert.False(esito)
+        ' only the good file made a supplier and a customer
+        Assert.Equal(1, CInt(DatiMdb.Valore(Connessione, "SELECT COUNT(*) FROM AZIENDE")))
+        Assert.Equal(1, CInt(DatiMdb.Valore(Connessione, "SELECT COUNT(*) FROM T_CESSIONARIO")))
+    End Sub
+
+    <Fact>
     Public Sub UnoZipDiFattureSiCreaESiEstrae()
         Dim esporta = Path.Combine(Cartella, "esporta")
         Directory.CreateDirectory(esporta)

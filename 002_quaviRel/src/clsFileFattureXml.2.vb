@@ -23,8 +23,8 @@ Partial Public Class clsFIleFattureXml
     ''' L0 return True.
     ''' </summary>
     Public Function ImportaFileXmlNew(ByVal NomeFileXml As String) As Boolean
-        ' Every failing statement goes to L1 and execution resumes at the following line. This
-        ' includes reading an optional XML section that is absent.
+        ' Every failing statement goes to L1. Errors 5, 13 and 91, which include reading an
+        ' optional XML section that is absent, resume at the following line.
         On Error GoTo L1
 
         Dim CodFisc As String = ""
@@ -48,6 +48,8 @@ Partial Public Class clsFIleFattureXml
         Dim Fattura As FatturaElettronicaType = CType(ser.Deserialize(sr), FatturaElettronicaType)
 
         sr.Close()
+        ' A file that does not deserialize leaves Fattura empty: nothing is written.
+        If Fattura Is Nothing Then Exit Function
 
         EsisteAz = False
         PartiaIva = Fattura.FatturaElettronicaHeader.CedentePrestatore.DatiAnagrafici.IdFiscaleIVA.IdCodice
@@ -345,14 +347,14 @@ L0:
 
 
 L1:
-        ' Errors 5 and 13 are skipped silently. Any other error is reported through
-        ' GestioneErroreNet and then also skipped, so a failing statement never stops the import
-        ' and the function still reaches L0 and returns True.
+        ' Errors 5, 13 and 91 are skipped silently. Any other error, such as a missing file or a
+        ' failing database update, is reported through GestioneErroreNet and ends the import
+        ' with False.
         Select Case Err.Number
             Case 5
                 Err.Number = 0
                 Resume Next
-            Case 13
+            Case 13, 91
                 Err.Number = 0
                 Resume Next
 
@@ -361,7 +363,6 @@ L1:
         GestioneErroreNet(Err.Number, Err.Description, "ImportaFileXml", False)
         Err.Number = 0
 
-        Resume Next
         Cursor.Current = Cursors.Default
         Exit Function
 
