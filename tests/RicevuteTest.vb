@@ -107,6 +107,22 @@ Public Class RicevuteTest
         Fattura("IT05555555555_00002.xml", "Gamma Sas", "05555555555", "G/7", "122.00", {"Carta", "Toner"})
     End Sub
 
+    ''' <summary>The check that the relay is on line, as the send makes it without the relay's authorisation.</summary>
+    <Fact>
+    Public Sub IlServizioInLineaEQuelloSceltoPerLAzienda()
+        ' the company works with the second relay service, and the first one does not answer
+        Dim impostazioni As Object = GetType(FatturaPA.clsScaricaFatture).Assembly.GetType("FatturaPA.My.MySettings").GetProperty("Default").GetValue(Nothing)
+        impostazioni.Item("FatturaPA_ScaricaRIcevutaMAJ2_ScaricaRicevutaMA") = impostazioni.Item("FatturaPA_ScaricaRicevutaMAJ_ScaricaRicevutaMA")
+        impostazioni.Item("FatturaPA_ScaricaRicevutaMAJ_ScaricaRicevutaMA") = "http://127.0.0.1:1/ScaricaRicevutaMA.asmx"
+        Dim modulo = GetType(FatturaPA.clsScaricaFatture).Assembly.GetType("FatturaPA.basModulo")
+        modulo.GetField("NumeroWB").SetValue(Nothing, 1S)
+        Try
+            Assert.True(CBool(modulo.GetMethod("ServerInLinea").Invoke(Nothing, Nothing)))
+        Finally
+            modulo.GetField("NumeroWB").SetValue(Nothing, 0S)
+        End Try
+    End Sub
+
     ' The preview turns the invoice into HTML with the style sheets beside the program (Application.StartupPath), which
     ' under the test runner is the runner's folder: the tests that show the list answer the error notice "Si" (go on).
 

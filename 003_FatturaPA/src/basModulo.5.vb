@@ -432,13 +432,18 @@ uscita:
         ServerInLinea = True
         Try
             Dim endpointAddress As System.ServiceModel.EndpointAddress
+            ' xs is the client of the service chosen by NumeroWB, as in VerificaGiudAutorizzato.
+            Dim xs As Object = Nothing
             Select Case NumeroWB
                 Case 0
                     endpointAddress = New System.ServiceModel.EndpointAddress("https://ricevute.example/ScaricaRicevutaMA.asmx?wsdl")
+                    xs = New FatturaPA.ScaricaRicevutaMAJ.ScaricaRicevutaMA
                 Case 1
                     endpointAddress = New System.ServiceModel.EndpointAddress("https://www.ricevute-it.example/scaricaricevutama.asmx?wsdl")
+                    xs = New FatturaPA.ScaricaRIcevutaMAJ2.ScaricaRicevutaMA
                 Case 2
                     endpointAddress = New System.ServiceModel.EndpointAddress("https://www.ricevute.example/scaricaricevutama.asmx?wsdl")
+                    xs = New FatturaPA.TESTScaricaRicevutaMAJ.ScaricaRicevutaMA
             End Select
 
             Dim WSHttpBinding As New System.ServiceModel.BasicHttpBinding(ServiceModel.BasicHttpSecurityMode.Transport)
@@ -450,7 +455,6 @@ uscita:
             Net.ServicePointManager.ServerCertificateValidationCallback = Function(sende As Object, certificate As Security.Cryptography.X509Certificates.X509Certificate, chain As Security.Cryptography.X509Certificates.X509Chain, sslPolicyErrors As Net.Security.SslPolicyErrors)
                                                                               Return sslPolicyErrors = Net.Security.SslPolicyErrors.None
                                                                           End Function
-            Dim xs As New FatturaPA.ScaricaRicevutaMAJ.ScaricaRicevutaMA
             ' The result is True unless this call throws. Empty arguments are sent, and the
             ' returned value does not change the result.
             Dim Ritorno As Boolean = xs.VerificaPartitaIVAGuid("", "", "")
