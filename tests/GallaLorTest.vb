@@ -46,6 +46,11 @@ Public Class GallaLorTest
         Assert.Equal(prima, Contenuto(Dati))
         Dim scartata = Directory.GetDirectories(Radice, "dati*err").Single()
         Assert.Equal(New List(Of String) From {"note.txt=senza database"}, Contenuto(scartata))
+        ' the same for a program whose database is the file named in its setting
+        Directory.Delete(scartata, True)
+        Esegui(NameOf(UnRipristinoSenzaIlDatabaseRimetteLaCartellaDiPrima), "RIPRISTINO", "CU2019")
+        Assert.Equal(prima, Contenuto(Dati))
+        Assert.Single(Directory.GetDirectories(Radice, "dati*err"))
     End Sub
 
     <Fact>
@@ -76,21 +81,23 @@ Public Class GallaLorTest
         Directory.CreateDirectory(Path.Combine(Dati, "Allegati"))
         File.WriteAllText(Path.Combine(Dati, "Dati.mdb"), "database")
         File.WriteAllText(Path.Combine(Dati, "Allegati", "f1.xml"), "<a/>")
-        For Each chiave In {"TipoServer", "Versione", "Connessione", "UltimoBKP"}
-            Prima(chiave) = GetSetting("FatturaPAUI", "Costanti", chiave, Chr(0))
+        For Each chiave In {"FatturaPAUI|TipoServer", "FatturaPAUI|Versione", "FatturaPAUI|Connessione", "FatturaPAUI|UltimoBKP", "CU2019|Connessione"}
+            Prima(chiave) = GetSetting(chiave.Split("|"c)(0), "Costanti", chiave.Split("|"c)(1), Chr(0))
         Next
         SaveSetting("FatturaPAUI", "Costanti", "TipoServer", "ACCESS")
         SaveSetting("FatturaPAUI", "Costanti", "Versione", "3")
         SaveSetting("FatturaPAUI", "Costanti", "Connessione", Dati & "\Dati.mdb")
+        SaveSetting("CU2019", "Costanti", "Connessione", Path.Combine(Dati, "DatiCU2019.mdb"))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If Lavoro IsNot Nothing Then Return
         For Each v In Prima
+            Dim sezione = v.Key.Split("|"c)(0), chiave = v.Key.Split("|"c)(1)
             If v.Value <> Chr(0) Then
-                SaveSetting("FatturaPAUI", "Costanti", v.Key, v.Value)
-            ElseIf GetSetting("FatturaPAUI", "Costanti", v.Key, Chr(0)) <> Chr(0) Then
-                DeleteSetting("FatturaPAUI", "Costanti", v.Key)
+                SaveSetting(sezione, "Costanti", chiave, v.Value)
+            ElseIf GetSetting(sezione, "Costanti", chiave, Chr(0)) <> Chr(0) Then
+                DeleteSetting(sezione, "Costanti", chiave)
             End If
         Next
         If Directory.Exists(Radice) Then Directory.Delete(Radice, True)
@@ -102,13 +109,13 @@ Public Class GallaLorTest
     End Function
 
     ' Runs the job in a child run of the test and waits for the program to end it.
-    Private Sub Esegui(test As String, azione As String)
+    Private Sub Esegui(test As String, azione As String, Optional programma As String = "PAUI")
         Dim psi As New Diagnostics.ProcessStartInfo("mono", String.Format("""{0}"" ""{1}"" -noshadow -method ""{2}.{3}""",
             Environment.GetCommandLineArgs()(0), GetType(GallaLorTest).Assembly.Location, GetType(GallaLorTest).FullName, test))
         psi.UseShellExecute = False
         psi.RedirectStandardOutput = True
         psi.RedirectStandardError = True
-        psi.EnvironmentVariables("GALLALOR_LAVORO") = azione & "|" & Archivio
+        psi.EnvironmentVariables("GALLALOR_LAVORO") = azione & "|" & Archivio & "|" & programma
         Using p = Diagnostics.Process.Start(psi)
             Dim errori = p.StandardError.ReadToEndAsync()
             Dim uscita = p.StandardOutput.ReadToEndAsync()
@@ -120,7 +127,7 @@ Public Class GallaLorTest
     ' In the child: the program's job, then End. Returning means the job stopped on an error (shown in the failure).
     Private Shared Sub Figlio()
         Dim parti = Lavoro.Split("|"c)
-        GallaLor.StartupModule.Programma = "PAUI"
+        GallaLor.StartupModule.Programma = parti(2)
         Using r As New Risposte("OK"), s As New SceltaFile(parti(1))
             If parti(0) = "BACKUP" Then
                 GallaLor.StartupModule.StartBackup(New GallaLor.frmStart)

@@ -320,9 +320,8 @@ Partial Module StartupModule
                 Else
                 ' The file names checked here must match the ones stripped from the Connessione
                 ' setting in the first Select Case. A program code added to one Select needs its
-                ' case in the other as well. The codes that have no case here (CU2019 to CU2024,
-                ' IMPCORXML) get the archive extracted with no database check, no tmp.zip step and
-                ' no message.
+                ' case in the other as well. CU2019 to CU2024 and IMPCORXML check the file named
+                ' in their Connessione setting.
                 Select Case Programma
                     Case ("F")
                         ' The database is looked for directly inside connessione, not in any
@@ -1188,6 +1187,33 @@ Partial Module StartupModule
                             MsgBox("Ripristino terminato correttamente.", MsgBoxStyle.Information, "Controllo:")
                         End If
 
+                    Case ("CU2019"), ("CU2020"), ("CU2021"), ("CU2022"), ("CU2023"), ("CU2024"), ("IMPCORXML")
+                        Dim Database As String = connessione & "\" & Path.GetFileName(GetSetting(Programma, "Costanti", "Connessione", ""))
+                        If File.Exists(Database) = False Then
+                            MsgBox("Ripristino non effettuato, impossibile trovare il file " & Database, MsgBoxStyle.Critical, "Controllo:")
+                            RipristinaErrore(connessione, pathridotto)
+                            Exit Select
+                        Else
+                            'apro e scompatto il temporaneo
+                            If File.Exists(Application.StartupPath & "\Redis\tmp.zip") = True Then
+                                bSuccess2 = ZipArchive.OpenZip(Application.StartupPath & "\Redis\tmp.zip")
+                                If (bSuccess2 <> True) Then
+
+                                    MsgBox(ZipArchive.LastErrorText, MsgBoxStyle.Critical, "Controllo:")
+                                    Exit Sub
+                                End If
+
+                                rc2 = ZipArchive.Unzip(connessione)
+
+                                If (rc2 = -1) Then
+                                    MsgBox(ZipArchive.LastErrorText)
+                                    MsgBox("Ripristino temporaneo non effettuato, reinstallare l'aggiornamento", MsgBoxStyle.Critical, "Controllo:")
+                                    Exit Sub
+                                End If
+
+                            End If
+                            MsgBox("Ripristino terminato correttamente.", MsgBoxStyle.Information, "Controllo:")
+                        End If
 
                 End Select
                 End If
